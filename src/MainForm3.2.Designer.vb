@@ -1,0 +1,52 @@
+Partial NotInheritable Class MainForm3
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents ActionMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SourceGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents ModeComboBox2 As System.Windows.Forms.ComboBox
+    Friend WithEvents ThemeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents MainToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolbarButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolbarSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents FileOpenDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents ContentTree As System.Windows.Forms.TreeView
+    Friend WithEvents TreeContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents HelpMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeleteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ListContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CopyMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PasteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ImageContextMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ExitMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SizeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents MainPreview As System.Windows.Forms.PictureBox
+    Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
+    Friend WithEvents PreviewLarge As System.Windows.Forms.PictureBox
+    Friend WithEvents ThumbnailOne As System.Windows.Forms.PictureBox
+    Friend WithEvents ThumbnailTwo As System.Windows.Forms.PictureBox
+    Friend WithEvents ThumbnailThree As System.Windows.Forms.PictureBox
+    Friend WithEvents ThumbnailFour As System.Windows.Forms.PictureBox
+    Friend WithEvents ThumbnailFive As System.Windows.Forms.PictureBox
+    Friend WithEvents ThumbnailSix As System.Windows.Forms.PictureBox
+    Friend WithEvents ThumbnailSeven As System.Windows.Forms.PictureBox
+    Friend WithEvents ThumbnailEight As System.Windows.Forms.PictureBox
+    Friend WithEvents PreviewGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents CaptionLabel As System.Windows.Forms.Label
+    Friend WithEvents WidthNumeric2 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents OptionsGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents FooterGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents ApplyButton As System.Windows.Forms.Button
+    Friend WithEvents DismissButton As System.Windows.Forms.Button
+    Friend WithEvents SwatchOne As System.Windows.Forms.PictureBox
+    Friend WithEvents SwatchThree As System.Windows.Forms.PictureBox
+    Friend WithEvents SwatchTwo As System.Windows.Forms.PictureBox
+    Friend WithEvents SizeLabel As System.Windows.Forms.Label
+    Friend WithEvents HintLabel2 As System.Windows.Forms.Label
+    Friend WithEvents NoteLabel2 As System.Windows.Forms.Label
+    Friend WithEvents SwatchFour As System.Windows.Forms.PictureBox
+    Friend WithEvents HeightNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents OffsetXNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents OffsetYNumeric As System.Windows.Forms.NumericUpDown
+End Class

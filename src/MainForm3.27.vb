@@ -1,0 +1,348 @@
+Partial Public Class MainForm3
+    Inherits System.Windows.Forms.Form
+
+
+
+    Public Sub DispatchPanelAction()
+        If _colorTones(panel) = 0 Then
+            If _cardNames(panel) = SettingKeys.Decode("") Or _cardNames(panel) = SettingKeys.Decode("l" & ChrW(12)) Then
+                If _cellWidths2(panel) <= 8 Then
+                    ExportBitplanes()
+                Else
+                    _isComplete = False
+                    BuildFromRawBytes()
+                End If
+            End If
+            If _cardNames(panel) = SettingKeys.Decode("") Or _cardNames(panel) = SettingKeys.Decode("lk") Or _cardNames(panel) = SettingKeys.Decode("|l" & ChrW(11)) Or _cardNames(panel) = SettingKeys.Decode("sl" & ChrW(11)) Or _cardNames(panel) = SettingKeys.Decode("sl" & ChrW(7)) Then
+                If _hubNames(panel) = SettingKeys.Decode("wj}" & ChrW(14) & ChrW(13)) Then
+                    If _cellWidths2(panel) <= 8 Then
+                        RenderPanelHighDensity()
+                    ElseIf _cellWidths2(panel) <= 16 Then
+                        ExportImage()
+                    Else
+                        ExportDitheredImage()
+                    End If
+                End If
+            End If
+        End If
+
+        If _colorTones(panel) = 2 Then
+            If _cardNames(panel) = SettingKeys.Decode("") Or _cardNames(panel) = SettingKeys.Decode("l" & ChrW(12)) Then
+                If _checkValues(panel) = 0 Then
+                    If _cellWidths2(panel) <= 8 Then
+                        _isComplete = False
+                        ExportTiles2()
+                    Else
+                        _isComplete = False
+                        ExportDitheredBitmap3()
+                    End If
+
+                End If
+                If _checkValues(panel) = 1 Then
+                    If _cellWidths2(panel) <= 8 Then
+                        _isComplete = False
+                        ExportDitheredBitmap2()
+                    Else
+                        _isComplete = False
+                        ExportBitmap()
+                    End If
+
+                End If
+
+            End If
+            If _cardNames(panel) = SettingKeys.Decode("") Or _cardNames(panel) = SettingKeys.Decode("lk") Or _cardNames(panel) = SettingKeys.Decode("|l" & ChrW(11)) Or _cardNames(panel) = SettingKeys.Decode("sl" & ChrW(11)) Or _cardNames(panel) = SettingKeys.Decode("sl" & ChrW(7)) Then
+                If _hubNames(panel) = SettingKeys.Decode("wj}" & ChrW(14) & ChrW(13)) Then
+                    If _checkValues(panel) = 0 Then
+                        If _majazFlags(panel) = False Then
+                            If _cellWidths2(panel) <= 8 Then
+                                _isComplete = False
+                                DecodeFrame()
+                            Else
+                                _isComplete = False
+                                ExportImage2()
+                            End If
+
+                        Else
+                            If _cellWidths2(panel) <= 8 Then
+                                _isComplete = False
+                                ExportTiles3()
+                            Else
+                                _isComplete = False
+                                RenderFrame()
+                            End If
+                        End If
+
+
+                    End If
+                    If _checkValues(panel) = 1 Then
+                        If _majazFlags(panel) = False Then
+                            If _cellWidths2(panel) <= 8 Then
+                                _isComplete = False
+                                EncodeToStream()
+                            Else
+                                _isComplete = False
+                                BuildDitheredOutput()
+                            End If
+                        Else
+                            If _cellWidths2(panel) <= 8 Then
+                                _isComplete = False
+                                ExportTiles3()
+                            Else
+                                _isComplete = False
+                                RenderFrame()
+                            End If
+                        End If
+
+                    End If
+                End If
+
+                If _hubNames(panel) = SettingKeys.Decode("") Then
+                    If _cellWidths2(panel) <= 10 Then
+
+                        RenderPanelLowDensity()
+
+                    Else
+                        DitherImage()
+
+                    End If
+
+                End If
+
+
+                If _hubNames(panel) = SettingKeys.Decode("wj}" & ChrW(8) & ChrW(10)) Then
+                    If _cellWidths2(panel) <= 5 Then
+                        RenderPanelLowDensity()
+
+                    Else
+                        ProcessImage()
+
+                    End If
+
+
+                End If
+
+            End If
+        End If
+    End Sub
+
+    Private Sub OnSaveSettingsClick(ByVal sender As Object, ByVal e As System.EventArgs)
+        If _cellKinds(panel, _currentPage2, _selectedSlot) = 1 Then
+            RefreshTimer.Enabled = True
+            _animWidths(panel) = _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot)
+            _animHeights(panel) = _bottomEdge(panel, _currentPage2, _selectedSlot) - _originY(panel, _currentPage2, _selectedSlot)
+            _lastSlot(panel) = _selectedSlot
+            WindowsApplication1.Settings1.Default.AnimationWidth = _animWidths(panel)
+            WindowsApplication1.Settings1.Default.AnimationHeight = _animHeights(panel)
+            WindowsApplication1.Settings1.Default.naheye = CByte(_lastSlot(panel))
+            WindowsApplication1.Settings1.Default.ProgramType = CByte(_lastGroup(panel))
+            WindowsApplication1.Settings1.Default.majaz = _majazFlags(panel)
+            WindowsApplication1.Settings1.Default.panel = CStr(panel)
+            WindowsApplication1.Settings1.Default.Save()
+            UpdateTimer.Enabled = False
+            Dim demo As New AnimationForm
+            demo.ShowDialog()
+            ScanSavedFiles()
+            UpdateTimer.Enabled = True
+        End If
+
+    End Sub
+
+    Private Sub OnMouseShowPanels(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseDown
+        PictureBox1.Visible = True
+        PreviewGroupBox.Visible = False
+        DetailsPanel.Visible = False
+        FormShow.Visible = False
+
+        RefreshPanels()
+    End Sub
+
+    Private Sub OnIdleTick(ByVal sender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+    Private Sub OnIdleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+
+    End Sub
+
+
+    Public Function ExportBitplanes()
+        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        _outputBitmap = _sourceBitmap
+        Dim bl(4096), gr(4096), rd(4096), rds(4096), aro(4096), sabz(4096), lajvar(4096), soft(4096) As Short
+        Dim color(8192, 12) As Byte
+        Dim c(8192, 12) As Byte
+        ColumnOffset = 0
+        _blockRow = 0
+        _sampleIndex = 0
+
+        _blockRow = _outputBitmap.Width * 3
+        _blockColumn = 0
+        Do Until _blockColumn > 255
+            _blockRow2 = 0
+            Do Until _blockRow2 > 15
+                If _blockColumn < _outputBitmap.Width Then
+
+                    ColumnOffset = _blockColumn * 3
+                    bl(_sampleIndex) = _primaryData(ColumnOffset + (15 - _blockRow2) * _blockRow + 2)
+                    If _outputBitmap.Height > 16 Then
+                        gr(_sampleIndex) = _primaryData(ColumnOffset + (31 - _blockRow2) * _blockRow + 2)
+                    End If
+                    If _outputBitmap.Height > 32 Then
+                        rd(_sampleIndex) = _primaryData(ColumnOffset + (47 - _blockRow2) * _blockRow + 2)
+                    End If
+                    If _outputBitmap.Height > 48 Then
+                        rds(_sampleIndex) = _primaryData(ColumnOffset + (63 - _blockRow2) * _blockRow + 2)
+                    End If
+                    If _outputBitmap.Height > 64 Then
+                        aro(_sampleIndex) = _primaryData(ColumnOffset + (79 - _blockRow2) * _blockRow + 2)
+                    End If
+                    If _outputBitmap.Height > 80 Then
+                        sabz(_sampleIndex) = _primaryData(ColumnOffset + (95 - _blockRow2) * _blockRow + 2)
+
+                    End If
+                    If _outputBitmap.Height > 96 Then
+                        lajvar(_sampleIndex) = _primaryData(ColumnOffset + (111 - _blockRow2) * _blockRow + 2)
+
+                    End If
+                    If _outputBitmap.Height > 112 Then
+                        soft(_sampleIndex) = _primaryData(ColumnOffset + (127 - _blockRow2) * _blockRow + 2)
+                    End If
+                End If
+
+                _sampleIndex = _sampleIndex + 1
+                _blockRow2 = _blockRow2 + 1
+            Loop
+            _blockColumn = _blockColumn + 1
+        Loop
+        _blockRow = 0
+        Do Until _blockRow >= 4096
+            bl(_blockRow) = _lookupTable(bl(_blockRow))
+            gr(_blockRow) = _lookupTable(gr(_blockRow))
+            rd(_blockRow) = _lookupTable(rd(_blockRow))
+            rds(_blockRow) = _lookupTable(rds(_blockRow))
+            aro(_blockRow) = _lookupTable(aro(_blockRow))
+            sabz(_blockRow) = _lookupTable(sabz(_blockRow))
+            lajvar(_blockRow) = _lookupTable(lajvar(_blockRow))
+            soft(_blockRow) = _lookupTable(soft(_blockRow))
+
+            _blockRow = _blockRow + 1
+        Loop
+
+        ColumnOffset = 0
+        Do Until ColumnOffset >= 12
+            _blockRow2 = 0
+            Do Until _blockRow2 >= 4096
+
+
+                color(_blockRow2, ColumnOffset) = 0
+                _blockRow2 = _blockRow2 + 1
+            Loop
+            ColumnOffset = ColumnOffset + 1
+        Loop
+        Dim rang(10) As Integer
+
+        Dim rotbe As Integer = 0
+        rang(0) = 1
+        rang(1) = 2
+        rang(2) = 4
+        rang(3) = 8
+        rang(4) = 16
+        rang(5) = 32
+        rang(6) = 64
+        rang(7) = 128
+        rang(8) = 256
+        rang(9) = 512
+        rang(10) = 1024
+
+
+        Dim y As Short
+        If BackupCheck.Checked = True Then
+            _blockRow2 = 0
+            Do Until _blockRow2 >= 4096
+
+                rotbe = 0
+                Do Until rotbe > 10
+                    If (bl(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 1
+                    If (gr(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 2
+
+                    If (rd(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 4
+                    If (rds(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 8
+                    If (aro(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 16
+
+                    If (sabz(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 32
+                    If (lajvar(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 64
+                    If (soft(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 128
+
+                    rotbe += 1
+                Loop
+
+                _blockRow2 += 1
+            Loop
+
+            y = 4096 - (_outputBitmap.Width * 16)
+
+            rotbe = 0
+            Do Until rotbe > 10
+                _blockColumn = 0
+
+                Do Until _blockColumn >= _outputBitmap.Width * 16
+
+
+                    c(_blockColumn + y, rotbe) = (color(_blockColumn, rotbe))
+
+                    _blockColumn += 1
+                Loop
+
+                rotbe += 1
+            Loop
+
+            rotbe = 0
+
+            Do Until rotbe > 10
+                _blockRow = 0
+
+                Do Until _blockRow >= 4096
+                    _outputStream.WriteByte(c(_blockRow, rotbe))
+                    _blockRow += 1
+                Loop
+
+                rotbe += 1
+            Loop
+        Else
+
+
+            _blockRow2 = 0
+            Do Until _blockRow2 >= 4096
+                If bl(_blockRow2) > 50 Then color(_blockRow2, 0) += 1
+                If gr(_blockRow2) > 50 Then color(_blockRow2, 0) += 2
+                If rd(_blockRow2) > 50 Then color(_blockRow2, 0) += 4
+                If rds(_blockRow2) > 50 Then color(_blockRow2, 0) += 8
+                If aro(_blockRow2) > 50 Then color(_blockRow2, 0) += 16
+                If sabz(_blockRow2) > 50 Then color(_blockRow2, 0) += 32
+                If lajvar(_blockRow2) > 50 Then color(_blockRow2, 0) += 64
+                If soft(_blockRow2) > 50 Then color(_blockRow2, 0) += 128
+                _blockRow2 += 1
+            Loop
+
+            rotbe = 0
+            _blockColumn = 0
+
+            Do Until _blockColumn >= _outputBitmap.Width * 16
+
+                c(_blockColumn + (4096 - _outputBitmap.Width * 16), rotbe) = (color(_blockColumn, rotbe))
+
+                _blockColumn += 1
+            Loop
+
+            rotbe = 0
+            _blockRow = 0
+            Do Until _blockRow >= 4096
+                _outputStream.WriteByte(c(_blockRow, rotbe))
+                _blockRow += 1
+
+            Loop
+        End If
+
+        _isComplete = True
+    End Function
+End Class

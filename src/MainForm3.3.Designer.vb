@@ -1,0 +1,66 @@
+Partial Public NotInheritable Class MainForm3
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ModeComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents PreviewPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents EnableCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents WidthNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents SettingsGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents TitleLabel As System.Windows.Forms.Label
+    Friend WithEvents HeightNumeric2 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents HeightLabel As System.Windows.Forms.Label
+    Friend WithEvents DepthNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents DepthLabel As System.Windows.Forms.Label
+    Friend WithEvents FormatComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents ThumbnailPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents ShowGridCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ShowBordersCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents PrimaryRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents SecondaryRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents CountNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents CountGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents NoteLabel As System.Windows.Forms.Label
+    Friend WithEvents HintLabel As System.Windows.Forms.Label
+    Friend WithEvents OffsetNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents OffsetLabel As System.Windows.Forms.Label
+    Friend WithEvents LogoPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents AutoSaveCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents ExportRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents ImportRadio As System.Windows.Forms.RadioButton
+    Friend WithEvents PathTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ConfirmCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents LimitNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents OutputGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents OutputLabel As System.Windows.Forms.Label
+    Friend WithEvents StatusLabel3 As System.Windows.Forms.Label
+    Friend WithEvents RetryNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents IconPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents CompressCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents VerifyCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents TimeoutNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents EncodingComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents AdvancedGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents AdvancedLabel As System.Windows.Forms.Label
+    Friend WithEvents ThreadsNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ThreadsLabel As System.Windows.Forms.Label
+    Friend WithEvents ScaleLabel As System.Windows.Forms.Label
+    Friend WithEvents ScaleNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents ProfileComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents ColorPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents LoggingCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents BackupCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents BackupCountNumeric As System.Windows.Forms.NumericUpDown
+    Friend WithEvents RefreshTimer2 As System.Windows.Forms.Timer
+    Friend WithEvents ForegroundColorDialog As System.Windows.Forms.ColorDialog
+    Friend WithEvents BackgroundColorDialog As System.Windows.Forms.ColorDialog
+    Friend WithEvents PointerPictureBox As System.Windows.Forms.PictureBox
+    Friend WithEvents ApplyButton2 As System.Windows.Forms.Button
+    Friend WithEvents CancelButton As System.Windows.Forms.Button
+    Friend WithEvents ItemsListBox As System.Windows.Forms.ListBox
+    Friend WithEvents BrowseButton As System.Windows.Forms.Button
+    Friend WithEvents AnimationTimer As System.Windows.Forms.Timer
+    Friend WithEvents PollTimer As System.Windows.Forms.Timer
+    Friend WithEvents FolderDialog As System.Windows.Forms.FolderBrowserDialog
+    Friend WithEvents AutoRefreshTimer As System.Windows.Forms.Timer
+
+End Class
