@@ -70,7 +70,7 @@ Partial Public NotInheritable Class AnimationForm
             Dim ptr As IntPtr = bmpData.Scan0
             ' Width * 3 + Width Mod 4 equals the 24bpp row stride rounded up to 4 bytes. For
             ' example, a width of 10 gives 30 + 2 = 32, and a width of 5 gives 15 + 1 = 16.
-            Dim bmpBytes As Integer = start.Width * start.Height * 3 + start.Width Mod 4 * start.Height
+            Dim bmpBytes As Integer = start.Width * start.Height * 3 + (start.Width Mod 4) * start.Height
             Dim BMPBUFF1(bmpBytes - 1) As Byte
             System.Runtime.InteropServices.Marshal.Copy(ptr, BMPBUFF1, 0, bmpBytes)
             Marshal.Copy(BMPBUFF1, 0, ptr, bmpBytes)
@@ -79,7 +79,7 @@ Partial Public NotInheritable Class AnimationForm
             Dim binm As New Rectangle(0, 0, _stripBitmap.Width, _stripBitmap.Height)
             ' The strip is 1 pixel wide, so this is 3 + 1 = 4 bytes per row, which is why rows are
             ' addressed as rowIndex * 4 below.
-            Dim binb As Integer = _stripBitmap.Width * _stripBitmap.Height * 3 + _stripBitmap.Width Mod 4 * _stripBitmap.Height
+            Dim binb As Integer = _stripBitmap.Width * _stripBitmap.Height * 3 + (_stripBitmap.Width Mod 4) * _stripBitmap.Height
             Dim BUFFIN1(binb - 1) As Byte
             For _columnIndex = 0 To start.Width - 1
                 ' The strip is locked again for each column because it has to be unlocked before
@@ -173,14 +173,14 @@ Partial Public NotInheritable Class AnimationForm
             Dim bits As New Rectangle(0, 0, start.Width, start.Height)
             Dim bmpData As System.Drawing.Imaging.BitmapData = start.LockBits(bits, Imaging.ImageLockMode.ReadWrite, pxf)
             Dim ptr As IntPtr = bmpData.Scan0
-            Dim bmpBytes As Integer = start.Width * start.Height * 3 + start.Width Mod 4 * start.Height
+            Dim bmpBytes As Integer = start.Width * start.Height * 3 + (start.Width Mod 4) * start.Height
             Dim BMPBUFF1(bmpBytes - 1) As Byte
             System.Runtime.InteropServices.Marshal.Copy(ptr, BMPBUFF1, 0, bmpBytes)
             Marshal.Copy(BMPBUFF1, 0, ptr, bmpBytes)
             start.UnlockBits(bmpData)
             Dim pxfin As Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
             Dim binm As New Rectangle(0, 0, _stripBitmap.Width, _stripBitmap.Height)
-            Dim binb As Integer = _stripBitmap.Width * _stripBitmap.Height * 3 + _stripBitmap.Width Mod 4 * _stripBitmap.Height
+            Dim binb As Integer = _stripBitmap.Width * _stripBitmap.Height * 3 + (_stripBitmap.Width Mod 4) * _stripBitmap.Height
             Dim BUFFIN1(binb - 1) As Byte
             For _columnIndex = 0 To start.Width - 1
                 Dim bmpDatatemp As System.Drawing.Imaging.BitmapData = _stripBitmap.LockBits(binm, Imaging.ImageLockMode.ReadWrite, pxfin)
@@ -282,14 +282,14 @@ Partial Public NotInheritable Class AnimationForm
             Dim bits As New Rectangle(0, 0, start.Width, start.Height)
             Dim bmpData As System.Drawing.Imaging.BitmapData = start.LockBits(bits, Imaging.ImageLockMode.ReadWrite, pxf)
             Dim ptr As IntPtr = bmpData.Scan0
-            Dim bmpBytes As Integer = start.Width * start.Height * 3 + start.Width Mod 4 * start.Height
+            Dim bmpBytes As Integer = start.Width * start.Height * 3 + (start.Width Mod 4) * start.Height
             Dim BMPBUFF1(bmpBytes - 1) As Byte
             System.Runtime.InteropServices.Marshal.Copy(ptr, BMPBUFF1, 0, bmpBytes)
             Marshal.Copy(BMPBUFF1, 0, ptr, bmpBytes)
             start.UnlockBits(bmpData)
             Dim pxfin As Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
             Dim binm As New Rectangle(0, 0, _stripBitmap.Width, _stripBitmap.Height)
-            Dim binb As Integer = _stripBitmap.Width * _stripBitmap.Height * 3 + _stripBitmap.Width Mod 4 * _stripBitmap.Height
+            Dim binb As Integer = _stripBitmap.Width * _stripBitmap.Height * 3 + (_stripBitmap.Width Mod 4) * _stripBitmap.Height
             Dim BUFFIN1(binb - 1) As Byte
             For _columnIndex = 0 To start.Width - 1
                 Dim bmpDatatemp As System.Drawing.Imaging.BitmapData = _stripBitmap.LockBits(binm, Imaging.ImageLockMode.ReadWrite, pxfin)
@@ -391,7 +391,7 @@ Partial Public NotInheritable Class AnimationForm
             Dim bits As New Rectangle(0, 0, start.Width, start.Height)
             Dim bmpData As System.Drawing.Imaging.BitmapData = start.LockBits(bits, Imaging.ImageLockMode.ReadWrite, pxf)
             Dim ptr As IntPtr = bmpData.Scan0
-            Dim bmpBytes As Integer = start.Width * start.Height * 3 + start.Width Mod 4 * start.Height
+            Dim bmpBytes As Integer = start.Width * start.Height * 3 + (start.Width Mod 4) * start.Height
             Dim BMPBUFF1(bmpBytes - 1) As Byte
             System.Runtime.InteropServices.Marshal.Copy(ptr, BMPBUFF1, 0, bmpBytes)
             Marshal.Copy(BMPBUFF1, 0, ptr, bmpBytes)
@@ -399,7 +399,7 @@ Partial Public NotInheritable Class AnimationForm
             Dim pxfin As Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
             Dim binm As New Rectangle(0, 0, _stripBitmap.Width, _stripBitmap.Height)
             ' A single padded 24bpp row, so pixel x starts at byte x * 3 with no row offset.
-            Dim binb As Integer = _stripBitmap.Width * _stripBitmap.Height * 3 + _stripBitmap.Width Mod 4 * _stripBitmap.Height
+            Dim binb As Integer = _stripBitmap.Width * _stripBitmap.Height * 3 + (_stripBitmap.Width Mod 4) * _stripBitmap.Height
             Dim BUFFIN1(binb - 1) As Byte
             Dim binwid As Integer = start.Width * 3 + start.Width Mod 4
             For _rowIndex = 0 To start.Height - 1

@@ -87,7 +87,7 @@ Partial Public NotInheritable Class AnimationForm
         Dim sourceRect As Rectangle = New Rectangle(0, 0, _sourceImage.Width, _sourceImage.Height)
         sourceData = _sourceImage.LockBits(sourceRect, ImageLockMode.ReadWrite, sourceFormat)
         sourcePtr = sourceData.Scan0
-        sourceLength = _sourceImage.Width * _sourceImage.Height * 3 + _sourceImage.Width Mod 4 * _sourceImage.Height
+        sourceLength = _sourceImage.Width * _sourceImage.Height * 3 + (_sourceImage.Width Mod 4) * _sourceImage.Height
         Dim copySourceRect As Rectangle
         Dim sourceBytes(sourceLength - 1) As Byte
         Marshal.Copy(sourcePtr, sourceBytes, 0, sourceLength)
@@ -117,7 +117,7 @@ Partial Public NotInheritable Class AnimationForm
             Dim frameRect As Rectangle = New Rectangle(0, 0, _currentFrame.Width, _currentFrame.Height)
             frameData = _currentFrame.LockBits(frameRect, ImageLockMode.ReadWrite, frameFormat)
             framePtr = frameData.Scan0
-            frameLength = _currentFrame.Width * _currentFrame.Height * 3 + _currentFrame.Width Mod 4 * _currentFrame.Height
+            frameLength = _currentFrame.Width * _currentFrame.Height * 3 + (_currentFrame.Width Mod 4) * _currentFrame.Height
             Dim frameBytes(frameLength - 1) As Byte
             Marshal.Copy(framePtr, frameBytes, 0, frameLength)
 
@@ -173,7 +173,7 @@ Partial Public NotInheritable Class AnimationForm
         copySourceRect = New Rectangle(0, 0, _sourceImage.Width, _sourceImage.Height)
         copySourceData = _sourceImage.LockBits(copySourceRect, ImageLockMode.ReadWrite, copySourceFormat)
         copySourcePtr = copySourceData.Scan0
-        copySourceLength = _sourceImage.Width * _sourceImage.Height * 3 + _sourceImage.Width Mod 4 * _sourceImage.Height
+        copySourceLength = _sourceImage.Width * _sourceImage.Height * 3 + (_sourceImage.Width Mod 4) * _sourceImage.Height
         copySourceBytes = New Byte(copySourceLength - 1) {}
         Marshal.Copy(copySourcePtr, copySourceBytes, 0, copySourceLength)
         Marshal.Copy(copySourceBytes, 0, copySourcePtr, copySourceLength)
@@ -185,7 +185,7 @@ Partial Public NotInheritable Class AnimationForm
             copyRect = New Rectangle(0, 0, _currentFrame.Width, _currentFrame.Height)
             copyData = _currentFrame.LockBits(copyRect, ImageLockMode.ReadWrite, copyFormat)
             copyPtr = copyData.Scan0
-            copyLength = _currentFrame.Width * _currentFrame.Height * 3 + _currentFrame.Width Mod 4 * _currentFrame.Height
+            copyLength = _currentFrame.Width * _currentFrame.Height * 3 + (_currentFrame.Width Mod 4) * _currentFrame.Height
             copyBytes = New Byte(copyLength - 1) {}
             Marshal.Copy(copyPtr, copyBytes, 0, copyLength)
             rowStride = _currentFrame.Width Mod 4 + _currentFrame.Width * 3
@@ -235,7 +235,7 @@ Partial Public NotInheritable Class AnimationForm
         Dim sourceRect As Rectangle = New Rectangle(0, 0, _sourceImage.Width, _sourceImage.Height)
         sourceData = _sourceImage.LockBits(sourceRect, ImageLockMode.ReadWrite, sourceFormat)
         sourcePtr = sourceData.Scan0
-        sourceLength = _sourceImage.Width * _sourceImage.Height * 3 + _sourceImage.Width Mod 4 * _sourceImage.Height
+        sourceLength = _sourceImage.Width * _sourceImage.Height * 3 + (_sourceImage.Width Mod 4) * _sourceImage.Height
         Dim copySourceRect As Rectangle
         Dim sourceBytes(sourceLength - 1) As Byte
         Marshal.Copy(sourcePtr, sourceBytes, 0, sourceLength)
@@ -268,7 +268,7 @@ Partial Public NotInheritable Class AnimationForm
             Dim frameRect As Rectangle = New Rectangle(0, 0, _currentFrame.Width, _currentFrame.Height)
             frameData = _currentFrame.LockBits(frameRect, ImageLockMode.ReadWrite, frameFormat)
             framePtr = frameData.Scan0
-            frameLength = _currentFrame.Width * _currentFrame.Height * 3 + _currentFrame.Width Mod 4 * _currentFrame.Height
+            frameLength = _currentFrame.Width * _currentFrame.Height * 3 + (_currentFrame.Width Mod 4) * _currentFrame.Height
             Dim frameBytes(frameLength - 1) As Byte
             Marshal.Copy(framePtr, frameBytes, 0, frameLength)
 
@@ -332,7 +332,7 @@ Partial Public NotInheritable Class AnimationForm
         copySourceRect = New Rectangle(0, 0, _sourceImage.Width, _sourceImage.Height)
         copySourceData = _sourceImage.LockBits(copySourceRect, ImageLockMode.ReadWrite, copySourceFormat)
         copySourcePtr = copySourceData.Scan0
-        copySourceLength = _sourceImage.Width * _sourceImage.Height * 3 + _sourceImage.Width Mod 4 * _sourceImage.Height
+        copySourceLength = _sourceImage.Width * _sourceImage.Height * 3 + (_sourceImage.Width Mod 4) * _sourceImage.Height
         copySourceBytes = New Byte(copySourceLength - 1) {}
         Marshal.Copy(copySourcePtr, copySourceBytes, 0, copySourceLength)
         Marshal.Copy(copySourceBytes, 0, copySourcePtr, copySourceLength)
@@ -344,7 +344,7 @@ Partial Public NotInheritable Class AnimationForm
             copyRect = New Rectangle(0, 0, _currentFrame.Width, _currentFrame.Height)
             copyData = _currentFrame.LockBits(copyRect, ImageLockMode.ReadWrite, copyFormat)
             copyPtr = copyData.Scan0
-            copyLength = _currentFrame.Width * _currentFrame.Height * 3 + _currentFrame.Width Mod 4 * _currentFrame.Height
+            copyLength = _currentFrame.Width * _currentFrame.Height * 3 + (_currentFrame.Width Mod 4) * _currentFrame.Height
             copyBytes = New Byte(copyLength - 1) {}
             Marshal.Copy(copyPtr, copyBytes, 0, copyLength)
             rowStride = _currentFrame.Width Mod 4 + _currentFrame.Width * 3
@@ -425,7 +425,7 @@ Partial Public NotInheritable Class AnimationForm
             sourceRect = New Rectangle(0, 0, frameImage.Width, frameImage.Height)
             sourceData = frameImage.LockBits(sourceRect, ImageLockMode.ReadWrite, sourceFormat)
             sourcePtr = sourceData.Scan0
-            sourceLength = frameImage.Width * frameImage.Height * 3 + frameImage.Width Mod 4 * frameImage.Height
+            sourceLength = frameImage.Width * frameImage.Height * 3 + (frameImage.Width Mod 4) * frameImage.Height
             ReDim sourceBytes(sourceLength - 1)
             Marshal.Copy(sourcePtr, sourceBytes, 0, sourceLength)
             Marshal.Copy(sourceBytes, 0, sourcePtr, sourceLength)
@@ -433,7 +433,7 @@ Partial Public NotInheritable Class AnimationForm
 
             stripFormat = PixelFormat.Format24bppRgb
             stripRect = New Rectangle(0, 0, _stripBitmap.Width, _stripBitmap.Height)
-            stripLength = _stripBitmap.Width * _stripBitmap.Height * 3 + _stripBitmap.Width Mod 4 * _stripBitmap.Height
+            stripLength = _stripBitmap.Width * _stripBitmap.Height * 3 + (_stripBitmap.Width Mod 4) * _stripBitmap.Height
             ReDim stripBytes(stripLength - 1)
             sourceStride = frameImage.Width * 3 + frameImage.Width Mod 4
 
@@ -469,7 +469,7 @@ Partial Public NotInheritable Class AnimationForm
         SweepBottomToTop()
     End Sub
 
-    Private Sub OnPrimaryAction(sender As Object, e As EventArgs) Handles PrimaryActionButton.Click
+    Private Sub OnPrimaryAction(sender As Object, e As EventArgs) Handles StartButton.Click
         HandleCommand(101)
     End Sub
 

@@ -159,19 +159,19 @@ Partial Public NotInheritable Class AnimationForm
         EnableControls()
     End Sub
 
-    Private Sub OnPreset300Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset300Button.Click
+    Private Sub OnPreset300Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles DeselectButton.Click
         HandleCommand(300)
     End Sub
-    Private Sub OnPreset14Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset14Button.Click
+    Private Sub OnPreset14Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton05.Click
         HandleCommand(14)
     End Sub
-    Private Sub OnPreset34Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset34Button.Click
+    Private Sub OnPreset34Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton18.Click
         HandleCommand(34)
     End Sub
-    Private Sub OnPreset35Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset35Button.Click
+    Private Sub OnPreset35Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton19.Click
         HandleCommand(35)
     End Sub
-    Private Sub OnPreset36Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset36Button.Click
+    Private Sub OnPreset36Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton20.Click
         HandleCommand(36)
     End Sub
     Private Sub ApplyFontClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles LanguageComboBox.SelectedIndexChanged
@@ -236,59 +236,59 @@ Partial Public NotInheritable Class AnimationForm
         _frameDelay = Convert.ToInt16(ThresholdInput.Value * 20)
         RefreshTimer3.Enabled = True
     End Sub
-    Private Sub ResetModeClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles ModeComboBox.SelectedIndexChanged
+    Private Sub ResetModeClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles SortComboBox.SelectedIndexChanged
         _fileCounter = 0
         _statusText = Localizer.GetString("")
         RefreshTimer3.Enabled = True
     End Sub
-    Private Sub RefreshTextClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles RefreshCheckBox.CheckedChanged
+    Private Sub RefreshTextClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles EnableCheckBox.CheckedChanged
         _statusText = Localizer.GetString("")
         _frameDelay = Convert.ToInt16(ThresholdInput.Value * 20)
         RefreshTimer3.Enabled = True
     End Sub
-    Private Sub OnPreset43Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset43Button.Click
+    Private Sub OnPreset43Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton24.Click
         HandleCommand(43)
     End Sub
-    Private Sub OnPreset44Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset44Button.Click
+    Private Sub OnPreset44Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton25.Click
         HandleCommand(44)
     End Sub
-    Private Sub OnPreset45Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset45Button.Click
+    Private Sub OnPreset45Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton26.Click
         HandleCommand(45)
     End Sub
-    Private Sub OnPreset40Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset40Button.Click
+    Private Sub OnPreset40Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton21.Click
         HandleCommand(40)
     End Sub
-    Private Sub OnPreset41Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset41Button.Click
+    Private Sub OnPreset41Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton22.Click
         HandleCommand(41)
     End Sub
-    Private Sub OnPreset42Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset42Button.Click
+    Private Sub OnPreset42Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton23.Click
         HandleCommand(42)
     End Sub
-    Private Sub OnPreset46Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset46Button.Click
+    Private Sub OnPreset46Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton27.Click
         HandleCommand(46)
     End Sub
-    Private Sub OnPreset47Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset47Button.Click
+    Private Sub OnPreset47Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton28.Click
         HandleCommand(47)
     End Sub
-    Private Sub OnPreset48Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset48Button.Click
+    Private Sub OnPreset48Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton29.Click
         HandleCommand(48)
     End Sub
-    Private Sub OnPreset49Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset49Button.Click
+    Private Sub OnPreset49Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton30.Click
         HandleCommand(49)
     End Sub
-    Private Sub OnPreset50Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset50Button.Click
+    Private Sub OnPreset50Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton31.Click
         HandleCommand(50)
     End Sub
-    Private Sub OnPreset51Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset51Button.Click
+    Private Sub OnPreset51Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton32.Click
         HandleCommand(51)
     End Sub
-    Private Sub OnPreset103Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset103Button.Click
+    Private Sub OnPreset103Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton41.Click
         HandleCommand(103)
     End Sub
-    Private Sub OnPreset100Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles Preset100Button.Click
+    Private Sub OnPreset100Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles ActionButton40.Click
         HandleCommand(100)
     End Sub
-    Private Sub ClearTextClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles TextComboBox.SelectedIndexChanged
+    Private Sub ClearTextClick(ByVal sender As System.Object, ByVal e As EventArgs) Handles ThemeComboBox.SelectedIndexChanged
         _statusText = Localizer.GetString("")
         RefreshTimer3.Enabled = True
     End Sub

@@ -52,7 +52,7 @@ Partial Class AnimationForm
     Friend WithEvents VisibleCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents NextButton As System.Windows.Forms.Button
     Friend WithEvents StatusBar As System.Windows.Forms.StatusStrip
-    Friend WithEvents StatusText As System.Windows.Forms.ToolStripStatusLabel
+    Friend StatusText As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents FirstButton As System.Windows.Forms.Button
     Friend WithEvents LastButton As System.Windows.Forms.Button
     Friend WithEvents SelectAllButton As System.Windows.Forms.Button

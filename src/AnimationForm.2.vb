@@ -346,4 +346,12 @@ Partial Public NotInheritable Class AnimationForm
         Loop
         _frameIndex -= 1
     End Function
+    Private Sub ProcessFramesForward()
+        _isRunning = False
+        _frameCount = _frameIndex + 1
+    End Sub
+    Private Sub ShowNextFrame(ByVal sender As Object, ByVal e As System.EventArgs) Handles AutoSaveTimer.Tick
+        If _frameIndex < _frameCount - 1 Then _frameIndex += 1 Else _frameIndex = 0
+        PreviewPicture.Image = _renderedFrames(_frameIndex)
+    End Sub
 End Class

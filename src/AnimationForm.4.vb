@@ -3,129 +3,129 @@ Imports System.IO
 Partial Public NotInheritable Class AnimationForm
     Inherits System.Windows.Forms.Form
     Friend WithEvents StatusLabel As System.Windows.Forms.Label
-    Private Sub Apply200Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply200Button.Click
+    Private Sub Apply200Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton42.Click
         HandleCommand(200)
     End Sub
 
-    Private Sub Apply201Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply201Button.Click
+    Private Sub Apply201Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton43.Click
         HandleCommand(201)
     End Sub
 
-    Private Sub Apply9Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply9Button.Click
+    Private Sub Apply9Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton02.Click
         HandleCommand(9)
     End Sub
-    Private Sub Apply11Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply11Button.Click
+    Private Sub Apply11Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton04.Click
         HandleCommand(11)
     End Sub
 
 
-    Private Sub Apply10Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply10Button.Click
+    Private Sub Apply10Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton03.Click
         HandleCommand(10)
     End Sub
 
-    Private Sub Apply8Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply8Button.Click
+    Private Sub Apply8Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton01.Click
         HandleCommand(8)
     End Sub
 
-    Private Sub ResetStatusAndEnable(ByVal e As System.Object, ByVal g As System.EventArgs) Handles MessageTextBox.TextChanged
+    Private Sub ResetStatusAndEnable(ByVal e As System.Object, ByVal g As System.EventArgs) Handles SearchTextBox.TextChanged
         _statusText = Localizer.GetString("")
         _currentPosition = 0
         RefreshTimer3.Enabled = True
     End Sub
 
-    Private Sub Apply205Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply205Button.Click
+    Private Sub Apply205Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton44.Click
         HandleCommand(205)
     End Sub
 
-    Private Sub Apply206Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply206Button.Click
+    Private Sub Apply206Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles NextButton.Click
         HandleCommand(206)
     End Sub
 
 
-    Private Sub Apply21Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply21Button.Click
+    Private Sub Apply21Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton06.Click
         HandleCommand(21)
     End Sub
-    Private Sub Apply22Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply22Button.Click
+    Private Sub Apply22Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton07.Click
         HandleCommand(22)
 
     End Sub
 
-    Private Sub Apply23Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply23Button.Click
+    Private Sub Apply23Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton08.Click
         HandleCommand(23)
 
     End Sub
 
-    Private Sub Apply24Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply24Button.Click
+    Private Sub Apply24Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton09.Click
         HandleCommand(24)
 
     End Sub
 
-    Private Sub Apply25Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply25Button.Click
+    Private Sub Apply25Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton10.Click
         HandleCommand(25)
     End Sub
 
 
-    Private Sub Apply26Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply26Button.Click
+    Private Sub Apply26Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton11.Click
         HandleCommand(26)
 
     End Sub
 
-    Private Sub Apply28Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply28Button.Click
+    Private Sub Apply28Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton12.Click
         HandleCommand(28)
 
     End Sub
 
-    Private Sub Apply29Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply29Button.Click
+    Private Sub Apply29Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton13.Click
         HandleCommand(29)
 
     End Sub
 
-    Private Sub Apply30Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply30Button.Click
+    Private Sub Apply30Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton14.Click
         HandleCommand(30)
 
     End Sub
 
 
-    Private Sub Apply31Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply31Button.Click
+    Private Sub Apply31Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton15.Click
         HandleCommand(31)
     End Sub
 
 
-    Private Sub Apply32Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply32Button.Click
+    Private Sub Apply32Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton16.Click
         HandleCommand(32)
     End Sub
 
-    Private Sub Apply33Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply33Button.Click
+    Private Sub Apply33Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton17.Click
         HandleCommand(33)
 
     End Sub
 
-    Private Sub Apply65Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply65Button.Click
+    Private Sub Apply65Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton33.Click
         HandleCommand(65)
 
     End Sub
 
-    Private Sub Apply66Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply66Button.Click
+    Private Sub Apply66Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton34.Click
         HandleCommand(66)
 
     End Sub
 
-    Private Sub Apply67Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply67Button.Click
+    Private Sub Apply67Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton35.Click
         HandleCommand(67)
 
     End Sub
 
-    Private Sub Apply68Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply68Button.Click
+    Private Sub Apply68Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton36.Click
         HandleCommand(68)
 
     End Sub
 
-    Private Sub Apply69Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles Apply69Button.Click
+    Private Sub Apply69Click(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ActionButton37.Click
         HandleCommand(69)
 
     End Sub
 
-    Private Sub ClearStatusAndEnable(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ColorCheckBox.CheckedChanged
+    Private Sub ClearStatusAndEnable(ByVal e As System.Object, ByVal g As System.EventArgs) Handles OptionCheckBox.CheckedChanged
         _statusText = Localizer.GetString("")
         RefreshTimer3.Enabled = True
     End Sub
@@ -450,7 +450,17 @@ Partial Public NotInheritable Class AnimationForm
             ActionButton39.Enabled = True
         End If
     End Sub
-    Private Sub CloseForm(ByVal e As System.Object, ByVal g As System.EventArgs) Handles ExitButton.Click
+    Private Sub CloseForm(ByVal e As System.Object, ByVal g As System.EventArgs) Handles CancelButton.Click
+        Close()
+    End Sub
+
+    Private Sub SaveItem(ByVal e As System.Object, ByVal g As System.EventArgs) Handles SaveButton.Click
+        AutoSaveTimer.Enabled = False
+        Dim frames As New List(Of Bitmap)
+        For index As Integer = 0 To _frameCount - 1
+            frames.Add(_renderedFrames(index))
+        Next
+        ItemFiles.SaveItemFrames(frames, SearchTextBox.Text)
         Close()
     End Sub
 

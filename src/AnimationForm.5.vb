@@ -154,7 +154,7 @@ Partial Public NotInheritable Class AnimationForm
 #Region "Private Variables"
 #End Region
 #Region "Private Event Handlers"
-    Private Sub ClearStateAndEnableView(ByVal sender As Object, ByVal e As EventArgs) Handles ViewSpinner.ValueChanged
+    Private Sub ClearStateAndEnableView(ByVal sender As Object, ByVal e As EventArgs) Handles ValueSpinner02.ValueChanged
         Me._fileCounter = 0
         Me._statusText = Localizer.GetString("")
         RefreshTimer3.Enabled = True
@@ -166,7 +166,7 @@ Partial Public NotInheritable Class AnimationForm
         RefreshTimer3.Enabled = True
     End Sub
 
-    Private Sub EnableDisplayOnChange(ByVal sender As Object, ByVal e As EventArgs) Handles DisplaySpinner.ValueChanged
+    Private Sub EnableDisplayOnChange(ByVal sender As Object, ByVal e As EventArgs) Handles ValueSpinner01.ValueChanged
         RefreshTimer3.Enabled = True
     End Sub
 
@@ -174,23 +174,23 @@ Partial Public NotInheritable Class AnimationForm
         Me.Text = Sin(3.1415926535897931 * (System.Convert.ToDouble(LimitInput.Value))) & Localizer.GetString(ChrW(31) & ChrW(31)).ToString & LimitInput.Value.ToString
     End Sub
 
-    Private Sub EnableDisplayOnScroll(ByVal sender As Object, ByVal e As EventArgs) Handles ScrollSpinner.ValueChanged
+    Private Sub EnableDisplayOnScroll(ByVal sender As Object, ByVal e As EventArgs) Handles WidthInput.ValueChanged
         RefreshTimer3.Enabled = True
     End Sub
 
-    Private Sub EnableDisplayOnClick(ByVal sender As Object, ByVal e As EventArgs) Handles RepeatSpinner.ValueChanged
+    Private Sub EnableDisplayOnClick(ByVal sender As Object, ByVal e As EventArgs) Handles OffsetInput.ValueChanged
         RefreshTimer3.Enabled = True
     End Sub
 
-    Private Sub ApplyPreset220(ByVal sender As Object, ByVal e As EventArgs) Handles Preset220Button.Click
+    Private Sub ApplyPreset220(ByVal sender As Object, ByVal e As EventArgs) Handles FirstButton.Click
         HandleCommand(220)
     End Sub
 
-    Private Sub EnableDisplayOnLoad(ByVal sender As Object, ByVal e As EventArgs) Handles DelaySpinner.ValueChanged
+    Private Sub EnableDisplayOnLoad(ByVal sender As Object, ByVal e As EventArgs) Handles ThresholdInput.ValueChanged
         RefreshTimer3.Enabled = True
     End Sub
 
-    Private Sub BuildParabolicCurve(ByVal sender As Object, ByVal e As EventArgs) Handles ParabolicButton.Click
+    Private Sub BuildParabolicCurve(ByVal sender As Object, ByVal e As EventArgs) Handles StartButton2.Click
         AutoSaveTimer.Enabled = False
         DisableControls()
         Dim index As Int16 = 1
@@ -230,15 +230,15 @@ Partial Public NotInheritable Class AnimationForm
         EnableControls()
     End Sub
 
-    Private Sub ApplyPreset221(ByVal sender As Object, ByVal e As EventArgs) Handles Preset221Button.Click
+    Private Sub ApplyPreset221(ByVal sender As Object, ByVal e As EventArgs) Handles LastButton.Click
         HandleCommand(221)
     End Sub
 
-    Private Sub ApplyPreset222(ByVal sender As Object, ByVal e As EventArgs) Handles Preset222Button.Click
+    Private Sub ApplyPreset222(ByVal sender As Object, ByVal e As EventArgs) Handles SelectAllButton.Click
         HandleCommand(222)
     End Sub
 
-    Private Sub BuildSegmentedProfile(ByVal sender As Object, ByVal e As EventArgs) Handles SegmentedButton.Click
+    Private Sub BuildSegmentedProfile(ByVal sender As Object, ByVal e As EventArgs) Handles StopButton2.Click
         AutoSaveTimer.Enabled = False
         DisableControls()
         Dim index As Int16 = 1
@@ -326,7 +326,7 @@ Partial Public NotInheritable Class AnimationForm
     End Sub
 
 
-    Private Sub BuildFramedProfile(ByVal sender As Object, ByVal e As EventArgs) Handles FramedButton.Click
+    Private Sub BuildFramedProfile(ByVal sender As Object, ByVal e As EventArgs) Handles PauseButton.Click
         AutoSaveTimer.Enabled = False
         DisableControls()
         Dim index As Int16 = 1
@@ -435,7 +435,7 @@ Partial Public NotInheritable Class AnimationForm
 
     End Sub
 
-    Private Sub BuildDiagonalProfile(ByVal sender As Object, ByVal e As EventArgs) Handles DiagonalButton.Click
+    Private Sub BuildDiagonalProfile(ByVal sender As Object, ByVal e As EventArgs) Handles LeftButton.Click
         AutoSaveTimer.Enabled = False
         DisableControls()
         Dim index As Int16 = 1

@@ -2,7 +2,7 @@ Option Explicit On
 Partial Public NotInheritable Class AnimationForm
     Inherits Form
 
-    Private Sub PrepareFrames(sender As Object, e As EventArgs) Handles PrepareButton.Click
+    Private Sub PrepareFrames(sender As Object, e As EventArgs) Handles RightButton.Click
         AutoSaveTimer.Enabled = False
         DisableControls()
         Dim index As Short = 1, ratio, position, speedRatio As Single
@@ -218,5 +218,12 @@ Partial Public NotInheritable Class AnimationForm
             If command = 300 Then DisableControls() : _statusText = Localizer.GetString("") : ApplyModeLayout() : BuildFadeFrames()
         Catch ex As Exception
         End Try
+    End Sub
+    Private Sub DisableControls()
+        SectionGroup01.Enabled = False
+    End Sub
+    Private Sub EnableControls()
+        SectionGroup01.Enabled = True
+        AutoSaveTimer.Enabled = True
     End Sub
 End Class

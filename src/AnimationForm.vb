@@ -23,7 +23,6 @@ Partial Public NotInheritable Class AnimationForm
     Friend WithEvents Button21 As System.Windows.Forms.Button
     Friend WithEvents Button20 As System.Windows.Forms.Button
     Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
-    Friend WithEvents _previewPictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents Button25 As System.Windows.Forms.Button
     Friend WithEvents Button24 As System.Windows.Forms.Button
     Friend WithEvents Button23 As System.Windows.Forms.Button
@@ -73,8 +72,6 @@ Partial Public NotInheritable Class AnimationForm
     Friend WithEvents TextBox8 As System.Windows.Forms.TextBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents ComboBox7 As System.Windows.Forms.ComboBox
-    Friend WithEvents _statusLabel As System.Windows.Forms.Label
-    Friend WithEvents _numericUpDown2 As System.Windows.Forms.NumericUpDown
     Friend WithEvents NumericUpDown10 As System.Windows.Forms.NumericUpDown
     Friend WithEvents NumericUpDown19 As System.Windows.Forms.NumericUpDown
     Friend WithEvents Button4 As System.Windows.Forms.Button
@@ -128,11 +125,6 @@ Partial Public NotInheritable Class AnimationForm
     Friend WithEvents Button77 As System.Windows.Forms.Button
     Friend WithEvents Button78 As System.Windows.Forms.Button
     Friend WithEvents Button79 As System.Windows.Forms.Button
-    Friend WithEvents _startButton As System.Windows.Forms.Button
-    Friend WithEvents _stopButton As System.Windows.Forms.Button
-    Friend WithEvents _pauseButton As System.Windows.Forms.Button
-    Friend WithEvents _leftButton As System.Windows.Forms.Button
-    Friend WithEvents _rightButton As System.Windows.Forms.Button
     Friend WithEvents _fontList As System.Windows.Forms.ComboBox
 
     ''' <summary>
@@ -271,6 +263,7 @@ Partial Public NotInheritable Class AnimationForm
     Private _renderedFrames(10000) As System.Drawing.Bitmap
     Private _frameCount As Short
     Private _frameIndex As Short
+    Private _statusText As String
     ''' <summary>
     ''' Nothing allocates this here, so it stays Nothing until assigned. The same holds for the
     ''' bitmaps declared without New further down.

@@ -34,7 +34,7 @@ Partial Public NotInheritable Class MainForm
     Dim MinX, MinY As Short
     Dim MaxX, MaxY As Short
 
-    Private Sub AdvanceFrame(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AdvanceFrame(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FrameTimer.Tick
         Dim r3 As Rectangle
         Dim d1, d2 As BitmapData
         Dim h1(), h2() As Byte
@@ -181,7 +181,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub OnFormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
     End Sub
 
-    Private Sub OnFormClosingCleanup(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub OnFormClosingCleanup(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dispose()
     End Sub
 
@@ -197,7 +197,7 @@ Partial Public NotInheritable Class MainForm
         IsSaved = gn
     End Sub
 
-    Private Sub InitializeAnimation(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub InitializeAnimation(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Me.CenterToScreen()
         panel = Settings1.Default.panel
         RedChannel = 255
@@ -254,7 +254,7 @@ Partial Public NotInheritable Class MainForm
             End If
         End If
         If Settings1.Default.colort = 3 Then
-            ScaleNumeric.Value = ScaleNumeric.Value / 2
+            StretchNumeric.Value = StretchNumeric.Value / 2
             WidthNumeric.Value = WidthNumeric.Value / 2
             If Settings1.Default.AnimationWidth > 10 Then
                 intias = 2
@@ -285,7 +285,7 @@ Partial Public NotInheritable Class MainForm
             v = Settings1.Default.AnimationHeight
             If (w \ 8 + w \ 9) > 1 Then
                 f = w \ 8 + w \ 9
-                ScaleNumeric.Value = f
+                StretchNumeric.Value = f
             End If
             If (v \ 8 + v \ 9 + v \ 5) > 1 Then
                 d = v \ 8 + v \ 9 + v \ 5
@@ -299,14 +299,14 @@ Partial Public NotInheritable Class MainForm
             End If
             If d >= 1 AndAlso f >= 1 Then
                 If d > f Then
-                    ScaleNumeric.Value = f
+                    StretchNumeric.Value = f
                     WidthNumeric.Value = f
                 Else
-                    ScaleNumeric.Value = d
+                    StretchNumeric.Value = d
                     WidthNumeric.Value = d
                 End If
             End If
-            Contrast = (Settings1.Default.AnimationWidth / 2) - (ScaleNumeric.Value * 2)
+            Contrast = (Settings1.Default.AnimationWidth / 2) - (StretchNumeric.Value * 2)
             Zoom = Contrast
             OffsetY = -(Settings1.Default.AnimationHeight / 20)
             Tilt = OffsetY
@@ -323,8 +323,8 @@ Partial Public NotInheritable Class MainForm
         UseShadow = False
     End Sub
 
-    Private Sub OnScaleChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Weight = CSng(ScaleNumeric.Value)
+    Private Sub OnScaleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles StretchNumeric.ValueChanged
+        Weight = CSng(StretchNumeric.Value)
         MonitorTimer.Enabled = True
     End Sub
 
@@ -336,7 +336,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub OnBlankChange(ByVal sender As System.Object, ByVal e As EventArgs)
     End Sub
 
-    Private Sub OnDisplayModeClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnDisplayModeClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles EffectSelector.SelectedIndexChanged
         If Quality = 1 Then
             StatusLabel.Text = SettingKeys.Decode("")
         End If
@@ -354,8 +354,8 @@ Partial Public NotInheritable Class MainForm
 
     Private Sub MeasureText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MonitorTimer.Tick
         If Not IsBusy Then
-            Dim tols As Size = TextRenderer.MeasureText(PreviewLabel.Text, HeadingFontDialog.Font)
-            ImageHeight = -(((tols.Width() - 7) * 1) * ScaleNumeric.Value) / 6.8
+            Dim tols As Size = TextRenderer.MeasureText(MessageTextBox.Text, HeadingFontDialog.Font)
+            ImageHeight = -(((tols.Width() - 7) * 1) * StretchNumeric.Value) / 6.8
             ImageWidth = Settings1.Default.AnimationWidth
             ElapsedTicks = -(Settings1.Default.AnimationHeight)
             ElapsedTotal = (tols.Height() * WidthNumeric.Value) / 7
@@ -470,10 +470,10 @@ Partial Public NotInheritable Class MainForm
             End If
         End If
         If IsNewFile = True Then
-            Dim w As String = PreviewLabel.Text
+            Dim w As String = MessageTextBox.Text
             Dim f As Font = HeadingFontDialog.Font
             Dim s As Size = TextRenderer.MeasureText(w, f)
-            ImageHeight = -(((s.Width() * ScaleNumeric.Value) / 7) + ScaleNumeric.Value)
+            ImageHeight = -(((s.Width() * StretchNumeric.Value) / 7) + StretchNumeric.Value)
             ImageWidth = Settings1.Default.AnimationWidth
             ElapsedTicks = -((s.Height() * WidthNumeric.Value) / 10 + (Settings1.Default.AnimationHeight * 8))
             ElapsedTotal = (s.Height() * WidthNumeric.Value) / 5 + WidthNumeric.Value
@@ -516,7 +516,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub ShowPanelDialog(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        TextFontDialog.ShowDialog()
+        HeadingFontDialog.ShowDialog()
         MonitorTimer.Enabled = True
     End Sub
 
@@ -531,11 +531,11 @@ Partial Public NotInheritable Class MainForm
         MonitorTimer.Enabled = True
     End Sub
 
-    Private Sub OnRedrawRequest(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnRedrawRequest(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MessageTextBox.TextChanged
         MonitorTimer.Enabled = True
     End Sub
 
-    Private Sub ResetAnimation(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ResetAnimation(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GradientCheckBox.CheckedChanged, HatchCheckBox.CheckedChanged, VerticalSwayCheckBox.CheckedChanged, HorizontalSwayCheckBox.CheckedChanged, PersianDigitsCheckBox.CheckedChanged, patternsnone.CheckedChanged, pattern3.CheckedChanged, SizeRadioButton.CheckedChanged, PassesNumericUpDown.ValueChanged, ThemeComboBox.SelectedIndexChanged, LanguageComboBox.SelectedIndexChanged
         IsReady = True
         _frameIndex = 1
         Animate()

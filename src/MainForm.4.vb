@@ -9,6 +9,7 @@ Partial Public NotInheritable Class MainForm
     Dim ShowGrid As Boolean
     Dim UseOutline, Invert As Boolean
     Dim Layer, Frame As Short
+    Dim IsBlended, IsTiled As Boolean
     Dim Alpha As Byte
     Dim IsMirrored As Boolean
     Dim IsNegative As Boolean
@@ -24,7 +25,7 @@ Partial Public NotInheritable Class MainForm
         BlueChannel = WindowsApplication1.Settings1.Default.color1.B
         BorderColorDialog.Color = Color.Black
         ForegroundColorDialog.Color = WindowsApplication1.Settings1.Default.color1
-        BackgroundColorDialog.Color = WindowsApplication1.Settings1.Default.color1
+        HighlightColorDialog.Color = WindowsApplication1.Settings1.Default.color1
         HighlightColorDialog.Color = Color.Black
         SecondaryColor = Color.Black
         StatusTimer.Enabled = False
@@ -273,7 +274,7 @@ Partial Public NotInheritable Class MainForm
 
         Dim renk As Color
         renk = im1.GetPixel(e.X, e.Y)
-        BackgroundColorDialog.Color = renk
+        HighlightColorDialog.Color = renk
         MonitorTimer.Enabled = True
     End Sub
     Private Sub OnUnusedEventA(ByVal sender As Object, ByVal e As System.EventArgs) Handles BannerPictureBox.Click
@@ -296,7 +297,7 @@ Partial Public NotInheritable Class MainForm
         MonitorTimer.Enabled = True
     End Sub
     Private Sub ChooseThirdColor(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
-        BackgroundColorDialog.ShowDialog()
+        HighlightColorDialog.ShowDialog()
         MonitorTimer.Enabled = True
     End Sub
     Private Sub OnUnusedEventD(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -318,45 +319,49 @@ Partial Public NotInheritable Class MainForm
     End Sub
     Private Sub OnUnusedEventF(ByVal sender As Object, ByVal e As System.EventArgs)
     End Sub
-    Private Sub SetSpeedFromText(ByVal sender As Object, ByVal e As System.EventArgs)
-        speed = CByte(TextBox11.Text)
+    Private Sub SetSpeedFromText(ByVal sender As Object, ByVal e As System.EventArgs) Handles StepTextBox.TextChanged
+        Try
+            speed = CByte(StepTextBox.Text)
+        Catch ex As Exception
+            Exit Sub
+        End Try
         MonitorTimer.Enabled = True
     End Sub
     Private Sub ApplySelectedMode(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AnimationTimer.Tick
         AnimationTimer.Interval = 100
         AnimationTimer.Enabled = False
         IsNegative = True : IsAnimated = False
-        If ComboBox1.Text = "" Then OffsetY = ElapsedTotal : Contrast = Zoom
+        If EffectSelector.Text = SettingKeys.Decode("w4vzsMOwy74=1") Then OffsetY = ElapsedTotal : Contrast = Zoom
         Quality = 1
         If patternsnone.Checked Then SizeX = 0
         If pattern3.Checked Then SizeX = -40
         _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20) : Contrast = Zoom : Total = CInt(Zoom) : OffsetY = Tilt : Processed = CInt(Tilt)
-        Bias = WidthNumeric.Value : Weight = NumericUpDown5.Value
-        If Me.ComboBox1.SelectedItem = "" Then OffsetY = Tilt : Contrast = ImageHeight : ShowLabels = True : Total = CInt(Contrast)
-        If Me.ComboBox1.SelectedItem = "" Then OffsetY = Tilt : Contrast = ImageWidth : ShowLabels = True : Total = CInt(Contrast)
-        If Me.ComboBox1.SelectedItem = "" Then Contrast = Zoom : OffsetY = ElapsedTotal : UseShadow = True : Processed = CInt(OffsetY)
-        If Me.ComboBox1.SelectedItem = "" Then Contrast = Zoom : OffsetY = ElapsedTicks : UseShadow = True : Processed = CInt(OffsetY)
-        If Me.ComboBox1.SelectedItem = "" Then Contrast = ImageHeight : OffsetY = Tilt : Total = CInt(Contrast)
-        If Me.ComboBox1.SelectedItem = "" Then Contrast = ImageWidth : OffsetY = Tilt : Total = CInt(Contrast)
-        If Me.ComboBox1.SelectedItem = "" Then OffsetY = ElapsedTotal : Contrast = Zoom : Processed = CInt(OffsetY)
-        If Me.ComboBox1.SelectedItem = "" Then OffsetY = ElapsedTicks : Contrast = Zoom : Processed = CInt(OffsetY)
-        If Me.ComboBox1.SelectedItem = "" Then Contrast = Zoom : OffsetY = Tilt : Processed = CInt(OffsetY) : Total = CInt(Contrast)
-        If Me.ComboBox1.SelectedItem = "" Then Contrast = Zoom : OffsetY = Tilt : Processed = CInt(OffsetY) : Total = CInt(Contrast)
-        If Me.ComboBox1.SelectedItem = "" Then OffsetY = Tilt : Contrast = Zoom : Processed = CInt(OffsetY) : Total = CInt(Contrast)
-        If Me.ComboBox1.SelectedItem = "" Then OffsetY = Tilt : Contrast = Zoom : Processed = CInt(OffsetY) : Total = CInt(Contrast)
-        If Me.ComboBox1.SelectedItem = "" Then Radius = 0 : OpacityNumeric.Value = 0
-        If Me.ComboBox1.SelectedItem = "" Then Weight = 0.1 : Angle = 0.1 : Bias = WidthNumeric.Value : Invert = True : IsLooping = False : _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
-        If Me.ComboBox1.SelectedItem = "" Then Bias = 0.1 : Angle = 0.1 : Weight = NumericUpDown5.Value : UseOutline = True : IsLooping = False : _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
-        If Me.ComboBox1.SelectedItem = "" Then Angle = 0.1 : Bias = 0.1 : Weight = 0.1 : UseOutline = True : Invert = True : _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
-        If Me.ComboBox1.SelectedItem = "" Then
-            If WidthNumeric.Value > NumericUpDown5.Value Then Angle = WidthNumeric.Value / 10 Else Angle = NumericUpDown5.Value / 10
-            Bias = WidthNumeric.Value : Weight = NumericUpDown5.Value : _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
+        Bias = WidthNumeric.Value : Weight = StretchNumeric.Value
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("67PDv9DivwS1") Then OffsetY = Tilt : Contrast = ImageHeight : ShowLabels = True : Total = CInt(Contrast)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6gWCv87Hvwm1") Then OffsetY = Tilt : Contrast = ImageWidth : ShowLabels = True : Total = CInt(Contrast)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5bDv87Giw0Hyw==1") Then Contrast = Zoom : OffsetY = ElapsedTotal : UseShadow = True : Processed = CInt(OffsetY)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5bDvyixhwbCw4==1") Then Contrast = Zoom : OffsetY = ElapsedTicks : UseShadow = True : Processed = CInt(OffsetY)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("7Ev80Ev5P9vwS1") Then Contrast = ImageHeight : OffsetY = Tilt : Total = CInt(Contrast)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("7Ev80Ev5P9vwm1") Then Contrast = ImageWidth : OffsetY = Tilt : Total = CInt(Contrast)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5bDv5P9vwixhg==1") Then OffsetY = ElapsedTotal : Contrast = Zoom : Processed = CInt(OffsetY)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5bDv5P9vyixhg==1") Then OffsetY = ElapsedTicks : Contrast = Zoom : Processed = CInt(OffsetY)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("7Ev80EvyBowAwC5078tYPRD4FwA1") Then Contrast = Zoom : OffsetY = Tilt : Processed = CInt(OffsetY) : Total = CInt(Contrast)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("7Ev80EvyBowGj5017klwA2079WS1") Then Contrast = Zoom : OffsetY = Tilt : Processed = CInt(OffsetY) : Total = CInt(Contrast)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5bDv5MAwC5078tYPRD4FwA2079WixhA==1") Then OffsetY = Tilt : Contrast = Zoom : Processed = CInt(OffsetY) : Total = CInt(Contrast)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5bDv5MAwC5078tYPRD4FwA2079Wixhw==1") Then OffsetY = Tilt : Contrast = Zoom : Processed = CInt(OffsetY) : Total = CInt(Contrast)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("oAwLCgyBhgAAAA==1") Then Radius = 0 : OpacityNumeric.Value = 0
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("pw+DxA==2078VYg1") Then Weight = 0.1 : Angle = 0.1 : Bias = WidthNumeric.Value : Invert = True : IsLooping = False : _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("oiDD4OTyxA==1") Then Bias = 0.1 : Angle = 0.1 : Weight = StretchNumeric.Value : UseOutline = True : IsLooping = False : _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5bDvxcOOIOAeHz3vzmMWw==1") Then Angle = 0.1 : Bias = 0.1 : Weight = 0.1 : UseOutline = True : Invert = True : _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("oTC0wCUKzRA==1") Then
+            If WidthNumeric.Value > StretchNumeric.Value Then Angle = WidthNumeric.Value / 10 Else Angle = StretchNumeric.Value / 10
+            Bias = WidthNumeric.Value : Weight = StretchNumeric.Value : _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
         End If
-        If Me.ComboBox1.SelectedItem = "" Then Angle = 0.1 : Bias = 0.1 : Weight = 0.1 : UseOutline = True : ShowGrid = False
-        If Me.ComboBox1.SelectedItem = "" Then SizeX = -40
-        If Me.ComboBox1.SelectedItem = "" Then SizeX = 0
-        If (ComboBox1.Text = "" Or ComboBox1.Text = "") Then IsMirrored = False : Alpha = 0 : PrimaryColor = ShadowColorDialog.Color : RedChannel = PrimaryColor.R : GreenChannel = PrimaryColor.G : BlueChannel = PrimaryColor.B : SecondaryColor = BorderColorDialog.Color
-        If (Me.ComboBox1.SelectedItem = "" Or Me.ComboBox1.SelectedItem = "") Then Layer = 0 : Frame = 0
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5bDvxcOOIOAeHz3vzmMWw==2041vzmMOEgRQzDjA1") Then Angle = 0.1 : Bias = 0.1 : Weight = 0.1 : UseOutline = True : ShowGrid = False
+        If Me.EffectSelector.SelectedItem = "" Then SizeX = -40
+        If Me.EffectSelector.SelectedItem = SettingKeys.Decode("6wODv5XDvcO9w47Ev8OK") Then SizeX = 0
+        If (EffectSelector.Text = SettingKeys.Decode("7D8SxlAAAA10") Or EffectSelector.Text = SettingKeys.Decode("rgB80FCCAAAAkw1")) Then IsMirrored = False : Alpha = 0 : PrimaryColor = ShadowColorDialog.Color : RedChannel = PrimaryColor.R : GreenChannel = PrimaryColor.G : BlueChannel = PrimaryColor.B : SecondaryColor = BorderColorDialog.Color
+        If (Me.EffectSelector.SelectedItem = SettingKeys.Decode("6gWCv87Hvwm6yPfZ4SbmSg==1") Or Me.EffectSelector.SelectedItem = SettingKeys.Decode("67PDv9Dixwm6yPfZ4SbmSg==1")) Then Layer = 0 : Frame = 0
         _scaledValue = Convert.ToInt16(HeightNumeric.Value * 20)
         IsReady = True : _frameIndex = 1
         Animate()

@@ -8,10 +8,11 @@ Partial Public NotInheritable Class MainForm
     Dim IsReady As Boolean
 
 
-    Dim Sprites() As Bitmap
+    Dim Sprites(9999) As Bitmap
     Dim Cursor As Short
     Dim _frameIndex As Short
-    Dim CanvasBitmap As Bitmap
+    Dim TempBitmapB As Bitmap
+    Dim Solarize, Posterize As Integer
     Dim Flag As Byte
     Dim Mode As Byte
     Private ThumbnailBitmap As Bitmap
@@ -303,7 +304,26 @@ PO:
             RenderFrame()
             Sprites(_frameIndex) = BufferBitmapB
         Next
-        AnimationTimer.Enabled = True
+        FrameTimer.Enabled = True
         _frameIndex = 1
     End Function
+    Sub RenderFrame()
+        ' Each finished frame passes through BufferBitmapB here (ApplyFrameEffects); it is kept as drawn.
+    End Sub
+    Private Sub LoadBackgroundSets(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        Dim n As Short
+        For n = 1 To 300
+            If IO.File.Exists(Application.StartupPath + SettingKeys.Lookup(ChrW(16) & "^QVR^KVPQ" & ChrW(16)) + CStr(n) + SettingKeys.Lookup(ChrW(16)) & 1 & SettingKeys.Lookup(ChrW(17) & "]RO")) Then
+                ThemeComboBox.Items.Add(n)
+            End If
+        Next
+    End Sub
+    Private Sub SaveItem(ByVal sender As Object, ByVal e As EventArgs) Handles OkButton.Click
+        Dim frames As New List(Of Bitmap)
+        For i As Integer = 1 To Cursor - 1
+            frames.Add(Sprites(i))
+        Next
+        ItemFiles.SaveItemFrames(frames, MessageTextBox.Text)
+        Close()
+    End Sub
 End Class

@@ -3,40 +3,40 @@ Partial Public NotInheritable Class MainForm3
 
 
 	Private Sub OnBrowseClick(ByVal d As Object, ByVal e As EventArgs)
-		TransferButton.Enabled = False
-		OpenDialog.Filter = "Your"
-		If (OpenDialog.ShowDialog = DialogResult.OK) Then
+		SendGroupBox.Enabled = False
+		ScanDialog.Filter = "Your"
+		If (ScanDialog.ShowDialog = DialogResult.OK) Then
 			_channelId = 0
-			_fileName = OpenDialog.FileName
-			If OpenDialog.FileName(OpenDialog.FileName.Length - 1) = SettingKeys.GetText("{") Then
-				If OpenDialog.FileName(OpenDialog.FileName.Length - 2) = SettingKeys.GetText("z") Then
-					If OpenDialog.FileName(OpenDialog.FileName.Length - 3) = SettingKeys.GetText("s") Then
-						If OpenDialog.FileName(OpenDialog.FileName.Length - 4) = SettingKeys.GetText(ChrW(17)) Then
-							If Not OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText("c") Then
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(14)) Then _channelId = 1
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(13)) Then _channelId = 2
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(12)) Then _channelId = 3
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(11)) Then _channelId = 4
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(10)) Then _channelId = 5
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(9)) Then _channelId = 6
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(8)) Then _channelId = 7
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(7)) Then _channelId = 8
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(6)) Then _channelId = 9
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(15)) Then _channelId = 0 Else If _channelId = 0 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
-								If Not OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText("c") Then
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(15)) Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(14)) Then _channelId += 10
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(13)) Then _channelId += 20
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(12)) Then _channelId += 30
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(11)) Then _channelId += 40
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(10)) Then _channelId += 50
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(9)) Then _channelId += 60
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(8)) Then _channelId += 70
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(7)) Then _channelId += 80
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(6)) Then _channelId += 90
+			_fileName = ScanDialog.FileName
+			If ScanDialog.FileName(ScanDialog.FileName.Length - 1) = SettingKeys.GetText("{") Then
+				If ScanDialog.FileName(ScanDialog.FileName.Length - 2) = SettingKeys.GetText("z") Then
+					If ScanDialog.FileName(ScanDialog.FileName.Length - 3) = SettingKeys.GetText("s") Then
+						If ScanDialog.FileName(ScanDialog.FileName.Length - 4) = SettingKeys.GetText(ChrW(17)) Then
+							If Not ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText("c") Then
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(14)) Then _channelId = 1
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(13)) Then _channelId = 2
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(12)) Then _channelId = 3
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(11)) Then _channelId = 4
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(10)) Then _channelId = 5
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(9)) Then _channelId = 6
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(8)) Then _channelId = 7
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(7)) Then _channelId = 8
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(6)) Then _channelId = 9
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(15)) Then _channelId = 0 Else If _channelId = 0 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+								If Not ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText("c") Then
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(15)) Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(14)) Then _channelId += 10
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(13)) Then _channelId += 20
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(12)) Then _channelId += 30
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(11)) Then _channelId += 40
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(10)) Then _channelId += 50
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(9)) Then _channelId += 60
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(8)) Then _channelId += 70
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(7)) Then _channelId += 80
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(6)) Then _channelId += 90
 									If _channelId < 10 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
 								Else
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(15)) Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(15)) Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
 								End If
 							Else
 								MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
@@ -45,35 +45,35 @@ Partial Public NotInheritable Class MainForm3
 					End If
 				End If
 			End If
-			If OpenDialog.FileName(OpenDialog.FileName.Length - 1) = SettingKeys.GetText("[") Then
-				If OpenDialog.FileName(OpenDialog.FileName.Length - 2) = SettingKeys.GetText("Z") Then
-					If OpenDialog.FileName(OpenDialog.FileName.Length - 3) = SettingKeys.GetText("S") Then
-						If OpenDialog.FileName(OpenDialog.FileName.Length - 4) = SettingKeys.GetText(ChrW(17)) Then
-							If Not OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText("c") Then
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(14)) Then _channelId = 1
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(13)) Then _channelId = 2
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(12)) Then _channelId = 3
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(11)) Then _channelId = 4
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(10)) Then _channelId = 5
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(9)) Then _channelId = 6
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(8)) Then _channelId = 7
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(7)) Then _channelId = 8
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(6)) Then _channelId = 9
-								If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(15)) Then _channelId = 0 Else If _channelId = 0 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
-								If Not OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText("c") Then
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(15)) Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(14)) Then _channelId += 10
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(13)) Then _channelId += 20
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(12)) Then _channelId += 30
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(11)) Then _channelId += 40
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(10)) Then _channelId += 50
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(9)) Then _channelId += 60
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(8)) Then _channelId += 70
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(7)) Then _channelId += 80
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(6)) Then _channelId += 90
+			If ScanDialog.FileName(ScanDialog.FileName.Length - 1) = SettingKeys.GetText("[") Then
+				If ScanDialog.FileName(ScanDialog.FileName.Length - 2) = SettingKeys.GetText("Z") Then
+					If ScanDialog.FileName(ScanDialog.FileName.Length - 3) = SettingKeys.GetText("S") Then
+						If ScanDialog.FileName(ScanDialog.FileName.Length - 4) = SettingKeys.GetText(ChrW(17)) Then
+							If Not ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText("c") Then
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(14)) Then _channelId = 1
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(13)) Then _channelId = 2
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(12)) Then _channelId = 3
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(11)) Then _channelId = 4
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(10)) Then _channelId = 5
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(9)) Then _channelId = 6
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(8)) Then _channelId = 7
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(7)) Then _channelId = 8
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(6)) Then _channelId = 9
+								If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(15)) Then _channelId = 0 Else If _channelId = 0 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+								If Not ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText("c") Then
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(15)) Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(14)) Then _channelId += 10
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(13)) Then _channelId += 20
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(12)) Then _channelId += 30
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(11)) Then _channelId += 40
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(10)) Then _channelId += 50
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(9)) Then _channelId += 60
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(8)) Then _channelId += 70
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(7)) Then _channelId += 80
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 6) = SettingKeys.GetText(ChrW(6)) Then _channelId += 90
 									If _channelId < 10 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
 								Else
-									If OpenDialog.FileName(OpenDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(15)) Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+									If ScanDialog.FileName(ScanDialog.FileName.Length - 5) = SettingKeys.GetText(ChrW(15)) Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
 								End If
 							Else
 								MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
@@ -82,7 +82,7 @@ Partial Public NotInheritable Class MainForm3
 					End If
 				End If
 			End If
-			If _channelId = 0 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1) Else ReadButton.Enabled = True
+			If _channelId = 0 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1) Else SendGroupBox.Enabled = True
 		End If
 		_phase = 0
 	End Sub
@@ -94,19 +94,19 @@ Partial Public NotInheritable Class MainForm3
 	End Sub
 
 	Private Sub OnSaveLevelClick(ByVal d As Object, ByVal e As EventArgs)
-		If ModeLabel.Text = "" Then
+		If StatusTextLabel.Text = "" Then
 			Dim zz As Byte = _buffer(_frameShorts(_currentIndex) + 5)
 			If _boolRowValuesB(panel) Then zz = zz Or 128 Else zz = zz And (127)
 			If _boolRowValuesC(panel) Then zz = zz Or 64 Else zz = zz And (191)
 			zz = zz And 240
-			zz = zz Or 15 - (BrightnessTextBox.Text)
+			zz = zz Or 15 - (NumberComboBox.Text)
 			_buffer(_frameShorts(_currentIndex) + 5) = zz
 			System.Threading.Thread.Sleep(40)
-			SendTimer.Enabled = True
+			AutoTimer.Enabled = True
 		End If
 	End Sub
 
-	Private Sub OnConfigureClick(ByVal d As Object, ByVal e As EventArgs) Handles ConfigureButton.Click
+	Private Sub OnConfigureClick(ByVal d As Object, ByVal e As EventArgs) Handles OptionsMenuItem.Click
 		Dim z As Boolean
 		For j As Integer = 0 To 10
 			For _frameIndex = 0 To 10
@@ -169,14 +169,14 @@ Partial Public NotInheritable Class MainForm3
 			_scaleY(panel) = WindowsApplication1.Settings1.Default.majoy
 			PrepareCellTable()
 			ThemeComboBox.Text = ""
-			EffectComboBox.Text = ""
+			ModeComboBox2.Text = ""
 			_panelStates(panel) = 1
 			RefreshLayout()
-			SettingsGroup.Visible = True
+			EffectGroupBox.Visible = True
 			PreviewGroupBox.Visible = False
-			DetailsGroup.Visible = False
-			ProgressPanel.Visible = False
-			ConfirmButton.Enabled = True
+			TransferGroupBox.Visible = False
+			ListPageGroupBox.Visible = False
+			NewToolButton.Enabled = True
 		End If
 		_checkValues(panel) = WindowsApplication1.Settings1.Default.cheed
 		_hubNames(panel) = WindowsApplication1.Settings1.Default.HubModel

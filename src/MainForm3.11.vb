@@ -21,9 +21,9 @@ Partial Public NotInheritable Class MainForm3
         Dim dialog As New SettingsDialog
         dialog.ShowDialog()
         If _floatRowValues(panel) > 60 Then
-            ApplyLargeSizes()
+            ApplyHighTolerance()
         Else
-            ApplySmallSizes()
+            ApplyLowTolerance()
         End If
         If _allowFlags(panel) = True Then
             PrepareCellTable()
@@ -31,17 +31,18 @@ Partial Public NotInheritable Class MainForm3
             BackgroundComboBox.Text = ""
             _panelStates(panel) = 1
             RefreshLayout()
-            WelcomePanel.Visible = True
+            EffectGroupBox.Visible = True
             PreviewGroupBox.Visible = False
-            ImageEditorPanel.Visible = False
-            TextEditorPanel.Visible = False
-            AddNodeButton.Enabled = True
+            ListPageGroupBox.Visible = False
+            TransferGroupBox.Visible = False
+            NewToolButton.Enabled = True
         End If
 
 
     End Sub
     Private Sub LoadPageImages(ByVal sender As Object, ByVal e As System.EventArgs) Handles ThemeComboBox.SelectedIndexChanged
-
+        ' The designer sets the pattern before any panel exists: there is no page to give it to.
+        If Not _boolRowFlags(panel) Then Exit Sub
 
         _npTexts(panel, _currentPage2, 1) = ThemeComboBox.Text
 
@@ -84,7 +85,7 @@ Partial Public NotInheritable Class MainForm3
         End If
         AutoRefreshTimer.Enabled = True
     End Sub
-    Private Sub ResetSelection(ByVal sender As Object, ByVal e As System.EventArgs) Handles EffectComboBox.SelectedIndexChanged
+    Private Sub ResetSelection(ByVal sender As Object, ByVal e As System.EventArgs) Handles ModeComboBox2.SelectedIndexChanged
         _anchorRow = 1
         _anchorCol = 1
         _cursorRow = 0
@@ -311,24 +312,24 @@ Partial Public NotInheritable Class MainForm3
         End If
 
         If _cellKinds(panel, _currentPage2, _selectedSlot) = 1 Then
-            ImageEditorPanel.Visible = True
+            ListPageGroupBox.Visible = True
             PreviewGroupBox.Visible = False
-            TextEditorPanel.Visible = False
-            ShowSlotEditor()
+            TransferGroupBox.Visible = False
+            RefreshEditorView()
             ScanSavedFiles()
         End If
         If _cellKinds(panel, _currentPage2, _selectedSlot) = 2 Then
             RefreshTimer.Enabled = True
             RefreshTimer2.Enabled = True
-            ImageEditorPanel.Visible = False
-            TextEditorPanel.Visible = False
+            ListPageGroupBox.Visible = False
+            TransferGroupBox.Visible = False
             PreviewGroupBox.Visible = True
-            ShowSlotEditor()
+            RefreshEditorView()
         End If
 
     End Function
 
-    Private Sub AddLeafNode(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddImageMenuItem.Click
+    Private Sub AddLeafNode(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeleteMenuItem.Click
         _activePanelAlt = 1
         Do
             If _cellKinds(panel, _currentPage2, _activePanelAlt) = 0 Then Exit Do
@@ -350,7 +351,7 @@ Partial Public NotInheritable Class MainForm3
         RefreshTimer.Enabled = True
         BuildTileGrid()
     End Sub
-    Private Sub AddBranchNode(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddAnimationMenuItem.Click
+    Private Sub AddBranchNode(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddMenuItem.Click
         _activePanelAlt = 1
         Do
             If _cellKinds(panel, _currentPage2, _activePanelAlt) = 0 Then Exit Do
@@ -441,10 +442,10 @@ Partial Public NotInheritable Class MainForm3
         ThumbnailFour.BorderStyle = BorderStyle.FixedSingle
         ContentTree.ContextMenuStrip = TreeContextMenu
 
-        WelcomePanel.Visible = True
+        EffectGroupBox.Visible = True
         PreviewGroupBox.Visible = False
-        ImageEditorPanel.Visible = False
-        TextEditorPanel.Visible = False
+        ListPageGroupBox.Visible = False
+        TransferGroupBox.Visible = False
 
 
     End Sub

@@ -306,13 +306,13 @@ Partial Public NotInheritable Class MainForm3
 
             ContentTree.ContextMenuStrip = ListContextMenu
 
-            Panel46.Visible = True
+            EffectGroupBox.Visible = True
 
             PreviewGroupBox.Visible = False
-            Panel40.Visible = False
-            Panel47.Visible = False
+            ListPageGroupBox.Visible = False
+            TransferGroupBox.Visible = False
 
-            Command0()
+            RefreshEditorView()
 
         End If
         If ContentTree.SelectedNode.Text = _currentPage2 & SettingKeys.GetText("B84B934A824B986B914B966B938B97") Then
@@ -325,17 +325,17 @@ Partial Public NotInheritable Class MainForm3
                 SizeComboBox.Text = _cellLabels(panel, _currentPage2, 1)
                 AutoSaveCheck.Checked = _qwChecked(_currentPage2, _selectedSlot)
                 ZoomTrack.Value = _omValues(_currentPage2, _selectedSlot)
-                Button62.Checked = _activeFlags(panel, _currentPage2, _selectedSlot)
+                LoopCheckBox.Checked = _activeFlags(panel, _currentPage2, _selectedSlot)
                 VerboseCheck.Checked = _boolGrid01(panel, _currentPage2, _selectedSlot)
                 RefreshTimer.Enabled = True
 
-                Panel40.Visible = True
-                Panel46.Visible = False
+                ListPageGroupBox.Visible = True
+                EffectGroupBox.Visible = False
                 PreviewGroupBox.Visible = False
-                Panel47.Visible = False
-                Command0()
+                TransferGroupBox.Visible = False
+                RefreshEditorView()
                 RefreshTimer2.Enabled = False
-                ToolStripButton52.Enabled = True
+                DeleteToolButton.Enabled = True
 
                 ScanSavedFiles()
 
@@ -346,13 +346,13 @@ Partial Public NotInheritable Class MainForm3
         If ContentTree.SelectedNode.Text = SettingKeys.GetText("B373835D3757292C8728858931847C") Then
 
             If _cellKinds(panel, _currentPage2, _selectedSlot) = 2 Then
-                Panel47.Visible = False
+                TransferGroupBox.Visible = False
                 PreviewGroupBox.Visible = True
-                Panel40.Visible = False
-                Panel46.Visible = False
-                Command0()
+                ListPageGroupBox.Visible = False
+                EffectGroupBox.Visible = False
+                RefreshEditorView()
                 RefreshTimer2.Enabled = True
-                ToolStripButton52.Enabled = True
+                DeleteToolButton.Enabled = True
 
 
             End If
@@ -395,7 +395,7 @@ Partial Public NotInheritable Class MainForm3
 
     End Sub
 
-    Private Sub AddPageNodes2(ByVal d As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem20.Click
+    Private Sub AddPageNodes2(ByVal d As Object, ByVal e As System.EventArgs) Handles CopyMenuItem.Click
         _frameIndex = 1
         Do
             If _cellUsed(panel, _frameIndex) = False Then
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class MainForm3
         _currentPage2 = 1
     End Sub
 
-    Private Sub ClearSlotAndRemoveNode(ByVal d As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem21.Click
+    Private Sub ClearSlotAndRemoveNode(ByVal d As Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
         _gridShortsA(_selectedSlot) = 0
         Dim ii As Byte
         If ContentTree.SelectedNode.Name Mod 11 >= 2 Then

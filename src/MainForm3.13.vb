@@ -1,7 +1,7 @@
 Partial Public NotInheritable Class MainForm3
     Inherits System.Windows.Forms.Form
 
-    Private Sub DeleteSelectedPage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
+    Private Sub DeleteSelectedPage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteMenuItem.Click, DeleteToolButton.Click
         Dim hasObjects As Boolean
         _frameIndex = 1
         While _frameIndex <= 10
@@ -45,50 +45,50 @@ Partial Public NotInheritable Class MainForm3
     Private Sub ApplySpeedFromText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SizeComboBox.SelectedIndexChanged
         _cellLabels(panel, _currentPage2, 1) = SizeComboBox.Text
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 16
+            AnimationTimer.Interval = 16
             _intervalLevel = 14
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 33
+            AnimationTimer.Interval = 33
             _intervalLevel = 13
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 50
+            AnimationTimer.Interval = 50
             _intervalLevel = 12
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 66
+            AnimationTimer.Interval = 66
             _intervalLevel = 11
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 80
+            AnimationTimer.Interval = 80
             _intervalLevel = 10
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 100
+            AnimationTimer.Interval = 100
             _intervalLevel = 9
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 110
+            AnimationTimer.Interval = 110
             _intervalLevel = 8
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 130
+            AnimationTimer.Interval = 130
             _intervalLevel = 7
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 150
+            AnimationTimer.Interval = 150
             _intervalLevel = 6
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 160
+            AnimationTimer.Interval = 160
             _intervalLevel = 5
         End If
         If SizeComboBox.Text = SettingKeys.GetText("") Then
-            SpeedTimer.Interval = 180
+            AnimationTimer.Interval = 180
             _intervalLevel = 1
         End If
-        SpeedLabel.Text = _intervalLevel
+        IndexLabel.Text = _intervalLevel
     End Sub
     Private Sub OnPageSelected(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles ContentTree.AfterSelect
     End Sub
@@ -202,33 +202,33 @@ Partial Public NotInheritable Class MainForm3
             _initialized = True
         End If
         If _cellKinds(panel, _currentPage2, _selectedSlot) = 1 Then
-            TextPanel.Visible = True
-            TextPanel.Visible = True
+            ListPageGroupBox.Visible = True
+            ListPageGroupBox.Visible = True
             PreviewGroupBox.Visible = False
-            ExtraPanel.Visible = False
-            OptionsPanel.Visible = False
+            TransferGroupBox.Visible = False
+            EffectGroupBox.Visible = False
             SizeComboBox.Text = _cellLabels(panel, _currentPage2, 1)
             AutoSaveCheck.Checked = _qwChecked(_currentPage2, _selectedSlot)
             ZoomTrack.Value = _omValues(_currentPage2, _selectedSlot)
 
-            ActiveCheck.Checked = _activeFlags(panel, _currentPage2, _selectedSlot)
+            LoopCheckBox.Checked = _activeFlags(panel, _currentPage2, _selectedSlot)
             VerboseCheck.Checked = _boolGrid01(panel, _currentPage2, _selectedSlot)
             RefreshEditorView()
             ScanSavedFiles()
-            SpeedTimer.Enabled = True
+            AnimationTimer.Enabled = True
         End If
 
         If _cellKinds(panel, _currentPage2, _selectedSlot) = 2 Then
             PreviewGroupBox.Visible = True
-            TextPanel.Visible = False
-            ExtraPanel.Visible = False
-            OptionsPanel.Visible = False
+            ListPageGroupBox.Visible = False
+            TransferGroupBox.Visible = False
+            EffectGroupBox.Visible = False
             RefreshEditorView()
 
             RefreshTimer2.Enabled = True
             _grabOffsetX = pointX \ _scaleX2
             _grabOffsetY = pointY \ _scaleY2
-            SpeedTimer.Enabled = True
+            AnimationTimer.Enabled = True
         End If
 
         If _lockedFlags(panel, _currentPage2, _selectedSlot) = True Then

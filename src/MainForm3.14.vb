@@ -232,14 +232,14 @@ Partial Public NotInheritable Class MainForm3
             _lockedFlags(panel, _currentPage2, 10) = False
         Next _frameIndex
 
-        CaptionTextBox.Text = _captionTexts(panel, _currentPage2, 1)
+        BackgroundPathTextBox.Text = _captionTexts(panel, _currentPage2, 1)
         _hasLoadedImage = False
 
         AutoRefreshTimer.Enabled = True
-        GridOption20Check.Checked = _boolGrid20(panel, _currentPage2, 1)
-        GridOption21Check.Checked = _boolGrid21(panel, _currentPage2, 1)
-        GridOption22Check.Checked = _boolGrid22(panel, _currentPage2, 1)
-        FieldTextBox.Text = _fieldTexts(panel, _currentPage2, 1)
+        BackgroundRadio1.Checked = _boolGrid20(panel, _currentPage2, 1)
+        BackgroundRadio2.Checked = _boolGrid21(panel, _currentPage2, 1)
+        BackgroundRadio3.Checked = _boolGrid22(panel, _currentPage2, 1)
+        BackgroundComboBox.Text = _fieldTexts(panel, _currentPage2, 1)
         ThemeComboBox.Text = _npTexts(panel, _currentPage2, 1)
         SizeComboBox.Text = _cellLabels(panel, _currentPage2, 1)
         AutoSaveCheck.Checked = _qwChecked(_currentPage2, 1)
@@ -257,7 +257,7 @@ Partial Public NotInheritable Class MainForm3
         If SizeComboBox.Text = SettingKeys.DecodeString("ÀÏÑÅÔæÒï") Then AnimationTimer.Interval = 150 : _intervalLevel = 6
         If SizeComboBox.Text = SettingKeys.DecodeString("¾çÈÐÀ§ÆÅ") Then AnimationTimer.Interval = 160 : _intervalLevel = 5
         If SizeComboBox.Text = SettingKeys.DecodeString("¸ðÓÐÖµËÏÆÆ") Then AnimationTimer.Interval = 180 : _intervalLevel = 1
-        IntervalLevelLabel.Text = CStr(_intervalLevel)
+        IndexLabel.Text = CStr(_intervalLevel)
 
 
         MainPreview.Visible = False
@@ -320,12 +320,12 @@ Partial Public NotInheritable Class MainForm3
         ShowVisiblePieces()
         For _selectedSlot = 1 To 10
             If _cellKinds(panel, _currentPage2, _selectedSlot) = 1 Then
-                ActiveCheck.Checked = _activeFlags(panel, _currentPage2, _selectedSlot)
+                LoopCheckBox.Checked = _activeFlags(panel, _currentPage2, _selectedSlot)
                 VerboseCheck.Checked = _boolGrid01(panel, _currentPage2, _selectedSlot)
-                TextOptionsGroup.Visible = True
-                ImageOptionsGroup.Visible = False
+                ListPageGroupBox.Visible = True
+                TransferGroupBox.Visible = False
                 PreviewGroupBox.Visible = False
-                EffectOptionsGroup.Visible = False
+                EffectGroupBox.Visible = False
                 ScanSavedFiles()
             End If
             If _cellKinds(panel, _currentPage2, _selectedSlot) = 2 Then
@@ -337,7 +337,7 @@ Partial Public NotInheritable Class MainForm3
         Next _selectedSlot
 
         _selectedSlot = 1
-        UpdateSelection()
+        RefreshEditorView()
         AnimationTimer.Enabled = True
 
 

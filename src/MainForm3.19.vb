@@ -195,7 +195,7 @@ Partial Public NotInheritable Class MainForm3
                         If _boolGrid04(_currentPanel, _currentPage2, J) Then
                             Cell = RenderTextBitmapBySlot(CShort(_baseX(_currentPage2, J) + _dotSize(_currentPanel, _currentPage2, J)), CShort(_dotCount(_currentPanel, _currentPage2, J) + _frameOffsets(_currentPanel, _currentPage2, J)), _handLength(_currentPanel, _currentPage2, J), _handLength(_currentPanel, _currentPage2, J), EncodingComboBox.Items(Num), _colorGrid03(_currentPanel, _currentPage2, J), _boolGrid04(_currentPanel, _currentPage2, J))
                         Else
-                            Cell = RenderTextBitmapBySlot(CShort(_baseX(_currentPage2, J) + _dotSize(_currentPanel, _currentPage2, J)), CShort(_dotCount(_currentPanel, _currentPage2, J) + _frameOffsets(_currentPanel, _currentPage2, J)), _handLength(_currentPanel, _currentPage2, J), _handLength(_currentPanel, _currentPage2, J), AltEncodingComboBox.Items(Num), _colorGrid03(_currentPanel, _currentPage2, J), _boolGrid04(_currentPanel, _currentPage2, J))
+                            Cell = RenderTextBitmapBySlot(CShort(_baseX(_currentPage2, J) + _dotSize(_currentPanel, _currentPage2, J)), CShort(_dotCount(_currentPanel, _currentPage2, J) + _frameOffsets(_currentPanel, _currentPage2, J)), _handLength(_currentPanel, _currentPage2, J), _handLength(_currentPanel, _currentPage2, J), StyleComboBox.Items(Num), _colorGrid03(_currentPanel, _currentPage2, J), _boolGrid04(_currentPanel, _currentPage2, J))
                         End If
                     End If
 

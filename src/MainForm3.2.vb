@@ -136,13 +136,13 @@ Partial Public NotInheritable Class MainForm3
     Dim _titleText As String = SettingKeys.bem("M^[")
 
     Function RenderPreviewImages()
-        If PI.Checked Then
-            If fE.Text <> SettingKeys.bem("") Then
-                If fE.Text <> SettingKeys.bem("LHY") Then
-                    If fE.Text <> SettingKeys.bem("HVQ[PHL") Then
+        If BackgroundRadio3.Checked Then
+            If BackgroundComboBox.Text <> SettingKeys.bem("") Then
+                If BackgroundComboBox.Text <> SettingKeys.bem("LHY") Then
+                    If BackgroundComboBox.Text <> SettingKeys.bem("HVQ[PHL") Then
                         _animationMode += 1
-                        If File.Exists(Application.StartupPath & SettingKeys.bem(ChrW(16) & "^QVR^KVPQ" & ChrW(16)) & fE.Text & SettingKeys.bem(ChrW(16)) & _animationMode & SettingKeys.bem(ChrW(17) & "]RO")) Then
-                            _loadedBitmap = New Bitmap(Application.StartupPath & SettingKeys.bem(ChrW(16) & "^QVR^KVPQ" & ChrW(16)) & fE.Text & SettingKeys.bem(ChrW(16)) & _animationMode & SettingKeys.bem(ChrW(17) & "]RO"))
+                        If File.Exists(Application.StartupPath & SettingKeys.bem(ChrW(16) & "^QVR^KVPQ" & ChrW(16)) & BackgroundComboBox.Text & SettingKeys.bem(ChrW(16)) & _animationMode & SettingKeys.bem(ChrW(17) & "]RO")) Then
+                            _loadedBitmap = New Bitmap(Application.StartupPath & SettingKeys.bem(ChrW(16) & "^QVR^KVPQ" & ChrW(16)) & BackgroundComboBox.Text & SettingKeys.bem(ChrW(16)) & _animationMode & SettingKeys.bem(ChrW(17) & "]RO"))
                             If _loadedBitmap.Width <= 512 Then
                                 If _loadedBitmap.Height <= 128 Then
                                     Dim g As Graphics = Graphics.FromImage(_canvasBitmap)
@@ -162,18 +162,18 @@ Partial Public NotInheritable Class MainForm3
             End If
         End If
 
-        If PJ.Checked Then
+        If BackgroundRadio1.Checked Then
             Dim clearGraphics As Graphics = Graphics.FromImage(_canvasBitmap)
             clearGraphics.ResetTransform()
             clearGraphics.ScaleTransform(1, 1)
             clearGraphics.TranslateTransform(0, 0, System.Drawing.Drawing2D.MatrixOrder.Append)
-            clearGraphics.Clear(LL.Color)
+            clearGraphics.Clear(FillColorDialog.Color)
         End If
 
-        If PG.Checked Then
+        If BackgroundRadio2.Checked Then
             If Not _hasLoadedImage Then
-                If File.Exists(eI.Text) Then
-                    _loadedBitmap = New Bitmap(eI.Text)
+                If File.Exists(BackgroundPathTextBox.Text) Then
+                    _loadedBitmap = New Bitmap(BackgroundPathTextBox.Text)
                     _hasLoadedImage = True
                 Else
                     _loadedBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)

@@ -69,18 +69,18 @@ Partial Public NotInheritable Class MainForm3
             FormatComboBox.Text = _captionA(panel, _currentPage2, _selectedSlot)
             ProfileComboBox.Text = _captionB(panel, _currentPage2, _selectedSlot)
             ModeComboBox.Text = _captionC(panel, _currentPage2, _selectedSlot)
-            ImageNameBox.Text = _imageFileName(panel, _currentPage2, _selectedSlot)
+            FontComboBox.Text = _imageFileName(panel, _currentPage2, _selectedSlot)
             ProfileCombo.Text = _fontNames(panel, _currentPage2, _selectedSlot)
-            RingsCheckBox.Checked = _boolGrid19(panel, _currentPage2, _selectedSlot)
-            Hour24CheckBox.Checked = _boolGrid11(panel, _currentPage2, _selectedSlot)
+            MarksCheckBox.Checked = _boolGrid19(panel, _currentPage2, _selectedSlot)
+            InvertCheckBox.Checked = _boolGrid11(panel, _currentPage2, _selectedSlot)
             EnableCheck.Checked = _boolGrid18(panel, _currentPage2, 1)
 
             WidthSpin.Value = _shortGrid16(panel, _currentPage2, 1)
             If _boolGrid04(panel, _currentPage2, _selectedSlot) Then
-                CustomTextBox.Visible = False
+                StyleComboBox.Visible = False
                 EncodingComboBox.Visible = True
             Else
-                CustomTextBox.Visible = True
+                StyleComboBox.Visible = True
                 EncodingComboBox.Visible = False
             End If
 
@@ -182,7 +182,7 @@ Partial Public NotInheritable Class MainForm3
 
                     _scratchBitmap02 = RenderTextBitmapBySlot(_baseX(_currentPage2, _selectedSlot) + _dotSize(panel, _currentPage2, _selectedSlot), (_dotCount(panel, _currentPage2, _selectedSlot) + _frameOffsets(panel, _currentPage2, _selectedSlot)), _handLength(panel, _currentPage2, _selectedSlot), _handLength(panel, _currentPage2, _selectedSlot), EncodingComboBox.Text, _colorGrid03(panel, _currentPage2, _selectedSlot), VerifyCheckBox.Checked)
                 Else
-                    _scratchBitmap02 = RenderTextBitmapBySlot(_baseX(_currentPage2, _selectedSlot) + _dotSize(panel, _currentPage2, _selectedSlot), (_dotCount(panel, _currentPage2, _selectedSlot) + _frameOffsets(panel, _currentPage2, _selectedSlot)), _handLength(panel, _currentPage2, _selectedSlot), _handLength(panel, _currentPage2, _selectedSlot), CustomTextBox.Text, _colorGrid03(panel, _currentPage2, _selectedSlot), VerifyCheckBox.Checked)
+                    _scratchBitmap02 = RenderTextBitmapBySlot(_baseX(_currentPage2, _selectedSlot) + _dotSize(panel, _currentPage2, _selectedSlot), (_dotCount(panel, _currentPage2, _selectedSlot) + _frameOffsets(panel, _currentPage2, _selectedSlot)), _handLength(panel, _currentPage2, _selectedSlot), _handLength(panel, _currentPage2, _selectedSlot), StyleComboBox.Text, _colorGrid03(panel, _currentPage2, _selectedSlot), VerifyCheckBox.Checked)
                 End If
                 For i = 0 To (((_rightEdge(panel, _currentPage2, _selectedSlot) * _scaleX2) - (_leftEdge(panel, _currentPage2, _selectedSlot) * _scaleX2)) \ _scaleX2) - 1
 

@@ -216,12 +216,12 @@ Partial Public NotInheritable Class MainForm3
         RefreshTimer2.Enabled = True
     End Sub
 
-    Private Sub IgnoreEventFour(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SwatchFive.Click
+    Private Sub IgnoreEventFour(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LogoPictureBox.Click
     End Sub
 
-    Private Sub PickSampleColorFour(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SwatchFive.MouseDown
+    Private Sub PickSampleColorFour(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles LogoPictureBox.MouseDown
         Dim sample As New Bitmap(192, 24, PixelFormat.Format24bppRgb)
-        sample = SwatchFive.Image
+        sample = LogoPictureBox.Image
         _colorGrid04(panel, _currentPage2, _selectedSlot) = sample.GetPixel(e.X, e.Y)
         RefreshTimer2.Enabled = True
     End Sub
@@ -276,7 +276,7 @@ Partial Public NotInheritable Class MainForm3
         RefreshTimer2.Enabled = True
     End Sub
 
-    Private Sub ChooseColorOne(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ForegroundColorButton.Click
+    Private Sub ChooseColorOne(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
         ForegroundColorDialog.ShowDialog()
         _accentColors(panel, _currentPage2, _selectedSlot) = ForegroundColorDialog.Color
         RefreshTimer2.Enabled = Enabled
@@ -323,10 +323,10 @@ Partial Public NotInheritable Class MainForm3
     Private Sub SetSecondHandOn(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles VerifyCheckBox.CheckedChanged
         _boolGrid04(panel, _currentPage2, _selectedSlot) = VerifyCheckBox.Checked
         If _boolGrid04(panel, _currentPage2, _selectedSlot) = True Then
-            AlternateOptionControl.Visible = False
+            StyleComboBox.Visible = False
             EncodingComboBox.Visible = True
         Else
-            AlternateOptionControl.Visible = True
+            StyleComboBox.Visible = True
             EncodingComboBox.Visible = False
         End If
         RefreshTimer2.Enabled = Enabled
@@ -440,16 +440,16 @@ Partial Public NotInheritable Class MainForm3
         _fontSpacing(panel, _currentPage2, _selectedSlot) = Convert.ToInt16(LimitNumeric.Value)
         RefreshTimer2.Enabled = Enabled
     End Sub
-    Private Sub IgnoreEventTen(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SpareButton.Click
+    Private Sub IgnoreEventTen(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
     End Sub
 #End Region
-    Private Sub ApplyAndLaunchPreview(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreviewButton.Click
+    Private Sub ApplyAndLaunchPreview(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton2.Click
         If _cellKinds(panel, _currentPage2, _selectedSlot) = 1 Then
             RefreshTimer.Enabled = True
-            ProgressPanel.Visible = True
+            ListPageGroupBox.Visible = True
             PreviewGroupBox.Visible = False
-            PropertiesPanel.Visible = False
+            TransferGroupBox.Visible = False
             _animWidths(panel) = _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot)
             _animHeights(panel) = _bottomEdge(panel, _currentPage2, _selectedSlot) - _originY(panel, _currentPage2, _selectedSlot)
             _lastSlot(panel) = _selectedSlot
@@ -459,10 +459,10 @@ Partial Public NotInheritable Class MainForm3
             WindowsApplication1.Settings1.Default.ProgramType = _lastGroup(panel)
             WindowsApplication1.Settings1.Default.colort = _colorTones(panel)
             WindowsApplication1.Settings1.Default.panel = panel
-            AnimationFileDialog.Filter = SettingKeys.bem("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
-            If AnimationFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                _filePaths(panel) = AnimationFileDialog.FileName
-                WindowsApplication1.Settings1.Default.FileName = AnimationFileDialog.FileName
+            FontFileDialog.Filter = SettingKeys.bem("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
+            If FontFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                _filePaths(panel) = FontFileDialog.FileName
+                WindowsApplication1.Settings1.Default.FileName = FontFileDialog.FileName
                 WindowsApplication1.Settings1.Default.Save()
                 AnimationTimer.Enabled = False
                 Try

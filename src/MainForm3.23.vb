@@ -378,7 +378,7 @@ Partial Public NotInheritable Class MainForm3
 
     End Function
 
-    Private Sub SaveSelectedSlot(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveSlotButton.Click
+    Private Sub SaveSelectedSlot(ByVal sender As Object, ByVal e As System.EventArgs) Handles CancelButton.Click
 
         If (_cellKinds(panel, _currentPage2, _selectedSlot) = 1) Then
 
@@ -403,14 +403,14 @@ Partial Public NotInheritable Class MainForm3
             WindowsApplication1.Settings1.Default.panel = CStr(panel)
 
             WindowsApplication1.Settings1.Default.Save()
-            DisplayTimer.Enabled = False
+            AnimationTimer.Enabled = False
             Dim bl As New MainForm()
 
             bl.ShowDialog()
 
             Me.ScanSavedFiles()
 
-            DisplayTimer.Enabled = True
+            AnimationTimer.Enabled = True
 
         End If
 
@@ -654,9 +654,9 @@ x1:
         _selectedSlot = i
 
         If Me._floatRowValues(Me.panel) > 60 Then
-            Me.par()
+            Me.ApplyHighTolerance()
         Else
-            Me.pal()
+            Me.ApplyLowTolerance()
         End If
 
     End Sub

@@ -188,16 +188,16 @@ Partial Public NotInheritable Class MainForm3
                 Next
                 ShowVisiblePieces()
                 FooterPanel.Enabled = True
-                sendButton.Enabled = True
-                stopButton.Enabled = False
-                startButton.Enabled = True
+                MainToolStrip.Enabled = True
+                WaitTimer.Enabled = False
+                TopMenuStrip.Enabled = True
                 ' Resetting the step to 1 means the next run starts the progress bar at 1. While
                 ' _currentMark is above 1, a later tick takes the rendering branch again.
                 _currentStep = 1
                 LoadProgress.Visible = False
                 Me.Enabled = True
                 SaveCurrentSheet()
-                Labels25.Text = SettingKeys.GetValue(ChrW(31))
+                StatusTextLabel.Text = SettingKeys.GetValue(ChrW(31))
                 LoadSlotImages()
 
             End If
@@ -254,13 +254,13 @@ Partial Public NotInheritable Class MainForm3
                     Next
                     ShowVisiblePieces()
                     FooterPanel.Enabled = True
-                    sendButton.Enabled = True
-                    stopButton.Enabled = False
-                    startButton.Enabled = True
+                    MainToolStrip.Enabled = True
+                    WaitTimer.Enabled = False
+                    TopMenuStrip.Enabled = True
                     _currentStep = 1
                     LoadProgress.Visible = False
                     Me.Enabled = True
-                    Labels25.Text = SettingKeys.GetValue(ChrW(31))
+                    StatusTextLabel.Text = SettingKeys.GetValue(ChrW(31))
                     LoadSlotImages()
 
                 End If
@@ -318,13 +318,13 @@ Partial Public NotInheritable Class MainForm3
                     Next
                     ShowVisiblePieces()
                     FooterPanel.Enabled = True
-                    sendButton.Enabled = True
-                    stopButton.Enabled = False
-                    startButton.Enabled = True
+                    MainToolStrip.Enabled = True
+                    WaitTimer.Enabled = False
+                    TopMenuStrip.Enabled = True
                     _currentStep = 1
                     LoadProgress.Visible = False
                     Me.Enabled = True
-                    Labels25.Text = SettingKeys.GetValue(ChrW(31))
+                    StatusTextLabel.Text = SettingKeys.GetValue(ChrW(31))
                     SaveCurrentSheet()
                     LoadSlotImages()
 
@@ -384,13 +384,13 @@ Partial Public NotInheritable Class MainForm3
                     Next
                     ShowVisiblePieces()
                     FooterPanel.Enabled = True
-                    sendButton.Enabled = True
-                    stopButton.Enabled = False
-                    startButton.Enabled = True
+                    MainToolStrip.Enabled = True
+                    WaitTimer.Enabled = False
+                    TopMenuStrip.Enabled = True
                     _currentStep = 1
                     LoadProgress.Visible = False
                     Me.Enabled = True
-                    Labels25.Text = SettingKeys.GetValue(ChrW(31))
+                    StatusTextLabel.Text = SettingKeys.GetValue(ChrW(31))
                     LoadSlotImages()
 
 
@@ -462,13 +462,13 @@ Partial Public NotInheritable Class MainForm3
                     Next
                     ShowVisiblePieces()
                     FooterPanel.Enabled = True
-                    sendButton.Enabled = True
-                    stopButton.Enabled = False
-                    startButton.Enabled = True
+                    MainToolStrip.Enabled = True
+                    WaitTimer.Enabled = False
+                    TopMenuStrip.Enabled = True
                     _currentStep = 1
                     LoadProgress.Visible = False
                     Me.Enabled = True
-                    Labels25.Text = SettingKeys.GetValue(ChrW(31))
+                    StatusTextLabel.Text = SettingKeys.GetValue(ChrW(31))
                     SaveCurrentSheet()
                     LoadSlotImages()
 

@@ -138,22 +138,22 @@ Partial Public Class MainForm3
             WindowsApplication1.Settings1.Default.majaz = _majazFlags(panel)
             WindowsApplication1.Settings1.Default.panel = CStr(panel)
             WindowsApplication1.Settings1.Default.Save()
-            UpdateTimer.Enabled = False
+            AnimationTimer.Enabled = False
             Dim demo As New AnimationForm
             demo.ShowDialog()
             ScanSavedFiles()
-            UpdateTimer.Enabled = True
+            AnimationTimer.Enabled = True
         End If
 
     End Sub
 
-    Private Sub OnMouseShowPanels(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPictureBox.MouseDown
-        PictureBox1.Visible = True
+    Private Sub OnMouseShowPanels(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ContentPanel.MouseDown
+        EffectGroupBox.Visible = True
         PreviewGroupBox.Visible = False
-        DetailsPanel.Visible = False
-        FormShow.Visible = False
+        TransferGroupBox.Visible = False
+        ListPageGroupBox.Visible = False
 
-        RefreshPanels()
+        RefreshEditorView()
     End Sub
 
     Private Sub OnIdleTick(ByVal sender As Object, ByVal e As System.EventArgs)

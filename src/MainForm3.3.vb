@@ -4,11 +4,11 @@ Partial Public NotInheritable Class MainForm3
     Function RenderPanelBitmap()
         Dim i, j As Int16
         Try
-            If ThemeComboBox.Text = vbNullString Then LoadImageButton.Enabled = True Else LoadImageButton.Enabled = False
+            If ThemeComboBox.Text = vbNullString Then BackColorGroupBox.Enabled = True Else BackColorGroupBox.Enabled = False
             If ThemeComboBox.Text = Nothing Or ThemeComboBox.Text = vbNullString Or ThemeComboBox.Text = "0" Or ThemeComboBox.Text = "False" Then
                 If ThemeComboBox.Text = vbNullString Then
                     Try
-                        CurrentPixel = BackColorDialog.Color
+                        CurrentPixel = EffectColorDialog.Color
                         j = 1
                         For i = 1 To _cellWidths2(panel) * _scaleX(panel)
                             _canvasBitmap.SetPixel(i - 1, j - 1, CurrentPixel)
@@ -104,9 +104,9 @@ Partial Public NotInheritable Class MainForm3
 
     Function CompleteStep()
         _isGridBusy = False
-        ImageAddressLabel.Enabled = True
+        StatusTextLabel.Enabled = True
         FooterPanel.Enabled = True
-        StartButton.Enabled = True
+        TopMenuStrip.Enabled = True
 
         If _flagTable(_selectedSlot) < 5000 Then _gridShortsA(_selectedSlot) = _flagTable(_selectedSlot) Else _gridShortsA(_selectedSlot) = 5000
         _flagTable(_selectedSlot) = 1
@@ -193,7 +193,7 @@ Partial Public NotInheritable Class MainForm3
     End Sub
 
     Private Sub DisableStartButton(ByVal sender As Object, ByVal e As System.EventArgs)
-        StartButton.Enabled = False
+        TopMenuStrip.Enabled = False
     End Sub
 
     Private Sub OnIdleClick(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -232,13 +232,13 @@ Partial Public NotInheritable Class MainForm3
     End Sub
     Sub InitializeDefaults()
         Dim col, idx As Byte
-        ConstantsPanel.Dock = DockStyle.Fill
+        EffectGroupBox.Dock = DockStyle.Fill
         PreviewGroupBox.Dock = DockStyle.Fill
-        ConstantsPanel.Dock = DockStyle.Fill
-        EffectsPanel.Dock = DockStyle.Fill
-        ImagePanel.Dock = DockStyle.Fill
+        EffectGroupBox.Dock = DockStyle.Fill
+        ListPageGroupBox.Dock = DockStyle.Fill
+        TransferGroupBox.Dock = DockStyle.Fill
         FooterPanel.Dock = DockStyle.Fill
-        PlayerPanel.Dock = DockStyle.Fill
+        TransferGroupBox.Dock = DockStyle.Fill
 
         _selectedSlot = 1
         _activePanelAlt = 1
@@ -401,7 +401,7 @@ Partial Public NotInheritable Class MainForm3
         Loop Until idx > 10
 
 
-        PickColorDialog.Color = WindowsApplication1.Settings1.Default.color1
+        EffectColorDialog.Color = WindowsApplication1.Settings1.Default.color1
         _selectedSlot = 1
         _frameIndex = 1
         Do
@@ -441,9 +441,9 @@ Partial Public NotInheritable Class MainForm3
     Private Sub HandleFormLoad(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.CenterToScreen()
         InitializeDefaults()
-        AutoAddLayersTimer.Enabled = True
+        AutoRefreshTimer.Enabled = True
         StatusTimer.Enabled = True
-        RenderTimer.Enabled = True
+        AnimationTimer.Enabled = True
         RefreshLayout()
     End Sub
 

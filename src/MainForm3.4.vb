@@ -15,7 +15,7 @@ Partial Public NotInheritable Class MainForm3
 
         Dim useExt As Boolean
         Dim enabledNow As Boolean
-        Dim ll As Byte
+        Dim FillColorDialog As Byte
         Dim e As Boolean
         Dim g As Byte
         Dim i As Byte
@@ -40,9 +40,9 @@ Partial Public NotInheritable Class MainForm3
         End If
 
         If SaveDialog.ShowDialog = DialogResult.OK Then
-            cI.Enabled = False
+            MainToolStrip.Enabled = False
             _defaultStep += 1
-            cS.Text = SettingKeys.bem("")
+            StatusTextLabel.Text = SettingKeys.bem("")
             cm = SaveDialog.FileName
             System.IO.File.Delete(cm)
             Try
@@ -51,9 +51,9 @@ Partial Public NotInheritable Class MainForm3
                 MessageBox.Show(SettingKeys.bem("pshkjh3hf98y6euo,cn"), SettingKeys.bem("niri7464oo"), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 ShowVisiblePieces()
                 FooterPanel.Enabled = True
-                cI.Enabled = True
-                fD.Enabled = False
-                LT.Enabled = True
+                MainToolStrip.Enabled = True
+                WaitTimer.Enabled = False
+                TopMenuStrip.Enabled = True
                 _currentStep = 1
                 LoadProgress.Visible = False
                 Me.Enabled = True
@@ -161,45 +161,45 @@ Partial Public NotInheritable Class MainForm3
             _outputStream.WriteByte(0)
 
             If _boolRowValuesB(panel) = True Then
-                ll = ll Or &H80
+                FillColorDialog = FillColorDialog Or &H80
             Else
-                ll = ll And &H7F
+                FillColorDialog = FillColorDialog And &H7F
             End If
 
             If _boolRowValuesC(panel) = True Then
-                ll = ll Or &H40
+                FillColorDialog = FillColorDialog Or &H40
             Else
-                ll = ll And &HBF
+                FillColorDialog = FillColorDialog And &HBF
             End If
 
             If BackupCheck.Checked = True Then
-                ll = ll And &HDF
+                FillColorDialog = FillColorDialog And &HDF
             Else
-                ll = ll Or &H20
+                FillColorDialog = FillColorDialog Or &H20
             End If
 
             If _hubNames(panel) = SettingKeys.bem("") Then
                 If _cellWidths2(panel) <= 10 Then
-                    ll = ll And &HEF
+                    FillColorDialog = FillColorDialog And &HEF
                 Else
-                    ll = ll Or &H10
+                    FillColorDialog = FillColorDialog Or &H10
                 End If
             ElseIf _hubNames(panel) = SettingKeys.bem("wj}" + Chr(8) + Chr(10)) Then
                 If _cellWidths2(panel) <= 5 Then
-                    ll = ll And &HEF
+                    FillColorDialog = FillColorDialog And &HEF
                 Else
-                    ll = ll Or &H10
+                    FillColorDialog = FillColorDialog Or &H10
                 End If
             Else
                 If _cellWidths2(panel) <= 8 Then
-                    ll = ll And &HEF
+                    FillColorDialog = FillColorDialog And &HEF
                 Else
-                    ll = ll Or &H10
+                    FillColorDialog = FillColorDialog Or &H10
                 End If
             End If
-            ll = ll And &HF0
-            ll = ll Or (15 - _intervalLevel)
-            _outputStream.WriteByte(ll)
+            FillColorDialog = FillColorDialog And &HF0
+            FillColorDialog = FillColorDialog Or (15 - _intervalLevel)
+            _outputStream.WriteByte(FillColorDialog)
 
             _intervalLevel = g
 
@@ -242,28 +242,28 @@ Partial Public NotInheritable Class MainForm3
             _outputStream.WriteByte(CByte((_tileWidths(_selectedSlot) * _scaleX(panel)) \ 256))
             _outputStream.WriteByte(0)
             _outputStream.WriteByte(0)
-            If (NF.Checked = True) Then
+            If (PeriodCheck1.Checked = True) Then
                 _outputStream.WriteByte(1)
             Else
                 _outputStream.WriteByte(0)
             End If
-            If (NJ.Checked = True) Then
+            If (PeriodCheck2.Checked = True) Then
                 _outputStream.WriteByte(1)
             Else
                 _outputStream.WriteByte(0)
             End If
-            If (NG.Checked = True) Then
+            If (PeriodCheck3.Checked = True) Then
                 _outputStream.WriteByte(1)
             Else
                 _outputStream.WriteByte(0)
             End If
-            If (eH.Checked = True) Then yuio = yuio Or 1
-            If (NM.Checked = True) Then yuio = yuio Or 2
-            If (NN.Checked = True) Then yuio = yuio Or 4
-            If (NK.Checked = True) Then yuio = yuio Or 8
-            If (NL.Checked = True) Then yuio = yuio Or 16
-            If (NY.Checked = True) Then yuio = yuio Or 32
-            If (NZ.Checked = True) Then yuio = yuio Or 64
+            If (DayCheck1.Checked = True) Then yuio = yuio Or 1
+            If (DayCheck2.Checked = True) Then yuio = yuio Or 2
+            If (DayCheck3.Checked = True) Then yuio = yuio Or 4
+            If (DayCheck4.Checked = True) Then yuio = yuio Or 8
+            If (DayCheck5.Checked = True) Then yuio = yuio Or 16
+            If (ScheduleTime2.Checked = True) Then yuio = yuio Or 32
+            If (ScheduleTime3.Checked = True) Then yuio = yuio Or 64
 
             If OptionRadio.Checked = True Then
                 _outputStream.WriteByte(&H81)
@@ -271,13 +271,13 @@ Partial Public NotInheritable Class MainForm3
                 _outputStream.WriteByte(yuio)
             End If
 
-            If NF.Checked = True Then
+            If PeriodCheck1.Checked = True Then
 
-                _outputStream.WriteByte(CByte(fA.Value.Hour))
-                _outputStream.WriteByte(CByte(fA.Value.Minute))
+                _outputStream.WriteByte(CByte(PeriodStart1.Value.Hour))
+                _outputStream.WriteByte(CByte(PeriodStart1.Value.Minute))
 
-                _outputStream.WriteByte(CByte(Nw.Value.Hour))
-                _outputStream.WriteByte(CByte(Nw.Value.Minute))
+                _outputStream.WriteByte(CByte(PeriodEnd1.Value.Hour))
+                _outputStream.WriteByte(CByte(PeriodEnd1.Value.Minute))
 
             Else
                 _outputStream.WriteByte(255)
@@ -287,59 +287,59 @@ Partial Public NotInheritable Class MainForm3
             End If
 
 
-            If NJ.Checked = True Then
-                _outputStream.WriteByte(CByte(Nx.Value.Hour))
-                _outputStream.WriteByte(CByte(Nx.Value.Minute))
+            If PeriodCheck2.Checked = True Then
+                _outputStream.WriteByte(CByte(PeriodStart2.Value.Hour))
+                _outputStream.WriteByte(CByte(PeriodStart2.Value.Minute))
 
-                _outputStream.WriteByte(CByte(Nu.Value.Hour))
-                _outputStream.WriteByte(CByte(Nu.Value.Minute))
+                _outputStream.WriteByte(CByte(PeriodEnd2.Value.Hour))
+                _outputStream.WriteByte(CByte(PeriodEnd2.Value.Minute))
             Else
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
             End If
-            If NG.Checked = True Then
-                _outputStream.WriteByte(CByte(Nv.Value.Hour))
-                _outputStream.WriteByte(CByte(Nv.Value.Minute))
+            If PeriodCheck3.Checked = True Then
+                _outputStream.WriteByte(CByte(PeriodStart3.Value.Hour))
+                _outputStream.WriteByte(CByte(PeriodStart3.Value.Minute))
 
 
-                _outputStream.WriteByte(CByte(NI.Value.Hour))
-                _outputStream.WriteByte(CByte(NI.Value.Minute))
+                _outputStream.WriteByte(CByte(PeriodEnd3.Value.Hour))
+                _outputStream.WriteByte(CByte(PeriodEnd3.Value.Minute))
             Else
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
             End If
-            If NQ.Checked = True Then
-                _outputStream.WriteByte(CByte(fB.Value.Hour))
-                _outputStream.WriteByte(CByte(fB.Value.Minute))
+            If ScheduleCheck1.Checked = True Then
+                _outputStream.WriteByte(CByte(ScheduleTime1.Value.Hour))
+                _outputStream.WriteByte(CByte(ScheduleTime1.Value.Minute))
             Else
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
             End If
 
-            If NC.Checked = True Then
-                _outputStream.WriteByte(CByte(Ny.Value.Hour))
-                _outputStream.WriteByte(CByte(Ny.Value.Minute))
+            If ScheduleCheck2.Checked = True Then
+                _outputStream.WriteByte(CByte(ScheduleTime2.Value.Hour))
+                _outputStream.WriteByte(CByte(ScheduleTime2.Value.Minute))
             Else
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
             End If
-            If ND.Checked = True Then
-                _outputStream.WriteByte(CByte(Nz.Value.Hour))
-                _outputStream.WriteByte(CByte(Nz.Value.Minute))
+            If ScheduleCheck3.Checked = True Then
+                _outputStream.WriteByte(CByte(ScheduleTime3.Value.Hour))
+                _outputStream.WriteByte(CByte(ScheduleTime3.Value.Minute))
             Else
                 _outputStream.WriteByte(255)
                 _outputStream.WriteByte(255)
             End If
 
-            _outputStream.WriteByte(CByte(PK.Value))
+            _outputStream.WriteByte(CByte(SpeedTrack.Value))
 
-            i = CByte(fF.Value)
-            i = i Or CByte(fC.Value * &H4)
-            i = i Or CByte(fC.Value * &H10)
+            i = CByte(ScheduleSpeed1.Value)
+            i = i Or CByte(ScheduleSpeed2.Value * &H4)
+            i = i Or CByte(ScheduleSpeed3.Value * &H10)
             _outputStream.WriteByte(i)
             _outputStream.WriteByte(CByte(DatePicker.Value.Day))
             _outputStream.WriteByte(CByte(DatePicker.Value.Month))
@@ -595,19 +595,19 @@ Partial Public NotInheritable Class MainForm3
                         LoadProgress.Value = 0
                     End If
                 End If
-                cH.Enabled = True
+                EffectTimer1.Enabled = True
 
             Else
-                fD.Enabled = True
+                WaitTimer.Enabled = True
             End If
             FooterPanel.Enabled = False
-            LT.Enabled = False
+            TopMenuStrip.Enabled = False
         Else
             ShowVisiblePieces()
             FooterPanel.Enabled = True
-            cI.Enabled = True
-            fD.Enabled = False
-            LT.Enabled = True
+            MainToolStrip.Enabled = True
+            WaitTimer.Enabled = False
+            TopMenuStrip.Enabled = True
             _currentStep = 1
             LoadProgress.Visible = False
             Me.Enabled = True

@@ -385,7 +385,7 @@ Partial Public NotInheritable Class MainForm3
         Next
         Dim bitMask As Integer = 0
         Dim y As Integer = 0
-        If eH.Checked = True Then
+        If BackupCheck.Checked = True Then
 
             ' Plane y gets one byte per sample, and bit k of that byte is bit y of band k. So
             ' band0 lands in the least significant bit and band7 in the most.

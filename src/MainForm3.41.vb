@@ -294,7 +294,7 @@ Partial Public NotInheritable Class MainForm3
 
         ' Grayscale path: plane n gets bit n of every curved sample, giving 11 planes of 8192
         ' bytes.
-        If grayscaleCheck.Checked = True Then
+        If BackupCheck.Checked = True Then
             _blockRow2 = 0
             Do
                 mola = 0

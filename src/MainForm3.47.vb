@@ -301,10 +301,10 @@ Partial Public NotInheritable Class MainForm3
         _isComplete = True
     End Function
     Private Sub ShowSelectionPanel(ByVal d As Object, ByVal e As System.EventArgs)
-        SelectionPanel.Visible = True : EditGroupBox.Visible = False : PreviewGroupBox.Visible = False : LayoutGroupBox.Visible = False
-        UpdateSelectionPanel()
+        TransferGroupBox.Visible = True : EffectGroupBox.Visible = False : PreviewGroupBox.Visible = False : ListPageGroupBox.Visible = False
+        RefreshEditorView()
     End Sub
-    Private Sub OnToolStripItemClicked(ByVal d As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles PageToolStrip.ItemClicked
+    Private Sub OnToolStripItemClicked(ByVal d As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs)
     End Sub
     Public Sub RefreshTreeSelection()
         Try
@@ -320,7 +320,7 @@ Partial Public NotInheritable Class MainForm3
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub AddPageNodes(ByVal d As Object, ByVal e As System.EventArgs) Handles AddPageButton.Click
+    Private Sub AddPageNodes(ByVal d As Object, ByVal e As System.EventArgs) Handles NewToolButton.Click
         Dim node As System.Windows.Forms.TreeNode
         Try
             _frameIndex = 1

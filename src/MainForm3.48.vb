@@ -295,71 +295,71 @@ NodeDone:
     Private Sub BrowseFile(ByVal d As System.Object, ByVal e As System.EventArgs)
         FileOpenDialog.Filter = SettingKeys.bem("]RO" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "]ROCUOZX" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "UOXCXVY" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "XVY")
         If FileOpenDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
-            SourcePathBox.Text = FileOpenDialog.FileName
+            BackgroundPathTextBox.Text = FileOpenDialog.FileName
             _hasLoadedImage = False
             AutoRefreshTimer.Enabled = True
         End If
     End Sub
 
     Private Sub OnPrimaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs)
-        _boolGrid21(panel, _currentPage2, 1) = PrimaryOption.Checked
-        If PrimaryOption.Checked = True Then
-            SourcePathBox.Enabled = True
-            SecondaryInput.Enabled = False
-            PrimaryBrowseButton.Enabled = True
+        _boolGrid21(panel, _currentPage2, 1) = BackgroundRadio2.Checked
+        If BackgroundRadio2.Checked = True Then
+            BackgroundPathTextBox.Enabled = True
+            BackgroundColorGroupBox.Enabled = False
+            BackgroundBrowseButton.Enabled = True
             _hasLoadedImage = False
-            TextInputBox.Enabled = False
+            BackgroundComboBox.Enabled = False
             AutoRefreshTimer.Enabled = True
         End If
     End Sub
 
     Private Sub OnSecondaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs)
-        _boolGrid20(panel, _currentPage2, 1) = SecondaryOption.Checked
-        If SecondaryOption.Checked = True Then
-            SourcePathBox.Enabled = False
-            SecondaryInput.Enabled = True
-            PrimaryBrowseButton.Enabled = False
-            TextInputBox.Enabled = False
+        _boolGrid20(panel, _currentPage2, 1) = BackgroundRadio1.Checked
+        If BackgroundRadio1.Checked = True Then
+            BackgroundPathTextBox.Enabled = False
+            BackgroundColorGroupBox.Enabled = True
+            BackgroundBrowseButton.Enabled = False
+            BackgroundComboBox.Enabled = False
             AutoRefreshTimer.Enabled = True
         End If
     End Sub
     Private Sub PickColorFromImage(ByVal d As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim i As New Bitmap(192, 24, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-        i = PalettePicture.Image
+        i = BackgroundColorBox.Image
         Dim f As Color = i.GetPixel(e.X, e.Y)
-        ColorPickerDialog.Color = f
+        FillColorDialog.Color = f
         AutoRefreshTimer.Enabled = True
     End Sub
     Private Sub OnEmptyEvent(ByVal d As System.Object, ByVal e As System.EventArgs)
 
     End Sub
     Private Sub ChooseColor(ByVal d As System.Object, ByVal e As System.EventArgs)
-        ColorPickerDialog.ShowDialog()
+        FillColorDialog.ShowDialog()
         AutoRefreshTimer.Enabled = True
     End Sub
 
 
     Private Sub SaveFileName(ByVal d As System.Object, ByVal e As System.EventArgs)
-        _captionTexts(panel, _currentPage2, 1) = SourcePathBox.Text
+        _captionTexts(panel, _currentPage2, 1) = BackgroundPathTextBox.Text
         _hasLoadedImage = False
         AutoRefreshTimer.Enabled = True
     End Sub
     Private Sub OnTertiaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs)
-        _boolGrid22(panel, _currentPage2, 1) = TertiaryOption.Checked
-        If TertiaryOption.Checked = True Then
-            SourcePathBox.Enabled = False
-            SecondaryInput.Enabled = False
-            PrimaryBrowseButton.Enabled = False
+        _boolGrid22(panel, _currentPage2, 1) = BackgroundRadio3.Checked
+        If BackgroundRadio3.Checked = True Then
+            BackgroundPathTextBox.Enabled = False
+            BackgroundColorGroupBox.Enabled = False
+            BackgroundBrowseButton.Enabled = False
             _hasLoadedImage = False
-            TextInputBox.Enabled = True
+            BackgroundComboBox.Enabled = True
             AutoRefreshTimer.Enabled = True
         End If
     End Sub
 
     Private Sub ResetPageBitmap(ByVal d As System.Object, ByVal e As System.EventArgs)
         _fileIndex = 0
-        _fieldTexts(panel, _currentPage2, 1) = TextInputBox.Text
-        If TextInputBox.Text = SettingKeys.bem("") Then
+        _fieldTexts(panel, _currentPage2, 1) = BackgroundComboBox.Text
+        If BackgroundComboBox.Text = SettingKeys.bem("") Then
             _canvasBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
             _bitmapSlots(1) = _canvasBitmap
         End If
@@ -483,7 +483,7 @@ NodeDone:
                                 If _blockHigh < 1 Then
                                     _blockHigh = _blockHigh + 1
                                 Else
-                                    SendTimer.Enabled = False
+                                    AutoTimer.Enabled = False
                                 End If
                             End If
                         End If
@@ -537,7 +537,7 @@ NodeDone:
                     Next
                     _udpClient.Client.Send(_packet)
                 Else
-                    _udpClient.Connect(DeviceAddressBox.Text, 1200)
+                    _udpClient.Connect(PortListBox.Text, 1200)
                 End If
             Else
                 _isCancelled = True

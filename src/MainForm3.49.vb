@@ -165,7 +165,7 @@ Partial Public NotInheritable Class MainForm3
             If drawMonthOn Then
                 ' There are twelve month frames, so the padding is 12 × 4096 = 49152 bytes.
                 For monthIndex As Integer = 1 To 12
-                    RenderMonthName(monthIndex, True)
+                    RenderTwoDigitBitmap(monthIndex, True)
                     DispatchPanelAction()
                 Next
             Else
@@ -189,7 +189,7 @@ Partial Public NotInheritable Class MainForm3
             drawMonthOff = True
             If drawMonthOff Then
                 For monthIndex2 As Integer = 1 To 12
-                    RenderMonthName(monthIndex2, False)
+                    RenderTwoDigitBitmap(monthIndex2, False)
                     DispatchPanelAction()
                 Next
             Else
@@ -215,7 +215,7 @@ Partial Public NotInheritable Class MainForm3
                 ' Two-digit years 0 to 99 give 100 frames, so the padding is 100 × 4096 = 409600
                 ' bytes.
                 For yearIndex As Integer = 0 To 99
-                    RenderYear(yearIndex, True)
+                    RenderYearBitmap(yearIndex, True)
                     DispatchPanelAction()
                 Next
             Else
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class MainForm3
             If drawYearLong Then
                 ' Four-digit years 1378 to 1477 inclusive give 100 frames.
                 For yearIndex2 As Integer = 1378 To 1477
-                    RenderYear(yearIndex2, False)
+                    RenderYearBitmap(yearIndex2, False)
                     DispatchPanelAction()
                 Next
             Else
@@ -260,10 +260,10 @@ Partial Public NotInheritable Class MainForm3
             ' Weekdays 1 to 6 are written first and 0 last, giving seven frames with 0 in the
             ' final slot.
             For weekdayIndex As Integer = 1 To 6
-                RenderWeekday(weekdayIndex)
+                RenderWeekdayBitmap(weekdayIndex)
                 DispatchPanelAction()
             Next
-            RenderWeekday(0)
+            RenderWeekdayBitmap(0)
             DispatchPanelAction()
         End If
 
@@ -277,7 +277,7 @@ Partial Public NotInheritable Class MainForm3
                 For temperatureIndex As Integer = 0 To 99
                     ' Index 0 to 99 maps to temperatures -10 to 89. For example, index 0 draws -10
                     ' and index 99 draws 89.
-                    RenderTemperature(temperatureIndex - 10)
+                    RenderSignedBitmap(temperatureIndex - 10)
                     DispatchPanelAction()
                 Next
             Else
@@ -307,8 +307,8 @@ Partial Public NotInheritable Class MainForm3
             End If
             BackupCheck.Checked = withluaautogen
             ' Once frameTimer is disabled it raises no further ticks, and idleTimer takes over.
-            frameTimer.Enabled = False
-            idleTimer.Enabled = True
+            EffectTimer1.Enabled = False
+            WaitTimer.Enabled = True
         End If
 
         ' The counter is incremented after all the checks, so each tick runs exactly one group.
@@ -318,7 +318,7 @@ Partial Public NotInheritable Class MainForm3
     Private Sub nazhetp(ByVal d As System.Object, ByVal e As System.EventArgs)
         ' Stores the checkbox state for the current panel, page and slot. The selection fields
         ' must already point at the intended cell.
-        _boolGrid11(panel, _currentPage2, _selectedSlot) = slotCheck.Checked
+        _boolGrid11(panel, _currentPage2, _selectedSlot) = InvertCheckBox.Checked
         ' RefreshTimer2 is enabled only while this form is enabled.
         RefreshTimer2.Enabled = Me.Enabled
     End Sub
@@ -330,7 +330,7 @@ Partial Public NotInheritable Class MainForm3
     Private Sub nazhefx(ByVal d As System.Object, ByVal e As System.EventArgs)
         ' Writes the checkbox state to _activeFlags at the current panel, page and slot, replacing
         ' any earlier value there.
-        If checkverifiedkey.Checked Then
+        If LoopCheckBox.Checked Then
             _activeFlags(panel, _currentPage2, _selectedSlot) = True
         Else
             _activeFlags(panel, _currentPage2, _selectedSlot) = False

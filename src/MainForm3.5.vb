@@ -7,14 +7,14 @@ Partial Public NotInheritable Class MainForm3
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents NumericUpDown2 As System.Windows.Forms.NumericUpDown
 
-    Private Sub SaveButton_Click(ByVal s As Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+    Private Sub SaveButton_Click(ByVal s As Object, ByVal e As System.EventArgs) Handles ToolbarButton.Click
         Dim g, i As Boolean
         Dim l As Integer
         Dim z As Boolean
         If _floatRowValues(panel) > 60 Then
-            ApplyLargeLayout()
+            ApplyHighTolerance()
         Else
-            ApplySmallLayout()
+            ApplyLowTolerance()
         End If
         For _frameIndex = 1 To 10
             _matchCounts(_frameIndex) = 0
@@ -22,7 +22,7 @@ Partial Public NotInheritable Class MainForm3
         Next
         _frameTotal = 0
         ComputeMatchCounts()
-        HoverTimer.Enabled = False
+        AnimationTimer.Enabled = False
         _currentMark = _frameTotal
         _frameIndex2 = 1
         _currentStep = 1
@@ -131,7 +131,7 @@ Partial Public NotInheritable Class MainForm3
             ExportDialog.Filter = SettingKeys.Decode("")
             ExportDialog.FileName = SettingKeys.Decode("OMX" & ChrW(&H11) & "SZ[L")
             If ExportDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                HoverTimer.Enabled = False
+                AnimationTimer.Enabled = False
                 Dim i1 As String
                 Dim trr As Int16
                 i1 = ExportDialog.FileName
@@ -140,7 +140,7 @@ Partial Public NotInheritable Class MainForm3
                     Do While trr > 1 And i1(trr) <> SettingKeys.Decode("c")
                         trr = trr - 1
                     Loop
-                    UpdateView()
+                    RefreshLayout()
                     Try
                         Do While True
                             ContentTree.Nodes.RemoveAt(0)
@@ -248,16 +248,16 @@ Partial Public NotInheritable Class MainForm3
                             ContentTree.Nodes.Add(node)
 
                             _boolRowFlags(z) = True
-                            TreePanel.Visible = True
+                            EffectGroupBox.Visible = True
                             PreviewGroupBox.Visible = False
                             BottomPanel.Visible = False
-                            PropertiesPanel.Visible = False
-                            InfoButton.Enabled = True
+                            TransferGroupBox.Visible = False
+                            InfoMenuItem.Enabled = True
 
                             If _floatRowValues(panel) > 60 Then
-                                ApplyLargeLayout()
+                                ApplyHighTolerance()
                             Else
-                                ApplySmallLayout()
+                                ApplyLowTolerance()
 
                             End If
                             Try
@@ -273,7 +273,7 @@ Partial Public NotInheritable Class MainForm3
 
                             SaveCurrentSheet()
                             LoadTileState()
-                            UpdateView()
+                            RefreshLayout()
                             Try
                                 ContentTree.Select()
                                 ContentTree.SelectedNode = ContentTree.Nodes(panel - 1).Nodes(_currentPage2 - 1).Nodes(_selectedSlot - 1)
@@ -300,15 +300,15 @@ Partial Public NotInheritable Class MainForm3
     End Sub
 
     Private Sub BrowseMedia_Click(ByVal s As System.Object, ByVal e As System.EventArgs)
-        OpenMediaDialog.Filter = SettingKeys.Decode("LHY" & ChrW(&H1F) & "YVSZLC" & ChrW(&H15) & ChrW(&H11) & "LHY")
-        If OpenMediaDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            _filePaths(panel) = OpenMediaDialog.FileName
+        FontFileDialog.Filter = SettingKeys.Decode("LHY" & ChrW(&H1F) & "YVSZLC" & ChrW(&H15) & ChrW(&H11) & "LHY")
+        If FontFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            _filePaths(panel) = FontFileDialog.FileName
         End If
     End Sub
 
     Private Sub ResumeHover(ByVal s As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        If PlaybackTimer.Enabled = False Then
-            HoverTimer.Enabled = True
+        If DelayTimer.Enabled = False Then
+            AnimationTimer.Enabled = True
 
         End If
     End Sub
@@ -321,7 +321,7 @@ Partial Public NotInheritable Class MainForm3
     End Sub
 
     Private Sub ResetCoordinates(ByVal s As System.Object, ByVal e As System.EventArgs)
-        CoordinateLabel.Text = "x="
+        StatusTextLabel.Text = "x="
     End Sub
 
     Private Sub MainPreview_MouseDoubleClick(ByVal s As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MainPreview.MouseDoubleClick
@@ -333,7 +333,7 @@ Partial Public NotInheritable Class MainForm3
     End Sub
 
     Private Sub MainPreview_MouseDown(ByVal sender As Object, ByVal u As System.Windows.Forms.MouseEventArgs) Handles MainPreview.MouseDown
-        HoverTimer.Enabled = False
+        AnimationTimer.Enabled = False
         Me.ContentPanel.Controls.Add(Me.ThumbnailFour)
         Me.ContentPanel.Controls.Add(Me.ThumbnailFive)
         Me.ContentPanel.Controls.Add(Me.ThumbnailSix)

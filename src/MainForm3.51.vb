@@ -87,7 +87,7 @@ Partial Public NotInheritable Class MainForm3
         _boardLocked = False
     End Sub
 
-    Private Sub ShowDefaultTitle(ByVal d As Object, ByVal e As System.EventArgs) Handles TitleTimer.Tick
+    Private Sub ShowDefaultTitle(ByVal d As Object, ByVal e As System.EventArgs)
         _selectedSlot = 1
         Text = _matchCounts(2)
     End Sub
@@ -105,11 +105,11 @@ Partial Public NotInheritable Class MainForm3
             Next
             System.Runtime.InteropServices.Marshal.Copy(rgbValues, 0, ptr, bytes) : _sourceBitmap.UnlockBits(bitmapData) : PointerPictureBox.Image = _sourceBitmap
         Else
-            DelayTimer.Enabled = False : ToolsMenu.Enabled = True : OpenToolButton.Enabled = True : SaveToolButton.Enabled = True : AddPageButton.Enabled = True : RemovePageButton.Enabled = True : ToolbarButton.Enabled = True : CopyPageButton.Enabled = True : FooterPanel.Enabled = True : MainSplitter.Enabled = True : SideSplitter.Enabled = True : _pageState = 0 : For index As Integer = 1 To 10 : _flagTable(index) = 1 : Next : ShowVisiblePieces() : FooterPanel.Enabled = True : NavigationPanel.Enabled = True : ToolsMenu.Enabled = True : _currentStep = 1 : ModeLabel.Text = Chr(31) : LoadSlotImages() : RefreshPanel()
+            DelayTimer.Enabled = False : TopMenuStrip.Enabled = True : OpenToolButton.Enabled = True : SaveToolButton.Enabled = True : NewToolButton.Enabled = True : DeleteToolButton.Enabled = True : ToolbarButton.Enabled = True : SendToolButton.Enabled = True : FooterPanel.Enabled = True : MainSplitter.Enabled = True : SideSplitter.Enabled = True : _pageState = 0 : For index As Integer = 1 To 10 : _flagTable(index) = 1 : Next : ShowVisiblePieces() : FooterPanel.Enabled = True : TreeGroupBox.Enabled = True : TopMenuStrip.Enabled = True : _currentStep = 1 : StatusTextLabel.Text = Chr(31) : LoadSlotImages() : RefreshPanel()
         End If
     End Sub
 
-    Private Sub TogglePlayback(ByVal d As Object, ByVal e As System.EventArgs) Handles PlayButton.Click
+    Private Sub TogglePlayback(ByVal d As Object, ByVal e As System.EventArgs) Handles PlayToolButton.Click
         If _cellLabels(panel, _currentPage2, 1) = "9" Then
             DelayTimer.Interval = 16
         End If
@@ -158,16 +158,16 @@ Partial Public NotInheritable Class MainForm3
         End If
 
         If DelayTimer.Enabled = False Then
-            Dim ng As Boolean
+            Dim PeriodCheck3 As Boolean
             Dim sw As Boolean
 
-            ToolsMenu.Enabled = False
+            TopMenuStrip.Enabled = False
             OpenToolButton.Enabled = False
             SaveToolButton.Enabled = False
-            AddPageButton.Enabled = False
-            RemovePageButton.Enabled = False
+            NewToolButton.Enabled = False
+            DeleteToolButton.Enabled = False
             ToolbarButton.Enabled = False
-            CopyPageButton.Enabled = False
+            SendToolButton.Enabled = False
             FooterPanel.Enabled = False
             MainSplitter.Enabled = False
             SideSplitter.Enabled = False
@@ -175,7 +175,7 @@ Partial Public NotInheritable Class MainForm3
             _frameTotal = 0
 
             ComputeMatchCounts()
-            NavigationPanel.Enabled = False
+            TreeGroupBox.Enabled = False
 
             _currentMark = 1
             _currentMark = _frameTotal
@@ -211,11 +211,11 @@ Partial Public NotInheritable Class MainForm3
                 End If
             Next
             For _frameIndex = 1 To 10
-                If _cellKinds(panel, _currentPage2, _frameIndex) = 1 Then ng = True
+                If _cellKinds(panel, _currentPage2, _frameIndex) = 1 Then PeriodCheck3 = True
             Next
             _autoFill = False
             If sw = False Then
-                If ng = True Then
+                If PeriodCheck3 = True Then
                     _frameTotal = WidthSpin.Value * _intervalLevel * 2
                 Else
                     If _frameCount > 1 Then
@@ -230,13 +230,13 @@ Partial Public NotInheritable Class MainForm3
             _currentMark = _frameTotal
             DelayTimer.Enabled = True
         Else
-            ToolsMenu.Enabled = True
+            TopMenuStrip.Enabled = True
             OpenToolButton.Enabled = True
             SaveToolButton.Enabled = True
-            AddPageButton.Enabled = True
-            RemovePageButton.Enabled = True
+            NewToolButton.Enabled = True
+            DeleteToolButton.Enabled = True
             ToolbarButton.Enabled = True
-            CopyPageButton.Enabled = True
+            SendToolButton.Enabled = True
             FooterPanel.Enabled = True
             MainSplitter.Enabled = True
             SideSplitter.Enabled = True
@@ -245,11 +245,11 @@ Partial Public NotInheritable Class MainForm3
             For index As Integer = 1 To 10 : _flagTable(index) = 1 : Next
             ShowVisiblePieces()
             FooterPanel.Enabled = True
-            NavigationPanel.Enabled = True
+            TreeGroupBox.Enabled = True
             DelayTimer.Enabled = False
-            ToolsMenu.Enabled = True
+            TopMenuStrip.Enabled = True
             Enabled = True
-            ModeLabel.Text = Chr(31)
+            StatusTextLabel.Text = Chr(31)
             LoadSlotImages()
             RefreshPanel()
         End If
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class MainForm3
             WalkNodes(e)
         Next
     End Sub
-    Private Sub LoadProjectFile(ByVal d As Object, ByVal e As System.EventArgs) Handles LoadButton.Click
+    Private Sub LoadProjectFile(ByVal d As Object, ByVal e As System.EventArgs) Handles NewMenuItem.Click
         Dim loaded As Boolean
         Dim skn As String
         Dim skne As String
@@ -281,7 +281,7 @@ Partial Public NotInheritable Class MainForm3
             ExportDialog.FileName = Chr(0)
 
             If ExportDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                NavigationPanel.Enabled = False
+                TreeGroupBox.Enabled = False
 
 
                 Dim path = ExportDialog.FileName
@@ -418,11 +418,11 @@ Partial Public NotInheritable Class MainForm3
 
                 _boolRowFlags(slot) = True
 
-                EditorPanel.Visible = True
+                EffectGroupBox.Visible = True
                 PreviewGroupBox.Visible = False
-                OptionsGroup.Visible = False
-                PropertiesGroup.Visible = False
-                EditMenu.Enabled = True
+                TransferGroupBox.Visible = False
+                ListPageGroupBox.Visible = False
+                ProjectMenuItem.Enabled = True
                 _selectedSlot = 1
                 _activePanelAlt = 1
                 _currentPage2 = 1
@@ -446,11 +446,11 @@ Partial Public NotInheritable Class MainForm3
             _cellHeights3(_frameIndex) = _bottomEdge(panel, _currentPage2, _frameIndex) - _originY(panel, _currentPage2, _frameIndex)
         Next
         RefreshLayout()
-        EditorPanel.Visible = True
+        EffectGroupBox.Visible = True
         PreviewGroupBox.Visible = False
-        OptionsGroup.Visible = False
-        PropertiesGroup.Visible = False
-        EditMenu.Enabled = True
+        TransferGroupBox.Visible = False
+        ListPageGroupBox.Visible = False
+        ProjectMenuItem.Enabled = True
         WindowsApplication1.Settings1.Default.colort = _colorTones(panel)
         WindowsApplication1.Settings1.Default.majox = _scaleX(panel)
         WindowsApplication1.Settings1.Default.majoy = _scaleY(panel)
@@ -461,14 +461,14 @@ Partial Public NotInheritable Class MainForm3
         _lastGroup2 = _currentPage2
     End Sub
 
-    Private Sub DeleteSheet(ByVal d As Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
-        Dim ng As Boolean
+    Private Sub DeleteSheet(ByVal d As Object, ByVal e As System.EventArgs) Handles HelpMenuItem2.Click
+        Dim PeriodCheck3 As Boolean
         For _frameIndex = 1 To 10
             If _cellKinds(panel, _currentPage2, _frameIndex) > 0 Then
-                ng = True
+                PeriodCheck3 = True
             End If
         Next
-        If ng = True Then
+        If PeriodCheck3 = True Then
             If MessageBox.Show(Chr(161), Chr(162), MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.OK Then
 
                 If _currentPage2 > 0 Then
@@ -523,7 +523,7 @@ Partial Public NotInheritable Class MainForm3
         BuildNodeIndexes()
     End Sub
 
-    Private Sub ExitButtonClick(ByVal d As Object, ByVal e As System.EventArgs) Handles ExitButton.Click
+    Private Sub ExitButtonClick(ByVal d As Object, ByVal e As System.EventArgs) Handles EditMenuItem.Click
         SaveState()
         Close()
     End Sub

@@ -335,10 +335,10 @@ Partial Public NotInheritable Class MainForm3
 
             RefreshLayout()
 
-            EditorGroupBox.Visible = True
+            EffectGroupBox.Visible = True
             PreviewGroupBox.Visible = False
-            SlidePreview.Visible = False
-            MediaPreview.Visible = False
+            TransferGroupBox.Visible = False
+            ListPageGroupBox.Visible = False
 
 
 
@@ -364,7 +364,7 @@ Partial Public NotInheritable Class MainForm3
                                 MessageBoxDefaultButton.Button1)
         Else
 
-            EditTimer.Enabled = True
+            EffectTimer3.Enabled = True
             PrepareCellTable()
 
             ThemeComboBox.Text = ChrW(Keys.S) & ChrW(Keys.S) & ChrW(Keys.S) & ChrW(Keys.S)
@@ -372,10 +372,10 @@ Partial Public NotInheritable Class MainForm3
 
             RefreshLayout()
 
-            EditorGroupBox.Visible = True
+            EffectGroupBox.Visible = True
             PreviewGroupBox.Visible = False
-            SlidePreview.Visible = False
-            MediaPreview.Visible = False
+            TransferGroupBox.Visible = False
+            ListPageGroupBox.Visible = False
         End If
 
 

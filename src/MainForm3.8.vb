@@ -43,7 +43,7 @@ Partial Public NotInheritable Class MainForm3
     Private Sub RenderPalette(ByVal d As Object, ByVal e As System.EventArgs)
 
         ' Select the color for brush to panel pallete
-        BrushColorDialog.Color = WindowsApplication1.Settings1.Default.color1
+        LineColorDialog.Color = WindowsApplication1.Settings1.Default.color1
 
         ' Save the color as backup - PENCIL
         _cellFlagsA(_selectedSlot) = WindowsApplication1.Settings1.Default.color1.R
@@ -53,16 +53,16 @@ Partial Public NotInheritable Class MainForm3
         _blueLevels(_selectedSlot) = WindowsApplication1.Settings1.Default.color1.B
 
         ' Set the background of [PC Selected]
-        SelectedColorDialog.Color = Color.Black
+        ShadowColorDialog.Color = Color.Black
 
         ' Indicatior for Single Color
-        SingleColorDialog.Color = WindowsApplication1.Settings1.Default.color1
+        TextColorDialog.Color = WindowsApplication1.Settings1.Default.color1
 
         ' Set the color for panel on canvase and also main panel.
-        PanelColorDialog.Color = WindowsApplication1.Settings1.Default.color1
+        EffectColorDialog.Color = WindowsApplication1.Settings1.Default.color1
 
         ' Logo#3 transparent
-        LogoColorDialog.Color = Color.Black
+        PreviewColorDialog.Color = Color.Black
 
         ' To save changes
         _colorPalette(_selectedSlot) = Color.Black
@@ -104,7 +104,7 @@ Partial Public NotInheritable Class MainForm3
                         Next
                     Next
 
-                    GradientTimer.Enabled = True
+                    EffectTimer2.Enabled = True
 
                 Else
                     
@@ -118,7 +118,7 @@ Partial Public NotInheritable Class MainForm3
                         Next
                     Next
 
-                    GradientTimer.Enabled = False
+                    EffectTimer2.Enabled = False
 
                 End If
             Else
@@ -133,7 +133,7 @@ Partial Public NotInheritable Class MainForm3
                         Next
                     Next
 
-                    GradientTimer.Enabled = True
+                    EffectTimer2.Enabled = True
 
                 Else
                     
@@ -145,12 +145,12 @@ Partial Public NotInheritable Class MainForm3
                         Next
                     Next
 
-                    GradientTimer.Enabled = False
+                    EffectTimer2.Enabled = False
 
                 End If
             End If
-            PaletteBox.Image = db
-            PaletteMirrorBox.Image = db
+            BackColorBox.Image = db
+            BackgroundColorBox.Image = db
         End If
 
         ' Sharpe Color  '
@@ -214,7 +214,7 @@ Partial Public NotInheritable Class MainForm3
                     Next
                 Next
 
-                GradientTimer.Enabled = True
+                EffectTimer2.Enabled = True
             Else
                 
                 Dim y, x As Short
@@ -241,10 +241,10 @@ Partial Public NotInheritable Class MainForm3
                     Next
                 Next
 
-                GradientTimer.Enabled = False
+                EffectTimer2.Enabled = False
             End If
-            PaletteBox.Image = db
-            PaletteMirrorBox.Image = db
+            BackColorBox.Image = db
+            BackgroundColorBox.Image = db
         End If
 
         ' 3D FX
@@ -302,10 +302,10 @@ Partial Public NotInheritable Class MainForm3
                     Next
                 Next
 
-                PaletteBox.Image = db
-                PaletteMirrorBox.Image = db
+                BackColorBox.Image = db
+                BackgroundColorBox.Image = db
 
-                GradientTimer.Enabled = True
+                EffectTimer2.Enabled = True
 
 
             Else
@@ -366,11 +366,11 @@ Partial Public NotInheritable Class MainForm3
                     Next
                 Next
 
-                GradientTimer.Enabled = False
+                EffectTimer2.Enabled = False
 
             End If
-            PaletteBox.Image = db
-            PaletteMirrorBox.Image = db
+            BackColorBox.Image = db
+            BackgroundColorBox.Image = db
         End If
 
         ''''''''''''''''''''
@@ -414,10 +414,10 @@ Partial Public NotInheritable Class MainForm3
                 Next
             Next
 
-            PaletteBox.Image = db
-            PaletteMirrorBox.Image = db
+            BackColorBox.Image = db
+            BackgroundColorBox.Image = db
 
-            GradientTimer.Enabled = True
+            EffectTimer2.Enabled = True
 
         End If
 
@@ -596,12 +596,12 @@ Partial Public NotInheritable Class MainForm3
 
         ' PaletteBox.Image is filled by RenderPalette only for background types 0 to 3, so that
         ' must have run for the current panel before the preview can be clicked.
-        db = PaletteBox.Image
+        db = BackColorBox.Image
         ' The mouse position is used directly as an image pixel, so this holds only while
         ' PaletteBox shows its 192 by 24 image unscaled from the top-left corner. A point outside
         ' that area makes GetPixel throw, and a box with no image fails on Nothing.
         Dim picked As Color = db.GetPixel(e.X, e.Y)
-        PanelColorDialog.Color = picked
+        EffectColorDialog.Color = picked
         AutoRefreshTimer.Enabled = True 'To be easily change while MouseDown
 
         ' Do not enable recording while the changes apply when choosing a template
@@ -646,7 +646,7 @@ Partial Public NotInheritable Class MainForm3
     Private Sub PickCustomColor(ByVal d As Object, ByVal e As System.EventArgs)
        
         ' Show the colorDialog for main panel and other which is on canvase.
-        PanelColorDialog.ShowDialog()
+        EffectColorDialog.ShowDialog()
         ' The timer is enabled whatever the dialog returns, Cancel included.
         AutoRefreshTimer.Enabled = True
 
@@ -669,7 +669,7 @@ Partial Public NotInheritable Class MainForm3
     Private Sub PickSecondaryColor(ByVal d As Object, ByVal e As System.EventArgs)
 
         ' Show the colorDialog for main panel and other which is on canvase.
-        SingleColorDialog.ShowDialog()
+        TextColorDialog.ShowDialog()
 
     End Sub
 

@@ -687,8 +687,8 @@ Partial Public NotInheritable Class MainForm3
             _gridShortsM(_selectedSlot) = 0
             WaitTimer.Enabled = False
             FooterPanel.Enabled = True
-            ToolPanel.Enabled = True
-            MenuPanel.Enabled = True
+            MainToolStrip.Enabled = True
+            TopMenuStrip.Enabled = True
             If _closeAfterExport = True Then
                 CenterToScreen()
                 ' Sleep blocks the UI thread for 500 ms before Close, and no window messages

@@ -1357,6 +1357,8 @@ Partial Class MainForm3
         'IconList
         '
         Me.IconList.ImageStream = CType(resources.GetObject(SettingKeys.bem("")), System.Windows.Forms.ImageListStreamer)
+        ' The icon art is not in the resources: four blank icons stand for it.
+        Me.IconList.Images.AddRange(New System.Drawing.Image() {New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16), New System.Drawing.Bitmap(16, 16)})
         Me.IconList.TransparentColor = System.Drawing.Color.Transparent
         Me.IconList.Images.SetKeyName(0, SettingKeys.bem("" & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(10) & Global.Microsoft.VisualBasic.ChrW(17) & "V\P"))
         Me.IconList.Images.SetKeyName(1, SettingKeys.bem("" & Global.Microsoft.VisualBasic.ChrW(11) & Global.Microsoft.VisualBasic.ChrW(17) & "V\P"))

@@ -204,7 +204,6 @@ Partial Public NotInheritable Class MainForm3
     Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
     Friend WithEvents NumericUpDown1300 As System.Windows.Forms.NumericUpDown
     Friend WithEvents GroupBox16 As System.Windows.Forms.GroupBox
-    Friend WithEvents _infoLabel As System.Windows.Forms.Label
     Friend WithEvents Label27 As System.Windows.Forms.Label
     Friend WithEvents NumericUpDown500 As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label900 As System.Windows.Forms.Label
@@ -348,7 +347,6 @@ Partial Public NotInheritable Class MainForm3
     Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
     Friend WithEvents GroupBox25 As System.Windows.Forms.GroupBox
     Friend WithEvents GroupBox26 As System.Windows.Forms.GroupBox
-    Friend WithEvents _numericUpDown2 As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label42 As System.Windows.Forms.Label
     Friend WithEvents NumericUpDown5 As System.Windows.Forms.NumericUpDown
     Friend WithEvents Label41 As System.Windows.Forms.Label

@@ -1,0 +1,114 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.Serialization.Formatters.Binary
+
+Partial Public NotInheritable Class MainForm3
+    Inherits System.Windows.Forms.Form
+
+    Private _customDrawEnabled As Boolean
+    Private _isMouseDown As Boolean
+    Private _lastPageIndex As Integer
+    Private _closeAfterExport As Boolean
+    ''' <summary>The project that fv read, applied to the arrays by Reposition.</summary>
+    Private _pendingProject As Dictionary(Of String, Array)
+
+    ''' <summary>
+    ''' The project is the state of the panels, pages and areas: every array of the form whose
+    ''' first index is the panel (or the page) and whose elements are plain values.
+    ''' </summary>
+    Private Function ProjectFields() As List(Of FieldInfo)
+        Dim fields As New List(Of FieldInfo)
+        For Each field As FieldInfo In GetType(MainForm3).GetFields(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            If field.FieldType.IsArray Then
+                Dim elementType As Type = field.FieldType.GetElementType()
+                If elementType.IsPrimitive OrElse elementType.IsEnum OrElse elementType Is GetType(String) OrElse elementType Is GetType(Color) Then
+                    Dim values As Array = CType(field.GetValue(Me), Array)
+                    If values IsNot Nothing AndAlso values.GetLength(0) = 51 Then fields.Add(field)
+                End If
+            End If
+        Next
+        Return fields
+    End Function
+
+    ''' <summary>Writes the project to work &amp; nameled.</summary>
+    Public Sub SaveState()
+        If work = "" Or WindowsApplication1.Settings1.Default.nameled = "" Then Exit Sub
+        Dim project As New Dictionary(Of String, Array)
+        For Each field As FieldInfo In ProjectFields()
+            project(field.Name) = CType(field.GetValue(Me), Array)
+        Next
+        Using stream As New FileStream(work & WindowsApplication1.Settings1.Default.nameled, FileMode.Create)
+            Call New BinaryFormatter().Serialize(stream, project)
+        End Using
+    End Sub
+
+    Private Sub SaveOnClose()
+        SaveState()
+    End Sub
+
+    ''' <summary>Reads the project file that ImportDialog chose; Reposition applies it.</summary>
+    Private Sub fv()
+        _pendingProject = Nothing
+        If File.Exists(ImportDialog.FileName) Then
+            Using stream As New FileStream(ImportDialog.FileName, FileMode.Open, FileAccess.Read)
+                _pendingProject = CType(New BinaryFormatter().Deserialize(stream), Dictionary(Of String, Array))
+            End Using
+        End If
+    End Sub
+
+    ''' <summary>Applies a project that was read, then rebuilds the tree and the canvas from the arrays.</summary>
+    Private Sub Reposition()
+        If _pendingProject IsNot Nothing Then
+            For Each field As FieldInfo In ProjectFields()
+                If _pendingProject.ContainsKey(field.Name) Then
+                    Dim values As Array = CType(field.GetValue(Me), Array)
+                    If _pendingProject(field.Name).Length = values.Length Then Array.Copy(_pendingProject(field.Name), values, values.Length)
+                End If
+            Next
+            _pendingProject = Nothing
+            panel = 1
+            Do While panel < 50 And Not _boolRowFlags(panel)
+                panel += 1
+            Loop
+            If Not _boolRowFlags(panel) Then panel = 1
+            _currentPage2 = 1
+            _selectedSlot = 1
+        End If
+        Try
+            Do While True
+                ContentTree.Nodes.RemoveAt(0)
+            Loop
+        Catch ex As Exception
+        End Try
+        BuildNodeIndexes()
+        BuildTreeNodes()
+        If _boolRowFlags(panel) Then
+            SaveCurrentSheet()
+            ContentTree.ExpandAll()
+        End If
+        EffectGroupBox.Visible = True
+        PreviewGroupBox.Visible = False
+        ListPageGroupBox.Visible = False
+        TransferGroupBox.Visible = False
+    End Sub
+
+    ''' <summary>Refreshes the editor of the selected area: a clock/date area is redrawn with its settings.</summary>
+    Private Sub RefreshEditorView()
+        If _cellKinds(panel, _currentPage2, _selectedSlot) = 2 And PreviewGroupBox.Visible Then RefreshPanel()
+    End Sub
+
+    ''' <summary>Renders the clock/date area _selectedSlot into _previewTile, keeping the page's pixels.</summary>
+    Private Sub RenderFrame2()
+        Dim pagePixels As Byte() = CType(_primaryData.Clone(), Byte())
+        RefreshPanel()
+        _previewTile = _sourceBitmap
+        Array.Copy(pagePixels, _primaryData, pagePixels.Length)
+    End Sub
+
+    ' The first commit calls these by the panel's Tolerance (above or below 60) and gives no body.
+    Private Sub ApplyHighTolerance()
+    End Sub
+
+    Private Sub ApplyLowTolerance()
+    End Sub
+End Class
