@@ -2,9 +2,13 @@ Partial Public NotInheritable Class MainForm3
 	Inherits System.Windows.Forms.Form
 
 
-	Private Sub OnBrowseClick(ByVal d As Object, ByVal e As EventArgs)
+	Private Sub OnBrowseClick(ByVal d As Object, ByVal e As EventArgs) Handles SelectButton.Click
 		SendGroupBox.Enabled = False
-		ScanDialog.Filter = "Your"
+		Try
+		    ScanDialog.Filter = "Your"
+		Catch ex As ArgumentException
+		    ' The hidden filter is no filter string here: the dialog then lists every file.
+		End Try
 		If (ScanDialog.ShowDialog = DialogResult.OK) Then
 			_channelId = 0
 			_fileName = ScanDialog.FileName
@@ -82,7 +86,7 @@ Partial Public NotInheritable Class MainForm3
 					End If
 				End If
 			End If
-			If _channelId = 0 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1) Else SendGroupBox.Enabled = True
+			If _channelId = 0 Then MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1) Else SendGroupBox.Enabled = True : OpenTransferFile()
 		End If
 		_phase = 0
 	End Sub
@@ -93,8 +97,8 @@ Partial Public NotInheritable Class MainForm3
 	Private Sub OnCancelClick(ByVal d As Object, ByVal e As EventArgs)
 	End Sub
 
-	Private Sub OnSaveLevelClick(ByVal d As Object, ByVal e As EventArgs)
-		If StatusTextLabel.Text = "" Then
+	Private Sub OnSaveLevelClick(ByVal d As Object, ByVal e As EventArgs) Handles SetButton.Click
+		If WaitLabel.Text = "" Then
 			Dim zz As Byte = _buffer(_frameShorts(_currentIndex) + 5)
 			If _boolRowValuesB(panel) Then zz = zz Or 128 Else zz = zz And (127)
 			If _boolRowValuesC(panel) Then zz = zz Or 64 Else zz = zz And (191)

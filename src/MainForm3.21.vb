@@ -459,7 +459,11 @@ Partial Public NotInheritable Class MainForm3
             WindowsApplication1.Settings1.Default.ProgramType = _lastGroup(panel)
             WindowsApplication1.Settings1.Default.colort = _colorTones(panel)
             WindowsApplication1.Settings1.Default.panel = panel
-            FontFileDialog.Filter = SettingKeys.bem("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
+            Try
+                FontFileDialog.Filter = SettingKeys.bem("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
+            Catch ex As ArgumentException
+                ' The hidden filter is no filter string here: the dialog then lists every file.
+            End Try
             If FontFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 _filePaths(panel) = FontFileDialog.FileName
                 WindowsApplication1.Settings1.Default.FileName = FontFileDialog.FileName

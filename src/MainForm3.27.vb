@@ -125,7 +125,7 @@ Partial Public Class MainForm3
         End If
     End Sub
 
-    Private Sub OnSaveSettingsClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSaveSettingsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AddButton.Click
         If _cellKinds(panel, _currentPage2, _selectedSlot) = 1 Then
             RefreshTimer.Enabled = True
             _animWidths(panel) = _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot)

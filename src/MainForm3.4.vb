@@ -616,7 +616,11 @@ Partial Public NotInheritable Class MainForm3
 
     Private Sub LoadSettingsFromFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
-        ImportDialog.Filter = SettingKeys.bem("wjsm{ahu\smh\s{j\ssbjohq`ld2ms< a]@zXmyBahu\smh\s{j\ssbjohq`ld2ms< xw\@zXmysbhud2ms<ssfbfR@ceaysbhud2ms<c@vBahu@ldx@vBElang`oe@@@@@@@@@@more@@@@@@@@@@@@@@@@@@@@@@kf`@@@@@@@1at`sexzzsr")
+        Try
+            ImportDialog.Filter = SettingKeys.bem("wjsm{ahu\smh\s{j\ssbjohq`ld2ms< a]@zXmyBahu\smh\s{j\ssbjohq`ld2ms< xw\@zXmysbhud2ms<ssfbfR@ceaysbhud2ms<c@vBahu@ldx@vBElang`oe@@@@@@@@@@more@@@@@@@@@@@@@@@@@@@@@@kf`@@@@@@@1at`sexzzsr")
+        Catch ex As ArgumentException
+            ' The hidden filter is no filter string here: the dialog then lists every file.
+        End Try
         If ImportDialog.ShowDialog() = DialogResult.OK Then
             Dim uuu As String
             Dim ad As String

@@ -537,7 +537,7 @@ NodeDone:
                     Next
                     _udpClient.Client.Send(_packet)
                 Else
-                    _udpClient.Connect(PortListBox.Text, 1200)
+                    _udpClient.Connect(_deviceAddress, 1200)
                 End If
             Else
                 _isCancelled = True
@@ -545,7 +545,8 @@ NodeDone:
             End If
         Next
     End Sub
-    Private Sub UpdateProgress(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub UpdateProgress(ByVal d As System.Object, ByVal e As System.EventArgs) Handles AutoTimer.Tick
+        If _transferThread IsNot Nothing AndAlso Not _transferThread.IsAlive Then EndTransfer()
         SendProgress.Value = _bytesSent
         Me.Text = SettingKeys.bem(ChrW(31)) & (_bytesSent / _sourceStream.Length * 100) \ 1 & SettingKeys.bem(ChrW(26))
     End Sub

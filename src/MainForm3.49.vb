@@ -323,7 +323,7 @@ Partial Public NotInheritable Class MainForm3
         RefreshTimer2.Enabled = Me.Enabled
     End Sub
 
-    Private Sub nazhezz(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub nazhezz(ByVal d As System.Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
         DialogHost.occ.refr.Show()
     End Sub
 

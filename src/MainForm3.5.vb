@@ -112,7 +112,7 @@ Partial Public NotInheritable Class MainForm3
         End If
     End Sub
 
-    Private Sub InfoButton_Click(ByVal s As System.Object, ByVal e As System.EventArgs)
+    Private Sub InfoButton_Click(ByVal s As System.Object, ByVal e As System.EventArgs) Handles InfoMenuItem.Click
         DialogHost.Forms.InfoForm.ShowDialog()
     End Sub
 

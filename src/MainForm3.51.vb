@@ -105,7 +105,7 @@ Partial Public NotInheritable Class MainForm3
             Next
             System.Runtime.InteropServices.Marshal.Copy(rgbValues, 0, ptr, bytes) : _sourceBitmap.UnlockBits(bitmapData) : PointerPictureBox.Image = _sourceBitmap
         Else
-            DelayTimer.Enabled = False : TopMenuStrip.Enabled = True : OpenToolButton.Enabled = True : SaveToolButton.Enabled = True : NewToolButton.Enabled = True : DeleteToolButton.Enabled = True : ToolbarButton.Enabled = True : SendToolButton.Enabled = True : FooterPanel.Enabled = True : MainSplitter.Enabled = True : SideSplitter.Enabled = True : _pageState = 0 : For index As Integer = 1 To 10 : _flagTable(index) = 1 : Next : ShowVisiblePieces() : FooterPanel.Enabled = True : TreeGroupBox.Enabled = True : TopMenuStrip.Enabled = True : _currentStep = 1 : StatusTextLabel.Text = Chr(31) : LoadSlotImages() : RefreshPanel()
+            DelayTimer.Enabled = False : TopMenuStrip.Enabled = True : OpenToolButton.Enabled = True : SaveToolButton.Enabled = True : NewToolButton.Enabled = True : DeleteToolButton.Enabled = True : ToolbarButton.Enabled = True : SendToolButton.Enabled = True : FooterPanel.Enabled = True : MainSplitter.Enabled = True : SideSplitter.Enabled = True : _pageState = 0 : For index As Integer = 1 To 10 : _flagTable(index) = 1 : Next : ShowVisiblePieces() : FooterPanel.Enabled = True : TreeGroupBox.Enabled = True : TopMenuStrip.Enabled = True : _currentStep = 1 : WaitLabel.Text = Chr(31) : LoadSlotImages() : RefreshPanel()
         End If
     End Sub
 
@@ -249,7 +249,7 @@ Partial Public NotInheritable Class MainForm3
             DelayTimer.Enabled = False
             TopMenuStrip.Enabled = True
             Enabled = True
-            StatusTextLabel.Text = Chr(31)
+            WaitLabel.Text = Chr(31)
             LoadSlotImages()
             RefreshPanel()
         End If
@@ -277,7 +277,7 @@ Partial Public NotInheritable Class MainForm3
         Dim sknf As String
         SaveState()
         If loaded = False Then
-            ExportDialog.Filter = Chr(0)
+            ExportDialog.Filter = SettingKeys.Decode("")
             ExportDialog.FileName = Chr(0)
 
             If ExportDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then

@@ -90,6 +90,7 @@ Partial Public NotInheritable Class MainForm3
         PreviewGroupBox.Visible = False
         ListPageGroupBox.Visible = False
         TransferGroupBox.Visible = False
+        PollTimer.Enabled = True
     End Sub
 
     ''' <summary>Refreshes the editor of the selected area: a clock/date area is redrawn with its settings.</summary>
