@@ -117,7 +117,7 @@ Partial Public NotInheritable Class MainForm3
     ''' restores the idle controls. Without _useAlternateSource, every tick uses render mode 0 and
     ''' _primaryData. With it, _phase2 selects which buffer is prepared and shown.
     ''' </summary>
-    Private Sub AdvanceFrame(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AdvanceFrame(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WaitTimer.Tick
         ' A new bitmap is built on every tick, sized as cell size × scale. For example, a 32 × 16
         ' cell at scale 2 × 2 gives 64 × 32 pixels, or 6144 bytes. Both factors are Short, so the
         ' product is Short. A result above 32767, such as 200 × 200, throws OverflowException

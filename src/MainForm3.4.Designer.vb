@@ -212,5 +212,4 @@ Partial Public NotInheritable Class MainForm3
     Friend WithEvents InvertCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents TransferGroupBox As System.Windows.Forms.GroupBox
     Friend WithEvents RetryTimer As System.Windows.Forms.Timer
-    Friend WithEvents Font As System.Drawing.Font
 End Class

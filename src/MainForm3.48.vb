@@ -546,9 +546,9 @@ NodeDone:
         Next
     End Sub
     Private Sub UpdateProgress(ByVal d As System.Object, ByVal e As System.EventArgs) Handles AutoTimer.Tick
-        If _transferThread IsNot Nothing AndAlso Not _transferThread.IsAlive Then EndTransfer()
         SendProgress.Value = _bytesSent
         Me.Text = SettingKeys.bem(ChrW(31)) & (_bytesSent / _sourceStream.Length * 100) \ 1 & SettingKeys.bem(ChrW(26))
+        If _transferThread IsNot Nothing AndAlso Not _transferThread.IsAlive Then EndTransfer()
     End Sub
 
 End Class

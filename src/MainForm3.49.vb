@@ -13,7 +13,7 @@ Partial Public NotInheritable Class MainForm3
     ''' _tickCounter from 0 to 11. The order of the groups in the file follows the order of the
     ''' ticks.
     ''' </summary>
-    Private Sub nazheles(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub nazheles(ByVal d As System.Object, ByVal e As System.EventArgs) Handles EffectTimer1.Tick
         Dim drawDigits As Boolean
         Dim drawSuffix As Boolean
         Dim drawFiveMinute As Boolean

@@ -32,6 +32,37 @@ Public Module Driver
         Invoke(target, handler, target, EventArgs.Empty)
     End Sub
 
+    ''' <summary>
+    ''' Answers the next modal windows the code opens (a file dialog, a message box, a form) with
+    ''' the given result, as a user closing them would; the list names what it answered.
+    ''' </summary>
+    Public Function AnswerDialogs(ByVal result As DialogResult, Optional ByVal count As Integer = 1) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim timer As New Timer With {.Interval = 300}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If open.Modal Then
+                                           seen.Add(open.GetType().Name)
+                                           Dim button As Button = FindButton(open, If(result = DialogResult.OK Or result = DialogResult.Yes, {"Open", "Save", "OK", "Yes"}, {"Cancel", "No"}))
+                                           If button IsNot Nothing Then button.PerformClick() Else open.DialogResult = result
+                                           If seen.Count >= count Then timer.Stop()
+                                           Exit For
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Return seen
+    End Function
+
+    Private Function FindButton(ByVal parent As Control, ByVal captions As String()) As Button
+        For Each child As Control In parent.Controls
+            If TypeOf child Is Button AndAlso captions.Contains(child.Text.Replace("&", "")) Then Return CType(child, Button)
+            Dim found As Button = FindButton(child, captions)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
     Public Function NewTempFolder() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "zalroto-test-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
