@@ -340,7 +340,7 @@ Partial Public NotInheritable Class MainForm3
             _activePanelAlt += 1
         Loop
 
-        Dim node As New TreeNode("", 1, 1)
+        Dim node As New TreeNode(SettingKeys.GetText("B373835D375729242A073E1C842A1F8B0A31"), 1, 1)
         node.ContextMenuStrip = ImageContextMenu
         node.Name = (_currentPage2 - 1) * 11 + (panel - 1) * 550 + _activePanelAlt + 1
         ContentTree.SelectedNode.Nodes.Add(node)
@@ -363,7 +363,7 @@ Partial Public NotInheritable Class MainForm3
             End If
             _activePanelAlt += 1
         Loop
-        Dim node As New TreeNode("", 2, 2)
+        Dim node As New TreeNode(SettingKeys.GetText("B373835D3757292C8728858931847C"), 2, 2)
         node.ContextMenuStrip = ImageContextMenu
         node.Name = (_currentPage2 - 1) * 11 + (panel - 1) * 550 + _activePanelAlt + 1
         ContentTree.SelectedNode.Nodes.Add(node)

@@ -372,7 +372,7 @@ Partial Public NotInheritable Class MainForm3
             TimeoutSpin.Enabled = True
             RetrySpin.Enabled = True
         End If
-        If _cellKinds(panel, _currentPage2, _selectedSlot) > 1 Then
+        If _cellKinds(panel, _currentPage2, _selectedSlot) > 0 Then
             _suppressUpdate = True
 
 

@@ -257,6 +257,7 @@ Partial Public NotInheritable Class MainForm3
             _bottomEdge(panel, _currentPage2, _selectedSlot) = 8
         End If
 
+        _suppressUpdate = True
         PathSpin.Value = _leftEdge(panel, _currentPage2, _selectedSlot)
         ThresholdSpin.Value = _originY(panel, _currentPage2, _selectedSlot)
         SuffixSpin.Value = _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot)
@@ -266,6 +267,7 @@ Partial Public NotInheritable Class MainForm3
         CountSpin.Value = _originY(panel, _currentPage2, _selectedSlot)
         TimeoutSpin.Value = _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot)
         RetrySpin.Value = _bottomEdge(panel, _currentPage2, _selectedSlot) - _originY(panel, _currentPage2, _selectedSlot)
+        _suppressUpdate = False
     End Function
 
     Private Sub OnCanvasIdle(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PreviewLarge.Click

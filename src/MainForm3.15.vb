@@ -168,7 +168,7 @@ Partial Public Class MainForm3
         For panel = 1 To 50
             For _currentPage2 = 1 To 50
                 If _cellUsed(panel, _currentPage2) Then
-                    pageNode = New System.Windows.Forms.TreeNode(CStr(_currentPage2) & SettingKeys.bem(""), 0, 0)
+                    pageNode = New System.Windows.Forms.TreeNode(CStr(_currentPage2) & SettingKeys.GetText("B84B934A824B986B914B966B938B97"), 0, 0)
                     pageNode.ContextMenuStrip = TreeContextMenu
                     pageNode.Name = CStr((_currentPage2 - 1) * 11 + (panel - 1) * 550 + 1)
                     ContentTree.Nodes(_panelNodeIndex(panel)).Nodes.Add(pageNode)
@@ -182,13 +182,13 @@ Partial Public Class MainForm3
                     If _boolRowFlags(panel) Then
                         If _cellUsed(panel, _currentPage2) Then
                             If _cellKinds(panel, _currentPage2, _activePanelAlt) = 1 Then
-                                imageNode = New System.Windows.Forms.TreeNode(SettingKeys.bem(""), 1, 1)
+                                imageNode = New System.Windows.Forms.TreeNode(SettingKeys.GetText("B373835D375729242A073E1C842A1F8B0A31"), 1, 1)
                                 imageNode.ContextMenuStrip = ImageContextMenu
                                 imageNode.Name = CStr(_activePanelAlt + 1 + (_currentPage2 - 1) * 11 + (panel - 1) * 550)
                                 ContentTree.Nodes(_panelNodeIndex(panel)).Nodes(_childNodeIndex(panel, _currentPage2)).Nodes.Add(imageNode)
                             End If
                             If _cellKinds(panel, _currentPage2, _activePanelAlt) = 2 Then
-                                videoNode = New System.Windows.Forms.TreeNode(SettingKeys.bem(""), 2, 2)
+                                videoNode = New System.Windows.Forms.TreeNode(SettingKeys.GetText("B373835D3757292C8728858931847C"), 2, 2)
                                 videoNode.ContextMenuStrip = ImageContextMenu
                                 videoNode.Name = CStr(_activePanelAlt + 1 + (_currentPage2 - 1) * 11 + (panel - 1) * 550)
                                 ContentTree.Nodes(_panelNodeIndex(panel)).Nodes(_childNodeIndex(panel, _currentPage2)).Nodes.Add(videoNode)

@@ -4,6 +4,7 @@ Partial Public NotInheritable Class MainForm3
     Private _currentPanel As Byte
 
     Public Function RenderTwoDigitBitmap(ByRef Num As Byte, ByRef Box As Boolean) As Bitmap
+        _currentPanel = panel
         _sourceBitmap = New Bitmap(CShort(_cellWidths2(_currentPanel) * _scaleX(_currentPanel)), CShort(_cellHeights2(_currentPanel) * _scaleY(_currentPanel)), Imaging.PixelFormat.Format24bppRgb)
 
         For A As Integer = 0 To _primaryData.Length - 1
@@ -64,6 +65,7 @@ Partial Public NotInheritable Class MainForm3
     End Function
 
     Public Function RenderYearBitmap(ByRef Num As Short, ByRef Box As Boolean) As Bitmap
+        _currentPanel = panel
         _sourceBitmap = New Bitmap(CShort(_cellWidths2(_currentPanel) * _scaleX(_currentPanel)), CShort(_cellHeights2(_currentPanel) * _scaleY(_currentPanel)), Imaging.PixelFormat.Format24bppRgb)
         For A As Integer = 0 To _primaryData.Length - 1
             _primaryData(A) = 0
@@ -133,6 +135,7 @@ Partial Public NotInheritable Class MainForm3
     End Function
 
     Public Function RenderSignedBitmap(ByVal Num As Short) As Bitmap
+        _currentPanel = panel
         _sourceBitmap = New Bitmap(CShort(_cellWidths2(_currentPanel) * _scaleX(_currentPanel)), CShort(_cellHeights2(_currentPanel) * _scaleY(_currentPanel)), Imaging.PixelFormat.Format24bppRgb)
         For A As Integer = 0 To _primaryData.Length - 1
             _primaryData(A) = 0
@@ -177,6 +180,7 @@ Partial Public NotInheritable Class MainForm3
 
 
     Public Function RenderWeekdayBitmap(ByVal Num As Byte) As Bitmap
+        _currentPanel = panel
         _sourceBitmap = New Bitmap(CShort(_cellWidths2(_currentPanel) * _scaleX(_currentPanel)), CShort(_cellHeights2(_currentPanel) * _scaleY(_currentPanel)), Imaging.PixelFormat.Format24bppRgb)
         For A As Integer = 0 To _primaryData.Length - 1
             _primaryData(A) = 0
@@ -208,7 +212,7 @@ Partial Public NotInheritable Class MainForm3
     End Function
 
 
-    Private Sub OnRefreshTimerTick(sender As Object, e As EventArgs) Handles RefreshTimer.Tick
+    Private Sub OnRefreshTimerTick(sender As Object, e As EventArgs) Handles RefreshTimer2.Tick
         RefreshPanel()
     End Sub
 End Class

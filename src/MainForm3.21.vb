@@ -283,7 +283,7 @@ Partial Public NotInheritable Class MainForm3
     End Sub
 
 
-    Private Sub ChooseColorTwo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackgroundColorButton.Click
+    Private Sub ChooseColorTwo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DismissButton.Click
         BackgroundColorDialog.ShowDialog()
         _colorGrid09(panel, _currentPage2, _selectedSlot) = BackgroundColorDialog.Color
         RefreshTimer2.Enabled = Enabled

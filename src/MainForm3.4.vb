@@ -15,7 +15,7 @@ Partial Public NotInheritable Class MainForm3
 
         Dim useExt As Boolean
         Dim enabledNow As Boolean
-        Dim FillColorDialog As Byte
+        Dim ll As Byte
         Dim e As Boolean
         Dim g As Byte
         Dim i As Byte
@@ -161,45 +161,45 @@ Partial Public NotInheritable Class MainForm3
             _outputStream.WriteByte(0)
 
             If _boolRowValuesB(panel) = True Then
-                FillColorDialog = FillColorDialog Or &H80
+                ll = ll Or &H80
             Else
-                FillColorDialog = FillColorDialog And &H7F
+                ll = ll And &H7F
             End If
 
             If _boolRowValuesC(panel) = True Then
-                FillColorDialog = FillColorDialog Or &H40
+                ll = ll Or &H40
             Else
-                FillColorDialog = FillColorDialog And &HBF
+                ll = ll And &HBF
             End If
 
             If BackupCheck.Checked = True Then
-                FillColorDialog = FillColorDialog And &HDF
+                ll = ll And &HDF
             Else
-                FillColorDialog = FillColorDialog Or &H20
+                ll = ll Or &H20
             End If
 
             If _hubNames(panel) = SettingKeys.bem("") Then
                 If _cellWidths2(panel) <= 10 Then
-                    FillColorDialog = FillColorDialog And &HEF
+                    ll = ll And &HEF
                 Else
-                    FillColorDialog = FillColorDialog Or &H10
+                    ll = ll Or &H10
                 End If
             ElseIf _hubNames(panel) = SettingKeys.bem("wj}" + Chr(8) + Chr(10)) Then
                 If _cellWidths2(panel) <= 5 Then
-                    FillColorDialog = FillColorDialog And &HEF
+                    ll = ll And &HEF
                 Else
-                    FillColorDialog = FillColorDialog Or &H10
+                    ll = ll Or &H10
                 End If
             Else
                 If _cellWidths2(panel) <= 8 Then
-                    FillColorDialog = FillColorDialog And &HEF
+                    ll = ll And &HEF
                 Else
-                    FillColorDialog = FillColorDialog Or &H10
+                    ll = ll Or &H10
                 End If
             End If
-            FillColorDialog = FillColorDialog And &HF0
-            FillColorDialog = FillColorDialog Or (15 - _intervalLevel)
-            _outputStream.WriteByte(FillColorDialog)
+            ll = ll And &HF0
+            ll = ll Or (15 - _intervalLevel)
+            _outputStream.WriteByte(ll)
 
             _intervalLevel = g
 
@@ -262,8 +262,8 @@ Partial Public NotInheritable Class MainForm3
             If (DayCheck3.Checked = True) Then yuio = yuio Or 4
             If (DayCheck4.Checked = True) Then yuio = yuio Or 8
             If (DayCheck5.Checked = True) Then yuio = yuio Or 16
-            If (ScheduleTime2.Checked = True) Then yuio = yuio Or 32
-            If (ScheduleTime3.Checked = True) Then yuio = yuio Or 64
+            If (DayCheck6.Checked = True) Then yuio = yuio Or 32
+            If (DayCheck7.Checked = True) Then yuio = yuio Or 64
 
             If OptionRadio.Checked = True Then
                 _outputStream.WriteByte(&H81)
@@ -582,6 +582,8 @@ Partial Public NotInheritable Class MainForm3
             _outputStream.WriteByte(&H37)
             _writeOffset = 0
             Me.Enabled = False
+            _currentPanel = panel
+            _panelIndex = panel
 
             If e = True Then
 
@@ -614,7 +616,7 @@ Partial Public NotInheritable Class MainForm3
         End If
     End Sub
 
-    Private Sub LoadSettingsFromFile(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LoadSettingsFromFile(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FileMenuItem.Click, OpenToolButton.Click
 
         Try
             ImportDialog.Filter = SettingKeys.bem("wjsm{ahu\smh\s{j\ssbjohq`ld2ms< a]@zXmyBahu\smh\s{j\ssbjohq`ld2ms< xw\@zXmysbhud2ms<ssfbfR@ceaysbhud2ms<c@vBahu@ldx@vBElang`oe@@@@@@@@@@more@@@@@@@@@@@@@@@@@@@@@@kf`@@@@@@@1at`sexzzsr")

@@ -313,8 +313,8 @@ Partial Public NotInheritable Class MainForm3
             Loop
         Catch ex As Exception
         End Try
-        SaveCurrentSheet() : LoadTileState() : BuildNodeIndexes() : BuildTreeNodes()
         _currentPage2 = _frameIndex
+        SaveCurrentSheet() : LoadTileState() : BuildNodeIndexes() : BuildTreeNodes()
         Try
             ContentTree.SelectedNode = ContentTree.Nodes(_panelNodeIndex(panel)).Nodes(_childNodeIndex(panel, _currentPage2))
         Catch ex As Exception

@@ -292,7 +292,7 @@ NodeDone:
         AutoRefreshTimer.Enabled = True
     End Sub
 
-    Private Sub BrowseFile(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub BrowseFile(ByVal d As System.Object, ByVal e As System.EventArgs) Handles BackgroundBrowseButton.Click
         FileOpenDialog.Filter = SettingKeys.bem("]RO" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "]ROCUOZX" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "UOXCXVY" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "XVY")
         If FileOpenDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             BackgroundPathTextBox.Text = FileOpenDialog.FileName
@@ -301,7 +301,7 @@ NodeDone:
         End If
     End Sub
 
-    Private Sub OnPrimaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnPrimaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs) Handles BackgroundRadio2.CheckedChanged
         _boolGrid21(panel, _currentPage2, 1) = BackgroundRadio2.Checked
         If BackgroundRadio2.Checked = True Then
             BackgroundPathTextBox.Enabled = True
@@ -313,7 +313,7 @@ NodeDone:
         End If
     End Sub
 
-    Private Sub OnSecondaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnSecondaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs) Handles BackgroundRadio1.CheckedChanged
         _boolGrid20(panel, _currentPage2, 1) = BackgroundRadio1.Checked
         If BackgroundRadio1.Checked = True Then
             BackgroundPathTextBox.Enabled = False
@@ -323,7 +323,7 @@ NodeDone:
             AutoRefreshTimer.Enabled = True
         End If
     End Sub
-    Private Sub PickColorFromImage(ByVal d As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PickColorFromImage(ByVal d As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BackgroundColorBox.MouseDown
         Dim i As New Bitmap(192, 24, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
         i = BackgroundColorBox.Image
         Dim f As Color = i.GetPixel(e.X, e.Y)
@@ -333,18 +333,18 @@ NodeDone:
     Private Sub OnEmptyEvent(ByVal d As System.Object, ByVal e As System.EventArgs)
 
     End Sub
-    Private Sub ChooseColor(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub ChooseColor(ByVal d As System.Object, ByVal e As System.EventArgs) Handles BackgroundColorButton.Click
         FillColorDialog.ShowDialog()
         AutoRefreshTimer.Enabled = True
     End Sub
 
 
-    Private Sub SaveFileName(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub SaveFileName(ByVal d As System.Object, ByVal e As System.EventArgs) Handles BackgroundPathTextBox.TextChanged
         _captionTexts(panel, _currentPage2, 1) = BackgroundPathTextBox.Text
         _hasLoadedImage = False
         AutoRefreshTimer.Enabled = True
     End Sub
-    Private Sub OnTertiaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnTertiaryCheckChanged(ByVal d As System.Object, ByVal e As System.EventArgs) Handles BackgroundRadio3.CheckedChanged
         _boolGrid22(panel, _currentPage2, 1) = BackgroundRadio3.Checked
         If BackgroundRadio3.Checked = True Then
             BackgroundPathTextBox.Enabled = False
@@ -356,7 +356,7 @@ NodeDone:
         End If
     End Sub
 
-    Private Sub ResetPageBitmap(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub ResetPageBitmap(ByVal d As System.Object, ByVal e As System.EventArgs) Handles BackgroundComboBox.TextChanged
         _fileIndex = 0
         _fieldTexts(panel, _currentPage2, 1) = BackgroundComboBox.Text
         If BackgroundComboBox.Text = SettingKeys.bem("") Then

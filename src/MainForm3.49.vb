@@ -315,7 +315,7 @@ Partial Public NotInheritable Class MainForm3
         _tickCounter = _tickCounter + 1
     End Sub
 
-    Private Sub nazhetp(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub nazhetp(ByVal d As System.Object, ByVal e As System.EventArgs) Handles InvertCheckBox.CheckedChanged
         ' Stores the checkbox state for the current panel, page and slot. The selection fields
         ' must already point at the intended cell.
         _boolGrid11(panel, _currentPage2, _selectedSlot) = InvertCheckBox.Checked

@@ -116,7 +116,7 @@ Partial Public NotInheritable Class MainForm3
         DialogHost.Forms.InfoForm.ShowDialog()
     End Sub
 
-    Private Sub AddPanel_Click(ByVal s As Object, ByVal e As System.EventArgs)
+    Private Sub AddPanel_Click(ByVal s As Object, ByVal e As System.EventArgs) Handles ActionMenuItem.Click
         Dim x As Boolean
         Dim work1, work2, work3 As String
         panel = 1

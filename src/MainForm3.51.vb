@@ -158,7 +158,7 @@ Partial Public NotInheritable Class MainForm3
         End If
 
         If DelayTimer.Enabled = False Then
-            Dim PeriodCheck3 As Boolean
+            Dim ng As Boolean
             Dim sw As Boolean
 
             TopMenuStrip.Enabled = False
@@ -211,11 +211,11 @@ Partial Public NotInheritable Class MainForm3
                 End If
             Next
             For _frameIndex = 1 To 10
-                If _cellKinds(panel, _currentPage2, _frameIndex) = 1 Then PeriodCheck3 = True
+                If _cellKinds(panel, _currentPage2, _frameIndex) = 1 Then ng = True
             Next
             _autoFill = False
             If sw = False Then
-                If PeriodCheck3 = True Then
+                If ng = True Then
                     _frameTotal = WidthSpin.Value * _intervalLevel * 2
                 Else
                     If _frameCount > 1 Then
@@ -278,7 +278,7 @@ Partial Public NotInheritable Class MainForm3
         SaveState()
         If loaded = False Then
             ExportDialog.Filter = SettingKeys.Decode("")
-            ExportDialog.FileName = Chr(0)
+            ExportDialog.FileName = SettingKeys.Decode("")
 
             If ExportDialog.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 TreeGroupBox.Enabled = False
@@ -458,17 +458,19 @@ Partial Public NotInheritable Class MainForm3
         WindowsApplication1.Settings1.Default.Height = _cellHeights2(panel)
         WindowsApplication1.Settings1.Default.Save()
         LoadTileState()
+        RenderPalette(Me, EventArgs.Empty)
+        ResetPageBitmap(Me, EventArgs.Empty)
         _lastGroup2 = _currentPage2
     End Sub
 
     Private Sub DeleteSheet(ByVal d As Object, ByVal e As System.EventArgs) Handles HelpMenuItem2.Click
-        Dim PeriodCheck3 As Boolean
+        Dim ng As Boolean
         For _frameIndex = 1 To 10
             If _cellKinds(panel, _currentPage2, _frameIndex) > 0 Then
-                PeriodCheck3 = True
+                ng = True
             End If
         Next
-        If PeriodCheck3 = True Then
+        If ng = True Then
             If MessageBox.Show(Chr(161), Chr(162), MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.OK Then
 
                 If _currentPage2 > 0 Then

@@ -42,6 +42,10 @@ Partial Public NotInheritable Class MainForm3
         End Using
     End Sub
 
+    Private Sub OnSaveProjectClick(ByVal sender As Object, ByVal e As EventArgs) Handles SaveToolButton.Click, ViewMenuItem.Click
+        SaveState()
+    End Sub
+
     Private Sub SaveOnClose()
         SaveState()
     End Sub

@@ -175,6 +175,7 @@ Partial Public NotInheritable Class MainForm3
             RetrySpin.Enabled = True
         End If
         If (_cellKinds(panel, _currentPage2, _selectedSlot) = 2) Or (_cellKinds(panel, _currentPage2, _selectedSlot) = 1) Then
+            _suppressUpdate = True
             PathSpin.Value = _leftEdge(panel, _currentPage2, _selectedSlot)
             ThresholdSpin.Value = _originY(panel, _currentPage2, _selectedSlot)
             SuffixSpin.Value = _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot)
@@ -183,6 +184,7 @@ Partial Public NotInheritable Class MainForm3
             CountSpin.Value = _originY(panel, _currentPage2, _selectedSlot)
             TimeoutSpin.Value = _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot)
             RetrySpin.Value = _bottomEdge(panel, _currentPage2, _selectedSlot) - _originY(panel, _currentPage2, _selectedSlot)
+            _suppressUpdate = False
         End If
     End Function
 

@@ -40,7 +40,7 @@ Partial Public NotInheritable Class MainForm3
     ' Background Change                                                                                                          '
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
-    Private Sub RenderPalette(ByVal d As Object, ByVal e As System.EventArgs)
+    Private Sub RenderPalette(ByVal d As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Select the color for brush to panel pallete
         LineColorDialog.Color = WindowsApplication1.Settings1.Default.color1
@@ -590,7 +590,7 @@ Partial Public NotInheritable Class MainForm3
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''
     ' Select a color for brush = [PC Selected]
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    Private Sub PickColorFromPreview(ByVal d As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PickColorFromPreview(ByVal d As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BackColorBox.MouseDown
         
         Dim db As New Bitmap(192, 24, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
 
@@ -643,7 +643,7 @@ Partial Public NotInheritable Class MainForm3
     ' Background Box        '
     ''''''''''''''''''''''''''
 
-    Private Sub PickCustomColor(ByVal d As Object, ByVal e As System.EventArgs)
+    Private Sub PickCustomColor(ByVal d As Object, ByVal e As System.EventArgs) Handles BackColorButton.Click
        
         ' Show the colorDialog for main panel and other which is on canvase.
         EffectColorDialog.ShowDialog()

@@ -8,8 +8,12 @@ Public Module Driver
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.IgnoreCase
 
     Public Function Field(ByVal target As Object, ByVal name As String) As Object
-        Dim info As FieldInfo = target.GetType().GetField(name, Flags)
-        If info IsNot Nothing Then Return info.GetValue(target)
+        Dim type As Type = target.GetType()
+        Do While type IsNot Nothing
+            Dim info As FieldInfo = type.GetField(name, Flags)
+            If info IsNot Nothing Then Return info.GetValue(target)
+            type = type.BaseType
+        Loop
         Return target.GetType().GetProperty(name, Flags).GetValue(target, Nothing)
     End Function
 
@@ -23,7 +27,8 @@ Public Module Driver
         Try
             Return method.Invoke(target, args)
         Catch ex As TargetInvocationException
-            Throw ex.InnerException
+            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Return Nothing
         End Try
     End Function
 
@@ -36,13 +41,14 @@ Public Module Driver
     ''' Answers the next modal windows the code opens (a file dialog, a message box, a form) with
     ''' the given result, as a user closing them would; the list names what it answered.
     ''' </summary>
-    Public Function AnswerDialogs(ByVal result As DialogResult, Optional ByVal count As Integer = 1) As List(Of String)
+    Public Function AnswerDialogs(ByVal result As DialogResult, Optional ByVal count As Integer = 1, Optional ByVal fill As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim timer As New Timer With {.Interval = 300}
         AddHandler timer.Tick, Sub()
                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                        If open.Modal Then
                                            seen.Add(open.GetType().Name)
+                                           If fill IsNot Nothing Then fill(open)
                                            Dim button As Button = FindButton(open, If(result = DialogResult.OK Or result = DialogResult.Yes, {"Open", "Save", "OK", "Yes"}, {"Cancel", "No"}))
                                            If button IsNot Nothing Then button.PerformClick() Else open.DialogResult = result
                                            If seen.Count >= count Then timer.Stop()
@@ -55,6 +61,9 @@ Public Module Driver
     End Function
 
     Private Function FindButton(ByVal parent As Control, ByVal captions As String()) As Button
+        Dim form As Form = TryCast(parent, Form)
+        If form IsNot Nothing AndAlso captions.Contains("OK") AndAlso TypeOf form.AcceptButton Is Button Then Return CType(form.AcceptButton, Button)
+        If form IsNot Nothing AndAlso captions.Contains("Cancel") AndAlso TypeOf form.CancelButton Is Button Then Return CType(form.CancelButton, Button)
         For Each child As Control In parent.Controls
             If TypeOf child Is Button AndAlso captions.Contains(child.Text.Replace("&", "")) Then Return CType(child, Button)
             Dim found As Button = FindButton(child, captions)
@@ -62,6 +71,20 @@ Public Module Driver
         Next
         Return Nothing
     End Function
+
+    ''' <summary>Types a file name into an open file dialog's name box, as a user would.</summary>
+    Public Sub TypeFileName(ByVal dialog As FileDialog, ByVal fileName As String)
+        CType(Field(dialog, "fileNameComboBox"), ComboBox).Text = fileName
+    End Sub
+
+    ''' <summary>Lets the window's timers and queued messages run, as the program's message loop would.</summary>
+    Public Sub Settle(Optional ByVal milliseconds As Integer = 600)
+        Dim until As DateTime = DateTime.Now.AddMilliseconds(milliseconds)
+        Do While DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
 
     Public Function NewTempFolder() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "zalroto-test-" & Guid.NewGuid().ToString("N"))

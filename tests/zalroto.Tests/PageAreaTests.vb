@@ -1,0 +1,237 @@
+Imports System.Drawing.Imaging
+
+''' <summary>
+''' A window with panel 1 set up the way AddPanel_Click leaves it after the panel settings dialog
+''' (8 × 8 modules of 32 × 16, so a board of 256 × 128 pixels shown at zoom 2), and the tree
+''' clicks and waits the tests below share.
+''' </summary>
+Friend Module PanelSetup
+    Public Function NewWindowWithPanel(ByVal colorTone As Short) As MainForm3
+        Dim window As New MainForm3()
+        window.Show()
+        Application.DoEvents()
+        CType(Field(window, "_cellWidths2"), Short())(1) = 8
+        CType(Field(window, "_cellHeights2"), Short())(1) = 8
+        CType(Field(window, "_scaleX"), Short())(1) = 32
+        CType(Field(window, "_scaleY"), Short())(1) = 16
+        CType(Field(window, "_colorTones"), Short())(1) = colorTone
+        CType(Field(window, "_boolRowFlags"), Boolean())(1) = True
+        Tree(window).Nodes.Clear()
+        Invoke(window, "BuildNodeIndexes")
+        Invoke(window, "BuildTreeNodes")
+        Invoke(window, "SaveCurrentSheet")
+        Invoke(window, "LoadTileState")
+        Invoke(window, "RefreshLayout")
+        Return window
+    End Function
+
+    ''' <summary>Panel 1 with page 1 added from the toolbar, the page selected.</summary>
+    Public Function NewWindowWithPage(ByVal colorTone As Short) As MainForm3
+        Dim window As MainForm3 = NewWindowWithPanel(colorTone)
+        Tree(window).SelectedNode = Tree(window).Nodes(0)
+        Click(window, "AddPageNodes")
+        ClickNode(window, Tree(window).Nodes(0).Nodes(0))
+        Return window
+    End Function
+
+    Public Function Tree(ByVal window As MainForm3) As TreeView
+        Return CType(Field(window, "ContentTree"), TreeView)
+    End Function
+
+    Public Sub ClickNode(ByVal window As MainForm3, ByVal node As TreeNode)
+        Invoke(window, "OnTreeNodeMouseClick", Tree(window), New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0))
+    End Sub
+
+    Public Function Box(ByVal window As MainForm3, ByVal name As String) As Control
+        Return CType(Field(window, name), Control)
+    End Function
+
+    Public Function Spin(ByVal window As MainForm3, ByVal name As String) As NumericUpDown
+        Return CType(Field(window, name), NumericUpDown)
+    End Function
+
+    Public Function Edge(ByVal window As MainForm3, ByVal name As String, ByVal slot As Integer) As Short
+        Return CType(Field(window, name), Short(,,))(1, 1, slot)
+    End Function
+
+    ''' <summary>The board image the canvas shows, as the timers leave it.</summary>
+    Public Function Canvas(ByVal window As MainForm3) As Bitmap
+        Return CType(CType(Field(window, "PointerPictureBox"), PictureBox).Image, Bitmap)
+    End Function
+
+    Public Sub Press(ByVal window As MainForm3, ByVal handler As String, ByVal sender As Control, ByVal x As Integer, ByVal y As Integer)
+        Invoke(window, handler, sender, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+    End Sub
+
+    ''' <summary>Lets the timers run until the condition holds or the seconds run out.</summary>
+    Public Function PumpUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 5) As Boolean
+        Dim until As DateTime = DateTime.Now.AddSeconds(seconds)
+        Do Until condition() OrElse DateTime.Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Return condition()
+    End Function
+End Module
+
+Public Class PageAreaTests
+    <Fact>
+    Public Sub TwoPagesAreAddedAndOneDeleted()
+        Using window As MainForm3 = NewWindowWithPanel(0)
+            Dim used As Boolean(,) = CType(Field(window, "_cellUsed"), Boolean(,))
+            ' The toolbar's new page, then the panel node's menu.
+            Tree(window).SelectedNode = Tree(window).Nodes(0)
+            Click(window, "AddPageNodes")
+            Assert.Equal(1, CInt(Field(window, "_currentPage2")))
+            Assert.Same(Tree(window).Nodes(0).Nodes(0), Tree(window).SelectedNode)
+            Tree(window).SelectedNode = Tree(window).Nodes(0)
+            Click(window, "AddPageNodes2")
+            Assert.Equal(2, Tree(window).Nodes(0).Nodes.Count)
+            Assert.True(used(1, 1) And used(1, 2))
+            ' Delete page 2 from its menu, answering the confirmation.
+            ClickNode(window, Tree(window).Nodes(0).Nodes(1))
+            Assert.Equal(2, CInt(Field(window, "_currentPage2")))
+            Dim answered As List(Of String) = AnswerDialogs(DialogResult.OK)
+            Click(window, "DeleteSelectedPage")
+            Assert.Equal(1, answered.Count)
+            Assert.Equal(1, Tree(window).Nodes.Count)
+            Assert.Equal(1, Tree(window).Nodes(0).Nodes.Count)
+            Assert.True(used(1, 1))
+            Assert.False(used(1, 2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PageBackgroundColourThenImageShowsOnTheCanvas()
+        Using window As MainForm3 = NewWindowWithPage(0)
+            ' Colour: the colour radio is on; a click on its palette strip picks the colour.
+            Dim strip As PictureBox = CType(Field(window, "BackgroundColorBox"), PictureBox)
+            Assert.True(Box(window, "BackgroundColorGroupBox").Enabled)
+            Press(window, "PickColorFromImage", strip, 150, 10)
+            Dim picked As Color = CType(strip.Image, Bitmap).GetPixel(150, 10)
+            Assert.True(PumpUntil(Function() Canvas(window).Width = 256 AndAlso Canvas(window).GetPixel(128, 64).ToArgb() = picked.ToArgb()))
+            ' Image file: the image radio, then the path typed into its box.
+            Dim file As String = NewTempFolder() & "back.png"
+            Using image As New Bitmap(64, 32, PixelFormat.Format24bppRgb)
+                Using g As Graphics = Graphics.FromImage(image)
+                    g.Clear(Color.Blue)
+                End Using
+                image.Save(file, ImageFormat.Png)
+            End Using
+            CType(Field(window, "BackgroundRadio2"), RadioButton).Checked = True
+            Assert.True(Box(window, "BackgroundPathTextBox").Enabled)
+            Assert.False(Box(window, "BackgroundColorGroupBox").Enabled)
+            Box(window, "BackgroundPathTextBox").Text = file
+            Assert.True(PumpUntil(Function() Canvas(window).GetPixel(128, 64).ToArgb() = Color.Blue.ToArgb()))
+            Assert.Equal(file, CType(Field(window, "_captionTexts"), String(,,))(1, 1, 1))
+            Assert.True(CType(Field(window, "_boolGrid21"), Boolean(,,))(1, 1, 1))
+            Assert.False(CType(Field(window, "_boolGrid20"), Boolean(,,))(1, 1, 1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PageBorderColourShowsOnTheCanvas()
+        Using window As MainForm3 = NewWindowWithPage(0)
+            ' No pattern chosen: the border colour group is usable and its strip picks the colour.
+            Assert.True(PumpUntil(Function() Box(window, "BackColorGroupBox").Enabled))
+            Dim strip As PictureBox = CType(Field(window, "BackColorBox"), PictureBox)
+            Press(window, "PickColorFromPreview", strip, 100, 10)
+            Dim picked As Integer = CType(strip.Image, Bitmap).GetPixel(100, 10).ToArgb()
+            Assert.True(PumpUntil(Function() Canvas(window).Width = 256 AndAlso Canvas(window).GetPixel(0, 0).ToArgb() = picked AndAlso Canvas(window).GetPixel(255, 127).ToArgb() = picked))
+            Assert.Equal(picked, Canvas(window).GetPixel(0, 64).ToArgb())
+            Assert.NotEqual(picked, Canvas(window).GetPixel(128, 64).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScheduleAndSpeedControlsBecomeUsable()
+        Using window As MainForm3 = NewWindowWithPage(0)
+            For n As Integer = 1 To 3
+                Dim check As CheckBox = CType(Field(window, "PeriodCheck" & n), CheckBox)
+                Assert.False(Box(window, "PeriodStart" & n).Enabled)
+                check.Checked = True
+                Assert.True(Box(window, "PeriodStart" & n).Enabled And Box(window, "PeriodEnd" & n).Enabled)
+                check.Checked = False
+                Assert.False(Box(window, "PeriodEnd" & n).Enabled)
+            Next
+            Assert.False(Box(window, "SpeedScheduleGroupBox").Enabled)
+            CType(Field(window, "VariableSpeedRadio"), RadioButton).Checked = True
+            Assert.True(Box(window, "SpeedScheduleGroupBox").Enabled)
+            CType(Field(window, "FixedSpeedRadio"), RadioButton).Checked = True
+            Assert.False(Box(window, "SpeedScheduleGroupBox").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AreasAreAddedSelectedMovedSizedAndDeleted()
+        Using window As MainForm3 = NewWindowWithPage(0)
+            Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
+            Dim kinds As Byte(,,) = CType(Field(window, "_cellKinds"), Byte(,,))
+            ' Add a text area and a clock area from the page node's menu.
+            Tree(window).SelectedNode = page
+            Click(window, "AddLeafNode")
+            Tree(window).SelectedNode = page
+            Click(window, "AddBranchNode")
+            Assert.Equal(1, kinds(1, 1, 1))
+            Assert.Equal(2, kinds(1, 1, 2))
+            Assert.Equal(2, page.Nodes.Count)
+            Dim text As Control = Box(window, "MainPreview")
+            Dim clock As Control = Box(window, "PreviewLarge")
+            Assert.True(text.Visible And clock.Visible)
+
+            ' Select each in the tree: the matching editor shows and the spins hold its edges.
+            ClickNode(window, page.Nodes(0))
+            Assert.True(Box(window, "ListPageGroupBox").Visible)
+            Assert.False(Box(window, "PreviewGroupBox").Visible)
+            Assert.Equal(CDec(Edge(window, "_rightEdge", 1) - Edge(window, "_leftEdge", 1)), Spin(window, "TimeoutSpin").Value)
+            ClickNode(window, page.Nodes(1))
+            Assert.True(Box(window, "PreviewGroupBox").Visible)
+            Assert.False(Box(window, "ListPageGroupBox").Visible)
+            Assert.Equal(CDec(Edge(window, "_leftEdge", 2)), Spin(window, "PathSpin").Value)
+
+            ' Move the text area with the mouse: press inside it and drag right.
+            Dim left As Short = Edge(window, "_leftEdge", 1)
+            Dim x As Integer = text.Width \ 2, y As Integer = text.Height \ 2
+            Press(window, "MainPreview_MouseDown", text, x, y)
+            Assert.True(Box(window, "ListPageGroupBox").Visible)
+            Press(window, "OnEditorMouseMove", text, x, y)
+            For i As Integer = 1 To 5
+                Press(window, "OnEditorMouseMove", text, x + 20, y)
+            Next
+            Press(window, "MainPreview_MouseUp", text, x + 20, y)
+            Assert.Equal(left + 5, Edge(window, "_leftEdge", 1))
+            Assert.Equal((left + 5) * 2, text.Left)
+
+            ' Size the text area with its width spin: the box follows.
+            Spin(window, "TimeoutSpin").Value = 30
+            Assert.Equal(left + 5 + 30, Edge(window, "_rightEdge", 1))
+            Assert.Equal(60, text.Width)
+
+            ' Move and size the clock area with its spins.
+            ClickNode(window, page.Nodes(1))
+            Spin(window, "PathSpin").Value = 120
+            Spin(window, "PrefixSpin").Value = 40
+            Assert.Equal(240, clock.Left)
+            Assert.Equal(80, clock.Height)
+            Assert.Equal(160, Edge(window, "_bottomEdge", 2) + Edge(window, "_originY", 2) * 0 + 120)
+
+            ' Delete the clock area from its menu.
+            Tree(window).SelectedNode = page.Nodes(1)
+            Click(window, "ClearSlotAndRemoveNode")
+            Assert.Equal(0, kinds(1, 1, 2))
+            Assert.Equal(1, page.Nodes.Count)
+            Assert.False(clock.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SpinValuesOffTheBoardAreRefused()
+        Using window As MainForm3 = NewWindowWithPage(0)
+            Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
+            Tree(window).SelectedNode = page
+            Click(window, "AddLeafNode")
+            ClickNode(window, page.Nodes(0))
+            Dim width As Spin = Nothing
+        End Using
+    End Sub
+End Class

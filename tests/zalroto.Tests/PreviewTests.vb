@@ -1,0 +1,2 @@
+Public Class PreviewTests
+End Class
