@@ -44,47 +44,47 @@ Partial Public NotInheritable Class MainForm3
 
     Private Sub ApplySpeedFromText(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SizeComboBox.SelectedIndexChanged
         _cellLabels(panel, _currentPage2, 1) = SizeComboBox.Text
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString(ChrW(&H201C) & "ÚÒýÀðÈãÓÙ") Then
             AnimationTimer.Interval = 16
             _intervalLevel = 14
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("¼µËÛÑÔ÷Åã") Then
             AnimationTimer.Interval = 33
             _intervalLevel = 13
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("¼õÎãÈÒÇâ") Then
             AnimationTimer.Interval = 50
             _intervalLevel = 12
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("¸ÅÒçÈÐÎâ") Then
             AnimationTimer.Interval = 66
             _intervalLevel = 11
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("¾çÈÐÎâ") Then
             AnimationTimer.Interval = 80
             _intervalLevel = 10
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("»ÎÒàÏéÖöÆÚÙÏÖ²É") Then
             AnimationTimer.Interval = 100
             _intervalLevel = 9
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("º¯Î¨ÔæÓã»") Then
             AnimationTimer.Interval = 110
             _intervalLevel = 8
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("½ðÒãôôÕÌÆ× ¾ÑÑöÒ") Then
             AnimationTimer.Interval = 130
             _intervalLevel = 7
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("ÀÏÑÅÔæÒï") Then
             AnimationTimer.Interval = 150
             _intervalLevel = 6
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("¾çÈÐÀ§ÆÅ") Then
             AnimationTimer.Interval = 160
             _intervalLevel = 5
         End If
-        If SizeComboBox.Text = SettingKeys.GetText("") Then
+        If SizeComboBox.Text = SettingKeys.DecodeString("¸ðÓÐÖµËÏÆÆ") Then
             AnimationTimer.Interval = 180
             _intervalLevel = 1
         End If

@@ -434,8 +434,8 @@ Partial Public NotInheritable Class MainForm3
 
             Try
 
-                If System.IO.Directory.Exists(_folderPaths(Me._selectedSlot, Me._pageIndex)) = True Then
-                    System.IO.Directory.Delete(_folderPaths(Me._selectedSlot, Me._pageIndex), True)
+                If ItemFolderExists(_folderPaths(Me._selectedSlot, Me._pageIndex)) = True Then
+                    DeleteItemFolder(_folderPaths(Me._selectedSlot, Me._pageIndex))
                 End If
 
 
@@ -565,7 +565,17 @@ Partial Public NotInheritable Class MainForm3
 
     Private Sub DisableNavigation(ByVal sender As Object, ByVal e As System.EventArgs) Handles AnimationTimer.Tick
 
-        AnimationTimer.Enabled = False
+        ' Plays the text areas at the speed's interval: each tick shows the next saved frame of
+        ' each text area's items (ProcessStrips). The page preview (DelayTimer) steps the same
+        ' counters, so this timer stops while it runs, as ResumeHover keeps it.
+        If DelayTimer.Enabled Then
+            AnimationTimer.Enabled = False
+            Exit Sub
+        End If
+        For _frameIndex3 = 1 To 10
+            If _cellKinds(panel, _currentPage2, _frameIndex3) = 1 Then ProcessStrips()
+        Next
+        RefreshPreviewImages(sender, e)
 
     End Sub
 

@@ -107,7 +107,7 @@ Partial Public Class MainForm3
         ' the next paint message.
         FooterPanel.Refresh()
     End Function
-    Private Sub IncrementLevel(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub IncrementLevel(ByVal sender As Object, ByVal e As System.EventArgs) Handles StopToolButton.Click
         ' The zoom stops at 10, and the layout is recomputed only when the level actually
         ' changes.
         If _panelStates(panel) < 10 Then
@@ -117,7 +117,7 @@ Partial Public Class MainForm3
 
     End Sub
 
-    Private Sub DecrementLevel(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DecrementLevel(ByVal sender As Object, ByVal e As System.EventArgs) Handles RefreshToolButton.Click
         ' The zoom never drops below 1; a zero zoom would collapse the board and every zone to
         ' nothing.
         If _panelStates(panel) > 1 Then

@@ -582,7 +582,6 @@ Partial Public NotInheritable Class MainForm3
             _outputStream.WriteByte(&H37)
             _writeOffset = 0
             Me.Enabled = False
-            _currentPanel = panel
             _panelIndex = panel
 
             If e = True Then

@@ -327,7 +327,7 @@ Partial Public NotInheritable Class MainForm3
         DialogHost.occ.refr.Show()
     End Sub
 
-    Private Sub nazhefx(ByVal d As System.Object, ByVal e As System.EventArgs)
+    Private Sub nazhefx(ByVal d As System.Object, ByVal e As System.EventArgs) Handles LoopCheckBox.CheckedChanged
         ' Writes the checkbox state to _activeFlags at the current panel, page and slot, replacing
         ' any earlier value there.
         If LoopCheckBox.Checked Then

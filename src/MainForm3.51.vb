@@ -12,18 +12,18 @@ Partial Public NotInheritable Class MainForm3
                         BrowseButton2.Enabled = False
                         ResetButton.Enabled = False
                         PollTimer2.Enabled = True
-                        If My.Computer.FileSystem.DirectoryExists((_basePaths(_selectedSlot, _pageIndex)) & yx) = True Then
+                        If ItemFolderExists((_basePaths(_selectedSlot, _pageIndex)) & yx) = True Then
 
-                            If My.Computer.FileSystem.DirectoryExists((_basePaths(_selectedSlot, _pageIndex)) & Chr(77)) = True Then
-                                My.Computer.FileSystem.DeleteDirectory((_basePaths(_selectedSlot, _pageIndex)) & Chr(77), FileIO.DeleteDirectoryOption.DeleteAllContents)
-                                My.Computer.FileSystem.RenameDirectory((_basePaths(_selectedSlot, _pageIndex)) & _pageIndex, Chr(77))
+                            If ItemFolderExists((_basePaths(_selectedSlot, _pageIndex)) & Chr(77)) = True Then
+                                DeleteItemFolder((_basePaths(_selectedSlot, _pageIndex)) & Chr(77))
+                                RenameItemFolder((_basePaths(_selectedSlot, _pageIndex)) & _pageIndex, Chr(77))
                             Else
-                                My.Computer.FileSystem.RenameDirectory((_basePaths(_selectedSlot, _pageIndex)) & _pageIndex, Chr(77))
+                                RenameItemFolder((_basePaths(_selectedSlot, _pageIndex)) & _pageIndex, Chr(77))
                             End If
-                            My.Computer.FileSystem.RenameDirectory((_basePaths(_selectedSlot, _pageIndex)) & yx, _pageIndex)
-                            My.Computer.FileSystem.RenameDirectory((_basePaths(_selectedSlot, _pageIndex)) & Chr(77), yx)
+                            RenameItemFolder((_basePaths(_selectedSlot, _pageIndex)) & yx, _pageIndex)
+                            RenameItemFolder((_basePaths(_selectedSlot, _pageIndex)) & Chr(77), yx)
 
-                            System.IO.File.Replace(_filePaths2(_selectedSlot, _pageIndex), _filePaths2(_selectedSlot, yx), (_basePaths(_selectedSlot, _pageIndex)) & Chr(0))
+                            System.IO.File.Replace(_filePaths2(_selectedSlot, _pageIndex), _filePaths2(_selectedSlot, yx), (_basePaths(_selectedSlot, _pageIndex)) & Chr(78))
 
                             Dim sw2 As New System.IO.StreamWriter(System.IO.File.Open(_filePaths2(_selectedSlot, _pageIndex), System.IO.FileMode.Create))
 
@@ -33,9 +33,9 @@ Partial Public NotInheritable Class MainForm3
                             sw2.Flush()
                             sw2.Close()
 
-                            System.IO.File.Replace((_basePaths(_selectedSlot, _pageIndex)) & Chr(0), _filePaths2(_selectedSlot, _pageIndex), (_basePaths(_selectedSlot, _pageIndex)) & Chr(0))
+                            System.IO.File.Replace((_basePaths(_selectedSlot, _pageIndex)) & Chr(78), _filePaths2(_selectedSlot, _pageIndex), Nothing)
 
-                            System.IO.File.Replace(_backupPaths(_selectedSlot, _pageIndex), _backupPaths(_selectedSlot, yx), (_basePaths(_selectedSlot, _pageIndex)) & Chr(0))
+                            System.IO.File.Replace(_backupPaths(_selectedSlot, _pageIndex), _backupPaths(_selectedSlot, yx), (_basePaths(_selectedSlot, _pageIndex)) & Chr(78))
 
                             Dim sw3 As New System.IO.StreamWriter(System.IO.File.Open(_backupPaths(_selectedSlot, _pageIndex), System.IO.FileMode.Create))
 
@@ -45,7 +45,7 @@ Partial Public NotInheritable Class MainForm3
                             sw3.Flush()
                             sw3.Close()
 
-                            System.IO.File.Replace((_basePaths(_selectedSlot, _pageIndex)) & Chr(0), _backupPaths(_selectedSlot, _pageIndex), (_basePaths(_selectedSlot, _pageIndex)) & Chr(0))
+                            System.IO.File.Replace((_basePaths(_selectedSlot, _pageIndex)) & Chr(78), _backupPaths(_selectedSlot, _pageIndex), Nothing)
                         End If
 
                         ScanSavedFiles()
@@ -160,6 +160,7 @@ Partial Public NotInheritable Class MainForm3
         If DelayTimer.Enabled = False Then
             Dim ng As Boolean
             Dim sw As Boolean
+            _panelIndex = panel
 
             TopMenuStrip.Enabled = False
             OpenToolButton.Enabled = False
@@ -460,6 +461,7 @@ Partial Public NotInheritable Class MainForm3
         LoadTileState()
         RenderPalette(Me, EventArgs.Empty)
         ResetPageBitmap(Me, EventArgs.Empty)
+        OnSecondaryCheckChanged(Me, EventArgs.Empty)
         _lastGroup2 = _currentPage2
     End Sub
 

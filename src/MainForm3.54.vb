@@ -38,13 +38,14 @@ Partial Public NotInheritable Class MainForm3
 
 #Region "area position and size"
     ''' <summary>
-    ''' The text area's X/Y/W/H spins: RefreshLayout2 applies them or puts them back, and the
-    ''' clock area's spins show the same edges, as every other place that loads them does.
+    ''' The text area's X/Y/W/H spins: RefreshLayout2 applies them or puts back a value that
+    ''' leaves the board (which comes through here again), and the clock area's spins show the
+    ''' same edges, as every other place that loads them does.
     ''' </summary>
     Private Sub ApplyAreaSpins(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimitSpin.ValueChanged, CountSpin.ValueChanged, TimeoutSpin.ValueChanged, RetrySpin.ValueChanged
         If _suppressUpdate Then Exit Sub
-        _suppressUpdate = True
         RefreshLayout2()
+        _suppressUpdate = True
         PathSpin.Value = LimitSpin.Value
         ThresholdSpin.Value = CountSpin.Value
         SuffixSpin.Value = TimeoutSpin.Value
@@ -63,12 +64,8 @@ Partial Public NotInheritable Class MainForm3
         CountSpin.Value = ThresholdSpin.Value
         TimeoutSpin.Value = SuffixSpin.Value
         RetrySpin.Value = PrefixSpin.Value
-        RefreshLayout2()
-        PathSpin.Value = LimitSpin.Value
-        ThresholdSpin.Value = CountSpin.Value
-        SuffixSpin.Value = TimeoutSpin.Value
-        PrefixSpin.Value = RetrySpin.Value
         _suppressUpdate = False
+        ApplyAreaSpins(sender, e)
         If _cellKinds(panel, _currentPage2, _selectedSlot) = 2 Then RefreshTimer2.Enabled = True
     End Sub
 #End Region

@@ -1235,7 +1235,7 @@ Partial Class MainForm3
         'SizeComboBox
         '
         Me.SizeComboBox.FormattingEnabled = True
-        Me.SizeComboBox.Items.AddRange(New Object() {SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem(""), SettingKeys.bem("")})
+        Me.SizeComboBox.Items.AddRange(New Object() {SettingKeys.DecodeString(ChrW(&H201C) & "ÚÒýÀðÈãÓÙ"), SettingKeys.DecodeString("¼µËÛÑÔ÷Åã"), SettingKeys.DecodeString("¼õÎãÈÒÇâ"), SettingKeys.DecodeString("¸ÅÒçÈÐÎâ"), SettingKeys.DecodeString("¾çÈÐÎâ"), SettingKeys.DecodeString("»ÎÒàÏéÖöÆÚÙÏÖ²É"), SettingKeys.DecodeString("º¯Î¨ÔæÓã»"), SettingKeys.DecodeString("½ðÒãôôÕÌÆ× ¾ÑÑöÒ"), SettingKeys.DecodeString("ÀÏÑÅÔæÒï"), SettingKeys.DecodeString("¾çÈÐÀ§ÆÅ"), SettingKeys.DecodeString("¸ðÓÐÖµËÏÆÆ")})
         Me.SizeComboBox.Location = New System.Drawing.Point(426, 28)
         Me.SizeComboBox.Name = SettingKeys.bem("|PR]P}PG" & Global.Microsoft.VisualBasic.ChrW(14) & Global.Microsoft.VisualBasic.ChrW(12))
         Me.SizeComboBox.Size = New System.Drawing.Size(67, 21)

@@ -44,17 +44,19 @@ Public Module Driver
     Public Function AnswerDialogs(ByVal result As DialogResult, Optional ByVal count As Integer = 1, Optional ByVal fill As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim timer As New Timer With {.Interval = 300}
+        ' The timer is off while a window is answered, so a fill may let the window's own timers run (Settle, PumpUntil).
         AddHandler timer.Tick, Sub()
+                                   timer.Stop()
                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                        If open.Modal Then
                                            seen.Add(open.GetType().Name)
                                            If fill IsNot Nothing Then fill(open)
                                            Dim button As Button = FindButton(open, If(result = DialogResult.OK Or result = DialogResult.Yes, {"Open", "Save", "OK", "Yes"}, {"Cancel", "No"}))
                                            If button IsNot Nothing Then button.PerformClick() Else open.DialogResult = result
-                                           If seen.Count >= count Then timer.Stop()
                                            Exit For
                                        End If
                                    Next
+                                   If seen.Count < count Then timer.Start()
                                End Sub
         timer.Start()
         Return seen

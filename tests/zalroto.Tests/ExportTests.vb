@@ -1,42 +1,41 @@
 Imports System.Drawing.Imaging
 
 ''' <summary>
-''' Sets up what the panel settings dialog, the page and area commands and an item editor
-''' leave behind: panel 1 (64 × 16 pixels) with page 1 holding a text area (slot 1, one item of
-''' three frames) and a clock area (slot 2).
+''' Panel 1 as the panel settings dialog leaves it, but small: 2 × 1 modules of 32 × 16, so a
+''' board of 64 × 16 pixels. Its page 1 holds a text area (slot 1, x 0..40, one item of three
+''' frames as an item editor writes it) and a clock area (slot 2, x 40..64).
 ''' </summary>
-Friend Module PageSetup
-    Public Function NewWindowWithPage(ByVal colorTone As Short, ByVal card As String) As MainForm3
+Friend Module BoardOutputSetup
+    Public Function NewWindowWithTextAndClock(ByVal colorTone As Short, ByVal card As String, Optional ByVal cheed As Short = 0, Optional ByVal itemFrames As Integer = 3, Optional ByVal withClock As Boolean = True) As MainForm3
         Dim window As New MainForm3()
+        AddHandler window.Disposed, Sub() CType(Field(window, "_components"), IDisposable).Dispose()
         window.Show()
-        ' Let the start-up timers (StatusTimer, then PollTimer) run out first.
-        WaitFor(Function() Not CType(Field(window, "StatusTimer"), Timer).Enabled AndAlso Not CType(Field(window, "PollTimer"), Timer).Enabled, 10)
+        PumpUntil(Function() Not CType(Field(window, "StatusTimer"), Timer).Enabled AndAlso Not CType(Field(window, "PollTimer"), Timer).Enabled)
         Dim folder As String = NewTempFolder()
         SetField(window, "work", folder)
-        With WindowsApplication1.Settings1.Default
-            .WorkFolder = folder
-            .namfold = "p"
-        End With
-        ' What AddPanel_Click takes from the settings dialog.
+        WindowsApplication1.Settings1.Default.WorkFolder = folder
+        WindowsApplication1.Settings1.Default.namfold = "p"
         CType(Field(window, "_cellWidths2"), Short())(1) = 2
         CType(Field(window, "_cellHeights2"), Short())(1) = 1
         CType(Field(window, "_colorTones"), Short())(1) = colorTone
         CType(Field(window, "_cardNames"), String())(1) = card
+        CType(Field(window, "_checkValues"), Short())(1) = cheed
         CType(Field(window, "_boolRowFlags"), Boolean())(1) = True
+        Tree(window).Nodes.Clear()
         Invoke(window, "BuildNodeIndexes")
         Invoke(window, "BuildTreeNodes")
-        Dim tree As TreeView = CType(Field(window, "ContentTree"), TreeView)
-        ' Add page (NewToolButton), then a text area and a clock area on it (the page's menu).
-        tree.SelectedNode = tree.Nodes(0)
+        Invoke(window, "RefreshLayout")
+        Tree(window).SelectedNode = Tree(window).Nodes(0)
         Click(window, "AddPageNodes")
-        SetField(window, "_currentPage2", 1)
-        tree.SelectedNode = tree.Nodes(0).Nodes(0)
+        Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
+        ClickNode(window, page)
+        Tree(window).SelectedNode = page
         Click(window, "AddLeafNode")
-        tree.SelectedNode = tree.Nodes(0).Nodes(0)
-        Click(window, "AddBranchNode")
+        Tree(window).SelectedNode = page
+        If withClock Then Click(window, "AddBranchNode")
         SetEdges(window, 1, 0, 40)
         SetEdges(window, 2, 40, 64)
-        ' The item an item editor writes for slot 1: three frames of a moving text.
+        ' The item: a 10 × 12 red block moving right by 12 pixels a frame.
         With WindowsApplication1.Settings1.Default
             .panel = 1
             .ProgramType = 1
@@ -45,10 +44,10 @@ Friend Module PageSetup
             .AnimationHeight = 16
         End With
         Dim frames As New List(Of Bitmap)
-        For frame As Integer = 0 To 2
+        For frame As Integer = 0 To itemFrames - 1
             Dim image As New Bitmap(40, 16, PixelFormat.Format24bppRgb)
             Using g As Graphics = Graphics.FromImage(image)
-                g.FillRectangle(Brushes.Red, frame * 12, 2, 10, 12)
+                g.FillRectangle(Brushes.Lime, (frame * 12) Mod 40, 2, 10, 12)
             End Using
             frames.Add(image)
         Next
@@ -66,59 +65,94 @@ Friend Module PageSetup
         CType(Field(window, "_bottomEdge"), Short(,,))(1, 1, slot) = 16
     End Sub
 
-    ''' <summary>Pumps messages until the condition holds or the seconds run out.</summary>
-    Public Function WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Integer) As Boolean
-        Dim until As DateTime = DateTime.Now.AddSeconds(seconds)
-        Do Until condition() OrElse DateTime.Now > until
-            Application.DoEvents()
-            Threading.Thread.Sleep(5)
-        Loop
-        Return condition()
+    ''' <summary>Presses the export button, names the file in the save dialog and waits for the export to end.</summary>
+    Public Function Export(ByVal window As MainForm3, ByVal target As String) As Byte()
+        Dim dialog As FileDialog = CType(Field(window, "SaveDialog"), FileDialog)
+        AnswerDialogs(DialogResult.OK, 1, Sub(form) TypeFileName(dialog, target))
+        Click(window, "SaveButton_Click")
+        Assert.True(PumpUntil(Function() window.Enabled AndAlso Not CType(Field(window, "WaitTimer"), Timer).Enabled, 120))
+        Return File.ReadAllBytes(target)
     End Function
 End Module
 
+
+''' <summary>
+''' Export (the toolbar's large button): the header SaveFile writes, the clock frames nazheles writes
+''' on EffectTimer1, the page frames AdvanceFrame writes on WaitTimer through the writer that
+''' DispatchPanelAction picks.
+''' </summary>
 Public Class ExportTests
-    Sub Dump(c As Control, ind As String)
-        Console.WriteLine(ind & c.GetType().Name & " '" & c.Text & "' " & c.Name)
-        For Each k As Control In c.Controls
-            Dump(k, ind & "  ")
-        Next
+    ' 233 bytes of settings, the 807 bytes of _inputBuffer (nothing fills it: zeros) and &H37.
+    Private Const HeaderLength As Integer = 1041
+    ' nazheles: 633 clock frames and 27 frames of padding, 4096 bytes each on a panel of 8 modules or less.
+    Private Const ClockLength As Integer = 660 * 4096
+    ' A page frame while BackupCheck is checked (as the designer sets it): 11 planes of 4096 bytes.
+    Private Const FrameLength As Integer = 11 * 4096
+
+    ''' <summary>Card "l" &amp; ChrW(12): a one-colour panel goes to ExportBitplanes, a full-colour one to ExportTiles2.</summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(2)>
+    Public Sub ExportWritesHeaderClockAndPageFramesAndGivesTheWindowBack(ByVal colorTone As Short)
+        Using window As MainForm3 = NewWindowWithTextAndClock(colorTone, "l" & ChrW(12))
+            CType(Field(window, "DayCheck6"), CheckBox).Checked = False
+            CType(Field(window, "PeriodCheck1"), CheckBox).Checked = True
+            CType(Field(window, "PeriodStart1"), DateTimePicker).Value = New DateTime(2020, 1, 1, 8, 30, 0)
+            CType(Field(window, "PeriodEnd1"), DateTimePicker).Value = New DateTime(2020, 1, 1, 17, 45, 0)
+            Dim bytes As Byte() = Export(window, NewTempFolder() & "page.bin")
+
+            ' The item has three frames, so the page runs three steps; AdvanceFrame writes steps 2 and 3.
+            Dim mark As Integer = CInt(Field(window, "_currentMark"))
+            Assert.Equal(3, mark)
+            Assert.Equal({120, 120, 120, 120, 16, 0}, bytes.Take(6).Select(Function(b) CInt(b)).ToArray())
+            Assert.Equal(20, CInt(bytes(12)))
+            ' The size the header declares, in blocks of 2048: mark + 1 page frames and the clock frames.
+            Assert.Equal(((mark + 1) * FrameLength + ClockLength) \ 2048, bytes(20) + bytes(21) * 256 + bytes(22) * 65536)
+            Assert.Equal(1, bytes(25) And 1)
+            ' Days: all but the sixth. The first period runs 08:30 to 17:45, the other two are off.
+            Assert.Equal(127 - 32, CInt(bytes(39)))
+            Assert.Equal({1, 0, 0}, bytes.Skip(36).Take(3).Select(Function(b) CInt(b)).ToArray())
+            Assert.Equal({8, 30, 17, 45, 255, 255, 255, 255}, bytes.Skip(40).Take(8).Select(Function(b) CInt(b)).ToArray())
+            Assert.Equal(&H37, CInt(bytes(HeaderLength - 1)))
+            Assert.Equal(HeaderLength + ClockLength + (mark - 1) * FrameLength, bytes.Length)
+
+            Dim bar As ProgressBar = CType(Field(window, "LoadProgress"), ProgressBar)
+            Assert.Equal(bar.Maximum, bar.Value)
+            Assert.False(bar.Visible)
+            Assert.True(window.Enabled)
+            For Each name As String In {"MainToolStrip", "TopMenuStrip", "FooterPanel"}
+                Assert.True(CType(Field(window, name), Control).Enabled, name)
+            Next
+            Assert.False(CType(Field(window, "EffectTimer1"), Timer).Enabled)
+        End Using
     End Sub
-    <Fact>
-    Public Sub Trial()
-        Using window As MainForm3 = NewWindowWithPage(0, "l" & ChrW(12))
-            Dim target As String = NewTempFolder() & "out.bin"
-            Dim dialog As SaveFileDialog = CType(Field(window, "SaveDialog"), SaveFileDialog)
-            Dim accept As New Timer With {.Interval = 50}
-            AddHandler accept.Tick, Sub()
-                                        For Each f As Form In Application.OpenForms
-                                            If f IsNot window AndAlso f.Modal Then
-                                                Console.WriteLine("modal: " & f.GetType().FullName & " " & f.Text)
-                                                For Each c As Control In f.Controls
-                                                    If TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = target
-                                                Next
-                                                Console.WriteLine("accept: " & (f.AcceptButton IsNot Nothing))
-                                                f.AcceptButton.PerformClick()
-                                                Console.WriteLine("fn: " & dialog.FileName)
-                                                Exit For
-                                            End If
-                                        Next
-                                    End Sub
-            accept.Start()
-            Console.WriteLine("counts=" & String.Join(",", CType(Field(window, "_countsPerSlot"), Integer()).Select(Function(x) x.ToString())))
-            Click(window, "SaveButton_Click")
-            Console.WriteLine("total=" & Field(window, "_frameTotal").ToString() & " mark=" & Field(window, "_currentMark").ToString() & " enabled=" & window.Enabled & " acc=" & accept.Enabled)
-            Dim st As Stream = CType(Field(window, "_outputStream"), Stream)
-            Console.WriteLine("after click pos=" & st.Position)
-            Dim last As Long = -1
-            Dim done As Boolean = WaitFor(Function()
-                                              If st.CanSeek AndAlso st.Position <> last Then last = st.Position : Console.WriteLine("pos=" & last & " tick=" & Field(window, "_tickCounter").ToString() & " step=" & Field(window, "_currentStep").ToString())
-                                              Return window.Enabled
-                                          End Function, 120)
-            Console.WriteLine("done=" & done & " len=" & New FileInfo(target).Length)
-            Dim bytes As Byte() = File.ReadAllBytes(target)
-            Console.WriteLine("blocks=" & (bytes(20) + bytes(21) * 256 + bytes(22) * 65536))
-            File.Copy(target, "/tmp/ex_out.bin", True)
+
+    ''' <summary>
+    ''' A known page as AdvanceFrame hands it to the writer: a 64 × 16 board, black but for a red
+    ''' pixel at (5, 3) and a green one at (20, 12). With BackupCheck off the frame is one plane of
+    ''' 4096 bytes: the 64 columns right-aligned (from 2048), 32 bytes a column (2 passes × 8 rows ×
+    ''' 2 samples), rows bottom-up, bit k of a byte for the rows 8k to 8k+7.
+    ''' </summary>
+    <Theory>
+    <InlineData(0, "ExportTiles2", 2048 + 5 * 32 + 4 * 2, 2048 + 5 * 32 + 16 + 4 * 2 + 1, 2048 + 20 * 32 + 3 * 2 + 1)>
+    <InlineData(1, "ExportDitheredBitmap2", 2048 + 5 * 32 + 4 * 2 + 1, 2048 + 5 * 32 + 16 + 4 * 2, 2048 + 20 * 32 + 16 + 3 * 2 + 1)>
+    Public Sub WriterPutsAKnownPageIntoTheFrameBytes(ByVal cheed As Short, ByVal writer As String, ByVal red1 As Integer, ByVal red2 As Integer, ByVal green As Integer)
+        Using window As MainForm3 = NewWindowWithTextAndClock(2, "l" & ChrW(12), cheed)
+            Dim page As New Bitmap(64, 16, PixelFormat.Format24bppRgb)
+            page.SetPixel(5, 3, Color.FromArgb(255, 0, 0))
+            page.SetPixel(20, 12, Color.FromArgb(0, 255, 0))
+            SetField(window, "_sourceBitmap", page)
+            CType(Field(window, "BackupCheck"), CheckBox).Checked = False
+            Dim target As String = NewTempFolder() & writer
+            SetField(window, "_outputStream", New FileStream(target, FileMode.Create))
+            Invoke(window, "DispatchPanelAction")
+            CType(Field(window, "_outputStream"), FileStream).Close()
+
+            Dim expected(4095) As Byte
+            expected(red1) = 1
+            expected(red2) = 1
+            expected(green) = 2
+            Assert.Equal(expected, File.ReadAllBytes(target))
         End Using
     End Sub
 End Class

@@ -8,8 +8,11 @@ Imports System.Drawing.Imaging
 Friend Module PanelSetup
     Public Function NewWindowWithPanel(ByVal colorTone As Short) As MainForm3
         Dim window As New MainForm3()
+        ' The form leaves its timers running when it is disposed; a test's window must not tick on.
+        AddHandler window.Disposed, Sub() CType(Field(window, "_components"), IDisposable).Dispose()
         window.Show()
-        Application.DoEvents()
+        ' Start-up ends when StatusTimer and PollTimer have run and switched themselves off.
+        PumpUntil(Function() Not CType(Field(window, "StatusTimer"), Timer).Enabled AndAlso Not CType(Field(window, "PollTimer"), Timer).Enabled)
         CType(Field(window, "_cellWidths2"), Short())(1) = 8
         CType(Field(window, "_cellHeights2"), Short())(1) = 8
         CType(Field(window, "_scaleX"), Short())(1) = 32
@@ -26,7 +29,7 @@ Friend Module PanelSetup
     End Function
 
     ''' <summary>Panel 1 with page 1 added from the toolbar, the page selected.</summary>
-    Public Function NewWindowWithPage(ByVal colorTone As Short) As MainForm3
+    Public Function NewWindowWithEmptyPage(ByVal colorTone As Short) As MainForm3
         Dim window As MainForm3 = NewWindowWithPanel(colorTone)
         Tree(window).SelectedNode = Tree(window).Nodes(0)
         Click(window, "AddPageNodes")
@@ -54,9 +57,11 @@ Friend Module PanelSetup
         Return CType(Field(window, name), Short(,,))(1, 1, slot)
     End Function
 
-    ''' <summary>The board image the canvas shows, as the timers leave it.</summary>
-    Public Function Canvas(ByVal window As MainForm3) As Bitmap
-        Return CType(CType(Field(window, "PointerPictureBox"), PictureBox).Image, Bitmap)
+    ''' <summary>A pixel of the board image the canvas shows (the whole board, 256 × 128), or -1 before there is one.</summary>
+    Public Function CanvasPixel(ByVal window As MainForm3, ByVal x As Integer, ByVal y As Integer) As Integer
+        Dim image As Bitmap = CType(CType(Field(window, "PointerPictureBox"), PictureBox).Image, Bitmap)
+        If image Is Nothing OrElse image.Width <> 256 Then Return -1
+        Return image.GetPixel(x, y).ToArgb()
     End Function
 
     Public Sub Press(ByVal window As MainForm3, ByVal handler As String, ByVal sender As Control, ByVal x As Integer, ByVal y As Integer)
@@ -103,13 +108,13 @@ Public Class PageAreaTests
 
     <Fact>
     Public Sub PageBackgroundColourThenImageShowsOnTheCanvas()
-        Using window As MainForm3 = NewWindowWithPage(0)
+        Using window As MainForm3 = NewWindowWithEmptyPage(0)
             ' Colour: the colour radio is on; a click on its palette strip picks the colour.
             Dim strip As PictureBox = CType(Field(window, "BackgroundColorBox"), PictureBox)
             Assert.True(Box(window, "BackgroundColorGroupBox").Enabled)
             Press(window, "PickColorFromImage", strip, 150, 10)
             Dim picked As Color = CType(strip.Image, Bitmap).GetPixel(150, 10)
-            Assert.True(PumpUntil(Function() Canvas(window).Width = 256 AndAlso Canvas(window).GetPixel(128, 64).ToArgb() = picked.ToArgb()))
+            Assert.True(PumpUntil(Function() CanvasPixel(window, 128, 64) = picked.ToArgb()))
             ' Image file: the image radio, then the path typed into its box.
             Dim file As String = NewTempFolder() & "back.png"
             Using image As New Bitmap(64, 32, PixelFormat.Format24bppRgb)
@@ -122,7 +127,7 @@ Public Class PageAreaTests
             Assert.True(Box(window, "BackgroundPathTextBox").Enabled)
             Assert.False(Box(window, "BackgroundColorGroupBox").Enabled)
             Box(window, "BackgroundPathTextBox").Text = file
-            Assert.True(PumpUntil(Function() Canvas(window).GetPixel(128, 64).ToArgb() = Color.Blue.ToArgb()))
+            Assert.True(PumpUntil(Function() CanvasPixel(window, 128, 64) = Color.Blue.ToArgb()))
             Assert.Equal(file, CType(Field(window, "_captionTexts"), String(,,))(1, 1, 1))
             Assert.True(CType(Field(window, "_boolGrid21"), Boolean(,,))(1, 1, 1))
             Assert.False(CType(Field(window, "_boolGrid20"), Boolean(,,))(1, 1, 1))
@@ -131,21 +136,21 @@ Public Class PageAreaTests
 
     <Fact>
     Public Sub PageBorderColourShowsOnTheCanvas()
-        Using window As MainForm3 = NewWindowWithPage(0)
+        Using window As MainForm3 = NewWindowWithEmptyPage(0)
             ' No pattern chosen: the border colour group is usable and its strip picks the colour.
             Assert.True(PumpUntil(Function() Box(window, "BackColorGroupBox").Enabled))
             Dim strip As PictureBox = CType(Field(window, "BackColorBox"), PictureBox)
             Press(window, "PickColorFromPreview", strip, 100, 10)
             Dim picked As Integer = CType(strip.Image, Bitmap).GetPixel(100, 10).ToArgb()
-            Assert.True(PumpUntil(Function() Canvas(window).Width = 256 AndAlso Canvas(window).GetPixel(0, 0).ToArgb() = picked AndAlso Canvas(window).GetPixel(255, 127).ToArgb() = picked))
-            Assert.Equal(picked, Canvas(window).GetPixel(0, 64).ToArgb())
-            Assert.NotEqual(picked, Canvas(window).GetPixel(128, 64).ToArgb())
+            Assert.True(PumpUntil(Function() CanvasPixel(window, 0, 0) = picked AndAlso CanvasPixel(window, 255, 127) = picked))
+            Assert.Equal(picked, CanvasPixel(window, 0, 64))
+            Assert.NotEqual(picked, CanvasPixel(window, 128, 64))
         End Using
     End Sub
 
     <Fact>
     Public Sub ScheduleAndSpeedControlsBecomeUsable()
-        Using window As MainForm3 = NewWindowWithPage(0)
+        Using window As MainForm3 = NewWindowWithEmptyPage(0)
             For n As Integer = 1 To 3
                 Dim check As CheckBox = CType(Field(window, "PeriodCheck" & n), CheckBox)
                 Assert.False(Box(window, "PeriodStart" & n).Enabled)
@@ -164,7 +169,7 @@ Public Class PageAreaTests
 
     <Fact>
     Public Sub AreasAreAddedSelectedMovedSizedAndDeleted()
-        Using window As MainForm3 = NewWindowWithPage(0)
+        Using window As MainForm3 = NewWindowWithEmptyPage(0)
             Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
             Dim kinds As Byte(,,) = CType(Field(window, "_cellKinds"), Byte(,,))
             ' Add a text area and a clock area from the page node's menu.
@@ -189,12 +194,14 @@ Public Class PageAreaTests
             Assert.False(Box(window, "ListPageGroupBox").Visible)
             Assert.Equal(CDec(Edge(window, "_leftEdge", 2)), Spin(window, "PathSpin").Value)
 
-            ' Move the text area with the mouse: press inside it and drag right.
+            ' Move the text area with the mouse: a click selects it, then press inside it and drag right.
             Dim left As Short = Edge(window, "_leftEdge", 1)
             Dim x As Integer = text.Width \ 2, y As Integer = text.Height \ 2
             Press(window, "MainPreview_MouseDown", text, x, y)
+            Press(window, "MainPreview_MouseUp", text, x, y)
             Assert.True(Box(window, "ListPageGroupBox").Visible)
             Press(window, "OnEditorMouseMove", text, x, y)
+            Press(window, "MainPreview_MouseDown", text, x, y)
             For i As Integer = 1 To 5
                 Press(window, "OnEditorMouseMove", text, x + 20, y)
             Next
@@ -209,11 +216,14 @@ Public Class PageAreaTests
 
             ' Move and size the clock area with its spins.
             ClickNode(window, page.Nodes(1))
+            Dim clockWidth As Integer = Edge(window, "_rightEdge", 2) - Edge(window, "_leftEdge", 2)
             Spin(window, "PathSpin").Value = 120
             Spin(window, "PrefixSpin").Value = 40
+            Assert.Equal(120, Edge(window, "_leftEdge", 2))
+            Assert.Equal(120 + clockWidth, Edge(window, "_rightEdge", 2))
+            Assert.Equal(40, Edge(window, "_bottomEdge", 2) - Edge(window, "_originY", 2))
             Assert.Equal(240, clock.Left)
             Assert.Equal(80, clock.Height)
-            Assert.Equal(160, Edge(window, "_bottomEdge", 2) + Edge(window, "_originY", 2) * 0 + 120)
 
             ' Delete the clock area from its menu.
             Tree(window).SelectedNode = page.Nodes(1)
@@ -226,12 +236,31 @@ Public Class PageAreaTests
 
     <Fact>
     Public Sub SpinValuesOffTheBoardAreRefused()
-        Using window As MainForm3 = NewWindowWithPage(0)
+        Using window As MainForm3 = NewWindowWithEmptyPage(0)
             Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
             Tree(window).SelectedNode = page
             Click(window, "AddLeafNode")
             ClickNode(window, page.Nodes(0))
-            Dim width As Spin = Nothing
+            Dim text As Control = Box(window, "MainPreview")
+            Dim width As Integer = Edge(window, "_rightEdge", 1) - Edge(window, "_leftEdge", 1)
+            ' A width that runs off the 256-pixel board goes back to the area's width.
+            Spin(window, "TimeoutSpin").Value = 1000
+            Assert.Equal(CDec(width), Spin(window, "TimeoutSpin").Value)
+            Assert.Equal(width, Edge(window, "_rightEdge", 1) - Edge(window, "_leftEdge", 1))
+            Assert.Equal(width * 2, text.Width)
+            ' An X past the board is pulled back to the last X where the area still fits.
+            Spin(window, "LimitSpin").Value = 250
+            Assert.Equal(CDec(256 - width), Spin(window, "LimitSpin").Value)
+            Assert.Equal(256 - width, Edge(window, "_leftEdge", 1))
+            Assert.Equal(256, Edge(window, "_rightEdge", 1))
+            Assert.Equal((256 - width) * 2, text.Left)
+            ' A width under the smallest (9) comes back as 8 and leaves the area as it was.
+            Spin(window, "TimeoutSpin").Value = 3
+            Assert.Equal(8D, Spin(window, "TimeoutSpin").Value)
+            Assert.Equal(width, Edge(window, "_rightEdge", 1) - Edge(window, "_leftEdge", 1))
+            ' A value outside the spin's own range is refused by the control.
+            Assert.Throws(Of ArgumentOutOfRangeException)(Sub() Spin(window, "CountSpin").Value = -1)
+            Assert.Equal(0, Edge(window, "_originY", 1))
         End Using
     End Sub
 End Class

@@ -1,0 +1,122 @@
+''' <summary>
+''' Panel 1, page 1 and a text area (area 1, selected), as the panel settings dialog and the
+''' tree's menus leave them, with the project (Settings1.WorkFolder, namfold and the window's
+''' work field) in a new temp folder; and the two item editors driven as their openers show them.
+''' </summary>
+Friend Module TextAreaSetup
+    Public Function NewTextAreaWindow() As MainForm3
+        Dim folder As String = NewTempFolder()
+        Settings1.Default.WorkFolder = folder
+        Settings1.Default.namfold = "show"
+        Dim window As New MainForm3()
+        window.Show()
+        Application.DoEvents()
+        SetField(window, "work", folder)
+        ' Panel 1 as AddPanel_Click leaves it after its dialog: 8 x 8 modules of 32 x 16.
+        CType(Field(window, "_cellWidths2"), Short())(1) = 8
+        CType(Field(window, "_cellHeights2"), Short())(1) = 8
+        CType(Field(window, "_scaleX"), Short())(1) = 32
+        CType(Field(window, "_scaleY"), Short())(1) = 16
+        CType(Field(window, "_boolRowFlags"), Boolean())(1) = True
+        Dim tree As TreeView = CType(Field(window, "ContentTree"), TreeView)
+        tree.Nodes.Clear()
+        Invoke(window, "BuildNodeIndexes")
+        Invoke(window, "BuildTreeNodes")
+        Invoke(window, "SaveCurrentSheet")
+        Invoke(window, "LoadTileState")
+        Invoke(window, "RefreshLayout")
+        ' Page 1 from the toolbar, then a text area from the page's menu, selected in the tree.
+        tree.SelectedNode = tree.Nodes(0)
+        Click(window, "AddPageNodes")
+        Dim page As TreeNode = tree.Nodes(0).Nodes(0)
+        Invoke(window, "OnTreeNodeMouseClick", tree, New TreeNodeMouseClickEventArgs(page, MouseButtons.Left, 1, 0, 0))
+        tree.SelectedNode = page
+        Click(window, "AddLeafNode")
+        Invoke(window, "OnTreeNodeMouseClick", tree, New TreeNodeMouseClickEventArgs(page.Nodes(0), MouseButtons.Left, 1, 0, 0))
+        Return window
+    End Function
+
+    ''' <summary>Lets the program's timers run until the condition holds or the seconds run out.</summary>
+    Public Function RunUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
+        Dim until As DateTime = DateTime.Now.AddSeconds(seconds)
+        Do Until condition() OrElse DateTime.Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+        Return condition()
+    End Function
+
+    Public Function ItemList(ByVal window As MainForm3) As ListBox
+        Return CType(Field(window, "ItemsListBox"), ListBox)
+    End Function
+
+    Public Function ListedItems(ByVal window As MainForm3) As String()
+        Return ItemList(window).Items.Cast(Of Object)().Select(Function(o) CStr(o)).ToArray()
+    End Function
+
+    ''' <summary>The header of item number n of area 1 on panel 1, page 1, as ScanSavedFiles looks for it (hidden tokens as they are).</summary>
+    Public Function ItemHeader(ByVal window As MainForm3, ByVal n As Integer) As String
+        Return CStr(Field(window, "work")) & "show" & "cO^QZS1c1c1c" & n & ChrW(17) & "KGK"
+    End Function
+
+    Public Function ItemCaption(ByVal window As MainForm3, ByVal n As Integer) As String
+        Return CStr(Field(window, "work")) & "show" & "cO^QZS1c1c1ck" & n & ChrW(17) & "KGK"
+    End Function
+
+    Public Function ItemFrame(ByVal window As MainForm3, ByVal n As Integer, ByVal frame As Integer) As String
+        Return CStr(Field(window, "work")) & "show" & "cO^QZS1c1c1c" & n & "c" & frame & ChrW(17) & "]RO"
+    End Function
+
+    ''' <summary>New text item: the area's button opens MainForm; the message and effect are set, the frames rendered, and OK pressed.</summary>
+    Public Sub MakeTextItem(ByVal window As MainForm3, ByVal message As String, ByVal effect As Integer)
+        AnswerDialogs(DialogResult.OK, 1, Sub(f)
+                                              Dim editor As MainForm = CType(f, MainForm)
+                                              CType(Field(editor, "MessageTextBox"), TextBox).Text = message
+                                              CType(Field(editor, "EffectSelector"), ComboBox).SelectedIndex = effect
+                                              RunUntil(Function() TextRendered(editor), 30)
+                                              CType(Field(editor, "OkButton"), Button).PerformClick()
+                                          End Sub)
+        Click(window, "SaveSelectedSlot")
+    End Sub
+
+    Private Function TextRendered(ByVal editor As MainForm) As Boolean
+        Return CType(Field(editor, "ToolsGroup"), Control).Enabled AndAlso Not CType(Field(editor, "MonitorTimer"), Timer).Enabled AndAlso Not CType(Field(editor, "AnimationTimer"), Timer).Enabled AndAlso CInt(Field(editor, "Cursor")) > 1
+    End Function
+
+    ''' <summary>New animation item: the area's button opens AnimationForm; the text is typed, one effect command run and Save pressed.</summary>
+    Public Sub MakeAnimationItem(ByVal window As MainForm3, ByVal text As String, ByVal command As Short)
+        AnswerDialogs(DialogResult.OK, 1, Sub(f)
+                                              Dim editor As AnimationForm = CType(f, AnimationForm)
+                                              Settle(300)
+                                              CType(Field(editor, "SearchTextBox"), TextBox).Text = text
+                                              editor.HandleCommand(command)
+                                              Settle(300)
+                                              CType(Field(editor, "SaveButton"), Button).PerformClick()
+                                          End Sub)
+        Click(window, "OnSaveSettingsClick")
+    End Sub
+End Module
+
+Public Class ItemEditorTests
+    <Fact>
+    Public Sub TextEditorSavesAnItemTheListFinds()
+        Using window As MainForm3 = NewTextAreaWindow()
+            MakeTextItem(window, "HELLO", 0)
+            Assert.Equal({"HELLO"}, ListedItems(window))
+            Dim header As String() = File.ReadAllLines(ItemHeader(window, 1))
+            Assert.True(CInt(header(2)) > 1)
+            Assert.True(File.Exists(ItemFrame(window, 1, CInt(header(2)))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnimationEditorSavesAnItemTheListFinds()
+        Using window As MainForm3 = NewTextAreaWindow()
+            MakeAnimationItem(window, "WAVE", 205)
+            Assert.Equal({"WAVE"}, ListedItems(window))
+            Dim header As String() = File.ReadAllLines(ItemHeader(window, 1))
+            Assert.True(CInt(header(2)) > 1)
+            Assert.True(File.Exists(ItemFrame(window, 1, CInt(header(2)))))
+        End Using
+    End Sub
+End Class
