@@ -371,7 +371,11 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub BrowseImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        SourceFileDialog.Filter = SettingKeys.Decode("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
+        Try
+            SourceFileDialog.Filter = SettingKeys.Decode("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
+        Catch ex As ArgumentException
+            ' The hidden filter is no filter string here: the dialog then lists every file.
+        End Try
         If SourceFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Settings1.Default.FileName = SourceFileDialog.FileName
             DialogHost.Forms.ImportForm.ShowDialog()
@@ -379,7 +383,11 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub BrowseImageAgain(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        SourceFileDialog.Filter = SettingKeys.Decode("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
+        Try
+            SourceFileDialog.Filter = SettingKeys.Decode("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
+        Catch ex As ArgumentException
+            ' The hidden filter is no filter string here: the dialog then lists every file.
+        End Try
         If SourceFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Settings1.Default.FileName = SourceFileDialog.FileName
             DialogHost.Forms.ImportForm.ShowDialog()

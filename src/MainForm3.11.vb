@@ -68,9 +68,9 @@ Partial Public NotInheritable Class MainForm3
             Dim index As Int16
             For index = 1 To 1000
 
-                If System.IO.File.Exists(Application.StartupPath & "" & index & "") = True Then
+                If System.IO.File.Exists(Application.StartupPath & SettingKeys.Decode(ChrW(16) & "]PM[ZM" & ChrW(16)) & index & SettingKeys.Decode(ChrW(17) & "]RO")) = True Then
 
-                    _canvasImage = New Bitmap(Application.StartupPath & "" & index & "")
+                    _canvasImage = New Bitmap(Application.StartupPath & SettingKeys.Decode(ChrW(16) & "]PM[ZM" & ChrW(16)) & index & SettingKeys.Decode(ChrW(17) & "]RO"))
                     If _canvasImage.Width <= 64 Then
                         If _canvasImage.Height <= 32 Then
 

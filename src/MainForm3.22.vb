@@ -14,6 +14,8 @@ Partial Public NotInheritable Class MainForm3
         ' matching header is found.
         _lockedFlags(panel, _currentPage2, _selectedSlot) = False
         ItemsListBox.Items.Clear()
+        ' The list has no selection now, so delete waits for an item to be chosen (SelectListItem).
+        BrowseButton.Enabled = False
         ' 1-based count of matches. It is the second index into the path tables, so up to 100
         ' entries can be filled per slot.
         Dim found As Short = 0

@@ -277,6 +277,9 @@ Partial Public Class MainForm3
             End If
             _activePanelAlt += 1
         Loop
+        ' Controls.Add of a control already in ContentPanel sends it to the back under .NET and
+        ' leaves it where it is under Mono: the board image goes to the back here as the Adds mean.
+        PointerPictureBox.SendToBack()
         ' The timer starts only after the zones are visible and stacked, so the first
         ' automatic refresh already sees the final order.
         AutoRefreshTimer.Enabled = True

@@ -41,22 +41,29 @@ Public Module Driver
     ''' Answers the next modal windows the code opens (a file dialog, a message box, a form) with
     ''' the given result, as a user closing them would; the list names what it answered.
     ''' </summary>
+    Private _answering As Timer
+
     Public Function AnswerDialogs(ByVal result As DialogResult, Optional ByVal count As Integer = 1, Optional ByVal fill As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
+        ' An earlier test's answers that found no window must not answer this test's windows.
+        If _answering IsNot Nothing Then _answering.Dispose()
         Dim timer As New Timer With {.Interval = 300}
+        _answering = timer
         ' The timer is off while a window is answered, so a fill may let the window's own timers run (Settle, PumpUntil).
         AddHandler timer.Tick, Sub()
                                    timer.Stop()
                                    For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                        If open.Modal Then
                                            seen.Add(open.GetType().Name)
+                                           ' Mono's file dialog makes thumbnails on a thread that waits for this one: let it finish first.
+                                           If open.GetType().Name = "DialogForm" Then Settle(1500)
                                            If fill IsNot Nothing Then fill(open)
                                            Dim button As Button = FindButton(open, If(result = DialogResult.OK Or result = DialogResult.Yes, {"Open", "Save", "OK", "Yes"}, {"Cancel", "No"}))
                                            If button IsNot Nothing Then button.PerformClick() Else open.DialogResult = result
                                            Exit For
                                        End If
                                    Next
-                                   If seen.Count < count Then timer.Start()
+                                   If seen.Count < count And _answering Is timer Then timer.Start()
                                End Sub
         timer.Start()
         Return seen

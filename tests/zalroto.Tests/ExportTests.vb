@@ -2,11 +2,11 @@ Imports System.Drawing.Imaging
 
 ''' <summary>
 ''' Panel 1 as the panel settings dialog leaves it, but small: 2 × 1 modules of 32 × 16, so a
-''' board of 64 × 16 pixels. Its page 1 holds a text area (slot 1, x 0..40, one item of three
-''' frames as an item editor writes it) and a clock area (slot 2, x 40..64).
+''' board of 64 × 16 pixels. Its page 1 holds a text area (slot 1, x 0..40, one item of
+''' itemFrames frames as an item editor writes it) and a clock area (slot 2, x 40..64).
 ''' </summary>
 Friend Module BoardOutputSetup
-    Public Function NewWindowWithTextAndClock(ByVal colorTone As Short, ByVal card As String, Optional ByVal cheed As Short = 0, Optional ByVal itemFrames As Integer = 3, Optional ByVal withClock As Boolean = True) As MainForm3
+    Public Function NewWindowWithTextAndClock(ByVal colorTone As Short, ByVal card As String, Optional ByVal cheed As Short = 0, Optional ByVal itemFrames As Integer = 3) As MainForm3
         Dim window As New MainForm3()
         AddHandler window.Disposed, Sub() CType(Field(window, "_components"), IDisposable).Dispose()
         window.Show()
@@ -32,10 +32,10 @@ Friend Module BoardOutputSetup
         Tree(window).SelectedNode = page
         Click(window, "AddLeafNode")
         Tree(window).SelectedNode = page
-        If withClock Then Click(window, "AddBranchNode")
+        Click(window, "AddBranchNode")
         SetEdges(window, 1, 0, 40)
         SetEdges(window, 2, 40, 64)
-        ' The item: a 10 × 12 red block moving right by 12 pixels a frame.
+        ' The item: a 10 × 12 green block moving right by 12 pixels a frame.
         With WindowsApplication1.Settings1.Default
             .panel = 1
             .ProgramType = 1
@@ -74,7 +74,6 @@ Friend Module BoardOutputSetup
         Return File.ReadAllBytes(target)
     End Function
 End Module
-
 
 ''' <summary>
 ''' Export (the toolbar's large button): the header SaveFile writes, the clock frames nazheles writes
