@@ -572,6 +572,8 @@ Partial Public NotInheritable Class MainForm3
             AnimationTimer.Enabled = False
             Exit Sub
         End If
+        ' A dialog opened from a loop over the panels or pages leaves the index past its end until it closes.
+        If panel > 50 Or _currentPage2 > 50 Then Exit Sub
         For _frameIndex3 = 1 To 10
             If _cellKinds(panel, _currentPage2, _frameIndex3) = 1 Then ProcessStrips()
         Next
