@@ -110,10 +110,35 @@ Partial Public NotInheritable Class MainForm3
         Array.Copy(pagePixels, _primaryData, pagePixels.Length)
     End Sub
 
-    ' The first commit calls these by the panel's Tolerance (above or below 60) and gives no body.
+    ' Called by the panel's Tolerance (above or below 60) before export and after the panel
+    ' settings: they fill _lookupTable, the 0..255 to 11-bit brightness curve that the one-colour
+    ' writers read. The code gives one curve (ExportTiles2 applies it inline) and nothing that
+    ' tells the two apart, so both fill that curve.
     Private Sub ApplyHighTolerance()
+        FillLookupTable()
     End Sub
 
     Private Sub ApplyLowTolerance()
+        FillLookupTable()
+    End Sub
+
+    Private Sub FillLookupTable()
+        Dim starts As Short() = {217, 199, 181, 163, 145, 127, 109, 91, 73, 55, 37, 19}
+        Dim slopes As Short() = {24, 18, 14, 11, 9, 8, 7, 6, 5, 4, 3, 2}
+        Dim bases As Short() = {1586, 1262, 1010, 812, 650, 506, 380, 272, 182, 110, 56, 20}
+        For value As Integer = 0 To 255
+            Dim level As Integer = If(value > 19, value - 19, 0)
+            If level = 236 Then
+                level = 2047
+            Else
+                For segment As Integer = 0 To starts.Length - 1
+                    If level > starts(segment) Then
+                        level = (level - starts(segment)) * slopes(segment) + bases(segment)
+                        Exit For
+                    End If
+                Next
+            End If
+            _lookupTable(value) = CShort(level)
+        Next
     End Sub
 End Class
