@@ -43,6 +43,11 @@ Public Class ClockTests
         Return image.Width * image.Height - Count(image, Color.Black)
     End Function
 
+    Private Shared Function LitHeight(ByVal image As Bitmap) As Integer
+        Dim rows As IEnumerable(Of Integer) = Enumerable.Range(0, image.Height).Where(Function(y) Enumerable.Range(0, image.Width).Any(Function(x) image.GetPixel(x, y).ToArgb() <> Color.Black.ToArgb()))
+        Return If(rows.Any(), rows.Max() - rows.Min() + 1, 0)
+    End Function
+
     Private Shared Function Same(ByVal a As Bitmap, ByVal b As Bitmap) As Boolean
         If a.Width <> b.Width Or a.Height <> b.Height Then Return False
         For x As Integer = 0 To a.Width - 1
@@ -103,10 +108,10 @@ Public Class ClockTests
         Using window As MainForm3 = NewWindowWithClock()
             Check(window, "EnableCheckBox").Checked = False
             Check(window, "LoggingCheckBox").Checked = True
-            Dim small As Integer = Lit(Redrawn(window))
-            ' The digits' size.
+            ' The digits' size: from the designer's 10 to 20 the digits grow taller (the time itself changes between the two).
+            Dim small As Integer = LitHeight(Redrawn(window))
             CType(Field(window, "WidthNumeric2"), NumericUpDown).Value = 20
-            Dim large As Integer = Lit(Redrawn(window))
+            Dim large As Integer = LitHeight(Redrawn(window))
             Assert.True(large > small, small & " -> " & large)
             ' The area's size: the redrawn picture takes the new width.
             Spin(window, "SuffixSpin").Value = 30
