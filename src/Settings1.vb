@@ -15,6 +15,14 @@ Namespace Global.WindowsApplication1
             End Get
         End Property
 
+        ''' <summary>Mono writes a value that was not set in this run as an empty one: every value is set before it writes.</summary>
+        Public Overrides Sub Save()
+            For Each setting As SettingsProperty In Properties
+                Me(setting.Name) = Me(setting.Name)
+            Next
+            MyBase.Save()
+        End Sub
+
         <UserScopedSetting(), DefaultSettingValue("False")>
         Public Property AllowWrite() As Boolean
             Get
