@@ -6,6 +6,15 @@ Public Class TransferTests
         Return folder & "page" & ChrW(13) & ChrW(14) & ChrW(17) & "sz{"
     End Function
 
+    ''' <summary>Starts the stand-in board on port 1200; it writes what it receives to folder &amp; "received".</summary>
+    Private Shared Function StartBoard(ByVal folder As String) As Process
+        Dim board As New Process()
+        board.StartInfo = New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Board.exe") & """ """ & folder & "received"" 1200 3") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        board.Start()
+        Assert.StartsWith("listening", board.StandardOutput.ReadLine())
+        Return board
+    End Function
+
     Private Shared Sub Choose(ByVal window As MainForm3, ByVal file As String)
         CType(Field(window, "ScanDialog"), OpenFileDialog).FileName = file
         AnswerDialogs(DialogResult.OK)
@@ -20,10 +29,7 @@ Public Class TransferTests
             data(i) = CByte((i * 7) Mod 251)
         Next
         File.WriteAllBytes(AcceptedName(folder), data)
-        Dim board As New Process()
-        board.StartInfo = New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Board.exe") & """ """ & folder & "received"" 1200 3") With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        board.Start()
-        Assert.StartsWith("listening", board.StandardOutput.ReadLine())
+        Dim board As Process = StartBoard(folder)
         Using window As New MainForm3()
             window.Show()
             Choose(window, AcceptedName(folder))
@@ -63,5 +69,29 @@ Public Class TransferTests
             Assert.False(CType(Field(window, "SendGroupBox"), Control).Enabled)
             Assert.Null(Field(window, "_sourceStream"))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub StopEndsATransfer()
+        Dim folder As String = NewTempFolder()
+        File.WriteAllBytes(AcceptedName(folder), New Byte(400000) {})
+        Dim board As Process = StartBoard(folder)
+        Using window As New MainForm3()
+            window.Show()
+            Choose(window, AcceptedName(folder))
+            Dim addresses As ListBox = CType(Field(window, "PortListBox"), ListBox)
+            addresses.Items.Add("127.0.0.1")
+            addresses.SelectedIndex = 0
+            Click(window, "OnSendClick")
+            Settle(500)
+            Click(window, "OnStopClick")
+            Dim sent As Integer = CInt(Field(window, "_bytesSent"))
+            Settle(300)
+            Assert.Equal(sent, CInt(Field(window, "_bytesSent")))
+            Assert.True(sent < 400000 - 2000)
+            Assert.False(CType(Field(window, "StopButton"), Button).Enabled)
+            Assert.True(CType(Field(window, "SendButton"), Button).Enabled)
+        End Using
+        board.WaitForExit(10000)
     End Sub
 End Class
