@@ -13,8 +13,8 @@ Public Class PreviewForm
     Friend WithEvents OkButton As System.Windows.Forms.Button
     Friend WithEvents CloseButton As System.Windows.Forms.Button
 
-    Private _frames As List(Of Bitmap)
-    Private _frameIndex As Integer
+    Protected _frames As List(Of Bitmap)
+    Protected _frameIndex As Integer
 
     Public Sub New()
         InitializeComponent()
@@ -25,13 +25,22 @@ Public Class PreviewForm
         FrameTimer.Enabled = True
     End Sub
 
+    ''' <summary>The same window for a form that reads its frames later (ImportForm).</summary>
+    Protected Sub New(ByVal readLater As Boolean)
+        InitializeComponent()
+    End Sub
+
     Private Sub ShowNextFrame(ByVal sender As Object, ByVal e As System.EventArgs) Handles FrameTimer.Tick
         _frameIndex = (_frameIndex + 1) Mod _frames.Count
         FramePictureBox.Image = _frames(_frameIndex)
     End Sub
 
-    Private Sub SaveItem(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
+    Private Sub SaveClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OkButton.Click
         FrameTimer.Enabled = False
+        SaveFrames()
+    End Sub
+
+    Protected Overridable Sub SaveFrames()
         ItemFiles.SaveItemFrames(_frames, IO.Path.GetFileNameWithoutExtension(WindowsApplication1.Settings1.Default.FileName))
     End Sub
 
