@@ -94,6 +94,7 @@ Partial Public NotInheritable Class MainForm3
         PreviewGroupBox.Visible = False
         ListPageGroupBox.Visible = False
         TransferGroupBox.Visible = False
+        TreeGroupBox.Enabled = True
         PollTimer.Enabled = True
     End Sub
 

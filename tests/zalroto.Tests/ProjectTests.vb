@@ -45,6 +45,7 @@ Public Class ProjectTests
             projectPath = NewProject(window, folder, 96, 16)
             Assert.Equal(folder & "workc", Settings1.Default.WorkFolder)
             Assert.Equal("demo1.zal", Settings1.Default.nameled)
+            Assert.True(CType(Field(window, "TreeGroupBox"), GroupBox).Enabled)
             AddPanel(window, 128, 32)
             Assert.Equal({"0", "550"}, PanelNodes(window))
             Click(window, "OnSaveProjectClick")
