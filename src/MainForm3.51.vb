@@ -346,6 +346,7 @@ Partial Public NotInheritable Class MainForm3
             WindowsApplication1.Settings1.Default.Save()
             Dim settingsForm As New SettingsDialog
             settingsForm.ShowDialog()
+            TreeGroupBox.Enabled = True
             Dim slot As Int16 = 1
 
             If WindowsApplication1.Settings1.Default.AllowWrite = True Then

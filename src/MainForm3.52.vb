@@ -94,7 +94,6 @@ Partial Public NotInheritable Class MainForm3
         PreviewGroupBox.Visible = False
         ListPageGroupBox.Visible = False
         TransferGroupBox.Visible = False
-        TreeGroupBox.Enabled = True
         PollTimer.Enabled = True
     End Sub
 
