@@ -75,11 +75,11 @@ Partial Public NotInheritable Class MainForm3
 
                 _boolRowValuesG(_selectedSlot) = False
                 If (x \ _scaleX2) - _lastDragX > 0 Then
-                    If (_rightEdge(panel, _currentPage2, _selectedSlot) + ((x \ _scaleX2) - _lastDragX) < (_cellHeights2(panel) * _scaleX(panel)) - 1) Then
+                    If (_rightEdge(panel, _currentPage2, _selectedSlot) + ((x \ _scaleX2) - _lastDragX) < (_cellWidths2(panel) * _scaleX(panel)) - 1) Then
                         _rightEdge(panel, _currentPage2, _selectedSlot) = _rightEdge(panel, _currentPage2, _selectedSlot) + ((x \ _scaleX2) - _lastDragX)
                         _lastDragX = (x \ _scaleX2)
                     Else
-                        _rightEdge(panel, _currentPage2, _selectedSlot) = _cellHeights2(panel) * _scaleX(panel)
+                        _rightEdge(panel, _currentPage2, _selectedSlot) = _cellWidths2(panel) * _scaleX(panel)
                     End If
 
                 End If
@@ -98,12 +98,12 @@ Partial Public NotInheritable Class MainForm3
                 _boolRowValuesG(_selectedSlot) = False
 
                 If (y \ _scaleY2) - _lastDragY > 0 Then
-                    If (_bottomEdge(panel, _currentPage2, _selectedSlot) + ((y \ _scaleY2) - _lastDragY) < (_cellWidths2(panel) * _scaleY(panel)) - 1) Then
+                    If (_bottomEdge(panel, _currentPage2, _selectedSlot) + ((y \ _scaleY2) - _lastDragY) < (_cellHeights2(panel) * _scaleY(panel)) - 1) Then
                         _bottomEdge(panel, _currentPage2, _selectedSlot) = _bottomEdge(panel, _currentPage2, _selectedSlot) + ((y \ _scaleY2) - _lastDragY)
                         _lastDragY = (y \ _scaleY2)
                     Else
 
-                        _bottomEdge(panel, _currentPage2, _selectedSlot) = _cellWidths2(panel) * _scaleY(panel)
+                        _bottomEdge(panel, _currentPage2, _selectedSlot) = _cellHeights2(panel) * _scaleY(panel)
 
                     End If
 

@@ -263,4 +263,33 @@ Public Class PageAreaTests
             Assert.Equal(0, Edge(window, "_originY", 1))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub DraggedEdgesStopAtTheBoardsEdges()
+        Using window As MainForm3 = NewWindowWithEmptyPage(0)
+            ' A board of 4 × 2 modules of 32 × 16: 128 × 32 pixels.
+            CType(Field(window, "_cellWidths2"), Short())(1) = 4
+            CType(Field(window, "_cellHeights2"), Short())(1) = 2
+            Invoke(window, "RefreshLayout")
+            Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
+            Tree(window).SelectedNode = page
+            Click(window, "AddLeafNode")
+            ClickNode(window, page.Nodes(0))
+            Dim text As Control = Box(window, "MainPreview")
+            ' Press on an edge and drag it far out: right, then down.
+            Dim drag = Sub(x As Integer, y As Integer, toX As Integer, toY As Integer)
+                           Press(window, "OnEditorMouseMove", text, x, y)
+                           Press(window, "MainPreview_MouseDown", text, x, y)
+                           Press(window, "OnEditorMouseMove", text, toX, toY)
+                           Press(window, "MainPreview_MouseUp", text, toX, toY)
+                       End Sub
+            drag(text.Width - 1, text.Height \ 2, 2000, text.Height \ 2)
+            Assert.Equal(128, Edge(window, "_rightEdge", 1))
+            drag(text.Width \ 2, text.Height - 1, text.Width \ 2, 2000)
+            Assert.Equal(32, Edge(window, "_bottomEdge", 1))
+            ' A spin change afterwards is taken.
+            Spin(window, "TimeoutSpin").Value = 30
+            Assert.Equal(Edge(window, "_leftEdge", 1) + 30, Edge(window, "_rightEdge", 1))
+        End Using
+    End Sub
 End Class
