@@ -106,6 +106,12 @@ Public Class ItemListTests
             Assert.False(File.Exists(ItemHeader(window, 2)))
             Assert.False(File.Exists(ItemFrame(window, 2, 1)))
             Assert.True(File.Exists(ItemFrame(window, 1, 1)) And File.Exists(ItemFrame(window, 3, 1)))
+            ' The item now second (file 3) moved down: its place is no longer its number, so the move is refused whole.
+            SelectItem(window, 1)
+            Press(window, "BrowseButton2")
+            Assert.Equal({"Red", "Blue"}, ListedItems(window))
+            Assert.False(File.Exists(ItemFrame(window, 2, 1)))
+            Assert.Equal(Color.Blue.ToArgb(), FirstFrameColour(window, 3))
         End Using
     End Sub
 
