@@ -293,7 +293,11 @@ NodeDone:
     End Sub
 
     Private Sub BrowseFile(ByVal d As System.Object, ByVal e As System.EventArgs) Handles BackgroundBrowseButton.Click
-        FileOpenDialog.Filter = SettingKeys.bem("]RO" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "]ROCUOZX" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "UOXCXVY" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "XVY")
+        Try
+            FileOpenDialog.Filter = SettingKeys.bem("]RO" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "]ROCUOZX" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "UOXCXVY" + ChrW(31) + "YVSZLC" + ChrW(21) + ChrW(17) + "XVY")
+        Catch ex As ArgumentException
+            ' The hidden filter is no filter string here: the dialog then lists every file.
+        End Try
         If FileOpenDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             BackgroundPathTextBox.Text = FileOpenDialog.FileName
             _hasLoadedImage = False

@@ -300,7 +300,11 @@ Partial Public NotInheritable Class MainForm3
     End Sub
 
     Private Sub BrowseMedia_Click(ByVal s As System.Object, ByVal e As System.EventArgs)
-        FontFileDialog.Filter = SettingKeys.Decode("LHY" & ChrW(&H1F) & "YVSZLC" & ChrW(&H15) & ChrW(&H11) & "LHY")
+        Try
+            FontFileDialog.Filter = SettingKeys.Decode("LHY" & ChrW(&H1F) & "YVSZLC" & ChrW(&H15) & ChrW(&H11) & "LHY")
+        Catch ex As ArgumentException
+            ' The hidden filter is no filter string here: the dialog then lists every file.
+        End Try
         If FontFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
             _filePaths(panel) = FontFileDialog.FileName
         End If

@@ -115,7 +115,7 @@ Public Class PageAreaTests
             Press(window, "PickColorFromImage", strip, 150, 10)
             Dim picked As Color = CType(strip.Image, Bitmap).GetPixel(150, 10)
             Assert.True(PumpUntil(Function() CanvasPixel(window, 128, 64) = picked.ToArgb()))
-            ' Image file: the image radio, then the path typed into its box.
+            ' Image file: the image radio, then the file chosen with its browse button.
             Dim file As String = NewTempFolder() & "back.png"
             Using image As New Bitmap(64, 32, PixelFormat.Format24bppRgb)
                 Using g As Graphics = Graphics.FromImage(image)
@@ -126,7 +126,9 @@ Public Class PageAreaTests
             CType(Field(window, "BackgroundRadio2"), RadioButton).Checked = True
             Assert.True(Box(window, "BackgroundPathTextBox").Enabled)
             Assert.False(Box(window, "BackgroundColorGroupBox").Enabled)
-            Box(window, "BackgroundPathTextBox").Text = file
+            AnswerDialogs(DialogResult.OK, 1, Sub(form) TypeFileName(CType(Field(window, "FileOpenDialog"), FileDialog), file))
+            Click(window, "BrowseFile")
+            Assert.Equal(file, Box(window, "BackgroundPathTextBox").Text)
             Assert.True(PumpUntil(Function() CanvasPixel(window, 128, 64) = Color.Blue.ToArgb()))
             Assert.Equal(file, CType(Field(window, "_captionTexts"), String(,,))(1, 1, 1))
             Assert.True(CType(Field(window, "_boolGrid21"), Boolean(,,))(1, 1, 1))
