@@ -330,7 +330,7 @@ NodeDone:
     Private Sub PickColorFromImage(ByVal d As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BackgroundColorBox.MouseDown
         Dim i As New Bitmap(192, 24, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
         i = BackgroundColorBox.Image
-        Dim f As Color = i.GetPixel(e.X, e.Y)
+        Dim f As Color = i.GetPixel(e.X * i.Width \ BackgroundColorBox.Width, e.Y * i.Height \ BackgroundColorBox.Height)
         FillColorDialog.Color = f
         AutoRefreshTimer.Enabled = True
     End Sub

@@ -597,10 +597,9 @@ Partial Public NotInheritable Class MainForm3
         ' PaletteBox.Image is filled by RenderPalette only for background types 0 to 3, so that
         ' must have run for the current panel before the preview can be clicked.
         db = BackColorBox.Image
-        ' The mouse position is used directly as an image pixel, so this holds only while
-        ' PaletteBox shows its 192 by 24 image unscaled from the top-left corner. A point outside
-        ' that area makes GetPixel throw, and a box with no image fails on Nothing.
-        Dim picked As Color = db.GetPixel(e.X, e.Y)
+        ' The box stretches its 192 by 24 image, so the mouse position is scaled to the image.
+        ' A box with no image fails on Nothing.
+        Dim picked As Color = db.GetPixel(e.X * db.Width \ BackColorBox.Width, e.Y * db.Height \ BackColorBox.Height)
         EffectColorDialog.Color = picked
         AutoRefreshTimer.Enabled = True 'To be easily change while MouseDown
 

@@ -1401,6 +1401,7 @@ Partial Class MainForm3
         Me.BackColorBox.Location = New System.Drawing.Point(9, 13)
         Me.BackColorBox.Name = SettingKeys.bem("oV\KJMZ}PG" & Global.Microsoft.VisualBasic.ChrW(8))
         Me.BackColorBox.Size = New System.Drawing.Size(192, 23)
+        Me.BackColorBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.BackColorBox.TabIndex = 41
         Me.BackColorBox.TabStop = False
         '
@@ -1539,6 +1540,7 @@ Partial Class MainForm3
         Me.BackgroundColorBox.Location = New System.Drawing.Point(9, 13)
         Me.BackgroundColorBox.Name = SettingKeys.bem("oV\KJMZ}PG" & Global.Microsoft.VisualBasic.ChrW(12))
         Me.BackgroundColorBox.Size = New System.Drawing.Size(192, 23)
+        Me.BackgroundColorBox.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.BackgroundColorBox.TabIndex = 41
         Me.BackgroundColorBox.TabStop = False
         '

@@ -109,11 +109,15 @@ Public Class PageAreaTests
     <Fact>
     Public Sub PageBackgroundColourThenImageShowsOnTheCanvas()
         Using window As MainForm3 = NewWindowWithEmptyPage(0)
-            ' Colour: the colour radio is on; a click on its palette strip picks the colour.
+            ' Colour: the colour radio is on; a click on its palette strip picks the colour. The box
+            ' shown is larger than its 192 × 24 image: its bottom middle, then its right end.
             Dim strip As PictureBox = CType(Field(window, "BackgroundColorBox"), PictureBox)
             Assert.True(Box(window, "BackgroundColorGroupBox").Enabled)
-            Press(window, "PickColorFromImage", strip, 150, 10)
-            Dim picked As Color = CType(strip.Image, Bitmap).GetPixel(150, 10)
+            Press(window, "PickColorFromImage", strip, strip.Width \ 2, strip.Height - 1)
+            Dim picked As Color = CType(strip.Image, Bitmap).GetPixel(96, 23)
+            Assert.True(PumpUntil(Function() CanvasPixel(window, 128, 64) = picked.ToArgb()))
+            Press(window, "PickColorFromImage", strip, strip.Width - 1, strip.Height - 1)
+            picked = CType(strip.Image, Bitmap).GetPixel(191, 23)
             Assert.True(PumpUntil(Function() CanvasPixel(window, 128, 64) = picked.ToArgb()))
             ' Image file: the image radio, then the file chosen with its browse button.
             Dim file As String = NewTempFolder() & "back.png"
@@ -142,8 +146,8 @@ Public Class PageAreaTests
             ' No pattern chosen: the border colour group is usable and its strip picks the colour.
             Assert.True(PumpUntil(Function() Box(window, "BackColorGroupBox").Enabled))
             Dim strip As PictureBox = CType(Field(window, "BackColorBox"), PictureBox)
-            Press(window, "PickColorFromPreview", strip, 100, 10)
-            Dim picked As Integer = CType(strip.Image, Bitmap).GetPixel(100, 10).ToArgb()
+            Press(window, "PickColorFromPreview", strip, strip.Width \ 2, strip.Height - 1)
+            Dim picked As Integer = CType(strip.Image, Bitmap).GetPixel(96, 23).ToArgb()
             Assert.True(PumpUntil(Function() CanvasPixel(window, 0, 0) = picked AndAlso CanvasPixel(window, 255, 127) = picked))
             Assert.Equal(picked, CanvasPixel(window, 0, 64))
             Assert.NotEqual(picked, CanvasPixel(window, 128, 64))
