@@ -7,6 +7,9 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Private Sub RefreshBoardCanvas(ByVal sender As Object, ByVal e As System.EventArgs) Handles AutoRefreshTimer.Tick
         RenderPreviewImages()
+        ' RenderPreviewImages shows the next frame of an animated background on every tick:
+        ' after the last frame it starts again at the first.
+        If _animationMode = Byte.MaxValue OrElse Not System.IO.File.Exists(Application.StartupPath & SettingKeys.bem(ChrW(16) & "^QVR^KVPQ" & ChrW(16)) & BackgroundComboBox.Text & SettingKeys.bem(ChrW(16)) & (_animationMode + 1) & SettingKeys.bem(ChrW(17) & "]RO")) Then _animationMode = 0
         RenderPanelBitmap()
         RefreshPreviewImages(sender, e)
     End Sub

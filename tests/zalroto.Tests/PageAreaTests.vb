@@ -155,6 +155,35 @@ Public Class PageAreaTests
     End Sub
 
     <Fact>
+    Public Sub PageAnimatedBackgroundPlaysOverAndOver()
+        Using window As MainForm3 = NewWindowWithEmptyPage(0)
+            ' A set of three frames where the program looks for them, named as RenderPreviewImages names them.
+            Dim name As String = Guid.NewGuid().ToString("N")
+            Dim colours As Color() = {Color.Red, Color.Lime, Color.Blue}
+            Dim frames As New List(Of String)
+            Try
+                For n As Integer = 1 To 3
+                    frames.Add(Application.StartupPath & ChrW(16) & "^QVR^KVPQ" & ChrW(16) & name & ChrW(16) & n & ChrW(17) & "]RO")
+                    Using image As New Bitmap(64, 32, PixelFormat.Format24bppRgb)
+                        Using g As Graphics = Graphics.FromImage(image)
+                            g.Clear(colours(n - 1))
+                        End Using
+                        image.Save(frames(n - 1), ImageFormat.Png)
+                    End Using
+                Next
+                CType(Field(window, "BackgroundRadio3"), RadioButton).Checked = True
+                Box(window, "BackgroundComboBox").Text = name
+                ' After the last frame the first one shows again, and so on.
+                For Each colour As Color In {Color.Red, Color.Lime, Color.Blue, Color.Red, Color.Lime, Color.Blue}
+                    Assert.True(PumpUntil(Function() CanvasPixel(window, 128, 64) = colour.ToArgb()))
+                Next
+            Finally
+                frames.ForEach(Sub(frame) File.Delete(frame))
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScheduleAndSpeedControlsBecomeUsable()
         Using window As MainForm3 = NewWindowWithEmptyPage(0)
             For n As Integer = 1 To 3
