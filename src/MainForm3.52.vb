@@ -14,7 +14,8 @@ Partial Public NotInheritable Class MainForm3
 
     ''' <summary>
     ''' The project is the state of the panels, pages and areas: every array of the form whose
-    ''' first index is the panel (or the page) and whose elements are plain values.
+    ''' first index is the panel (or the page) and whose elements are plain values; the page
+    ''' flags (_cellUsed) are declared one larger than the others.
     ''' </summary>
     Private Function ProjectFields() As List(Of FieldInfo)
         Dim fields As New List(Of FieldInfo)
@@ -23,7 +24,7 @@ Partial Public NotInheritable Class MainForm3
                 Dim elementType As Type = field.FieldType.GetElementType()
                 If elementType.IsPrimitive OrElse elementType.IsEnum OrElse elementType Is GetType(String) OrElse elementType Is GetType(Color) Then
                     Dim values As Array = CType(field.GetValue(Me), Array)
-                    If values IsNot Nothing AndAlso values.GetLength(0) = 51 Then fields.Add(field)
+                    If values IsNot Nothing AndAlso (values.GetLength(0) = 51 Or field.Name = "_cellUsed") Then fields.Add(field)
                 End If
             End If
         Next

@@ -40,12 +40,35 @@ Public Class ProjectTests
     Public Sub NewProjectAddPanelSaveAndOpenAgain()
         Dim folder As String = NewTempFolder()
         Dim projectPath As String
+        Dim textBounds, clockBounds As Rectangle
         Using window As New MainForm3()
             window.Show()
-            projectPath = NewProject(window, folder, 96, 16)
+            projectPath = NewProject(window, folder, 4, 2)
             Assert.Equal(folder & "workc", Settings1.Default.WorkFolder)
             Assert.Equal("demo1.zal", Settings1.Default.nameled)
             Assert.True(CType(Field(window, "TreeGroupBox"), GroupBox).Enabled)
+            ' Two pages from panel 1's menu; on page 1 a text area with two items and a clock area, moved and set to digital.
+            Tree(window).SelectedNode = Tree(window).Nodes(0)
+            Click(window, "AddPageNodes2")
+            Tree(window).SelectedNode = Tree(window).Nodes(0)
+            Click(window, "AddPageNodes2")
+            Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
+            ClickNode(window, page)
+            Tree(window).SelectedNode = page
+            Click(window, "AddLeafNode")
+            Tree(window).SelectedNode = page
+            Click(window, "AddBranchNode")
+            ClickNode(window, page.Nodes(0))
+            MakeTextItem(window, "ONE", 3)
+            MakeTextItem(window, "TWO", 3)
+            Assert.Equal({"ONE", "TWO"}, ListedItems(window))
+            ClickNode(window, page.Nodes(1))
+            Spin(window, "PathSpin").Value = 40
+            CType(Field(window, "EnableCheckBox"), CheckBox).Checked = False
+            CType(Field(window, "LoggingCheckBox"), CheckBox).Checked = True
+            ClickNode(window, page)
+            textBounds = Box(window, "MainPreview").Bounds
+            clockBounds = Box(window, "PreviewLarge").Bounds
             AddPanel(window, 128, 32)
             Assert.Equal({"0", "550"}, PanelNodes(window))
             Click(window, "OnSaveProjectClick")
@@ -58,9 +81,21 @@ Public Class ProjectTests
             Click(window, "LoadSettingsFromFile")
             Settle()
             Assert.Equal({"0", "550"}, PanelNodes(window))
-            Assert.Equal(96, Widths(window)(1))
+            Assert.Equal(4, Widths(window)(1))
             Assert.Equal(128, Widths(window)(2))
             Assert.Equal(32, CType(Field(window, "_cellHeights2"), Short())(2))
+            Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
+            Assert.Equal({"1", "12"}, Tree(window).Nodes(0).Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name).ToArray())
+            Assert.Equal({"2", "3"}, page.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name).ToArray())
+            Assert.Equal(textBounds, Box(window, "MainPreview").Bounds)
+            Assert.Equal(clockBounds, Box(window, "PreviewLarge").Bounds)
+            Assert.True(Box(window, "MainPreview").Visible And Box(window, "PreviewLarge").Visible)
+            ClickNode(window, page.Nodes(1))
+            Assert.Equal(40D, Spin(window, "PathSpin").Value)
+            Assert.True(CType(Field(window, "LoggingCheckBox"), CheckBox).Checked)
+            Assert.False(CType(Field(window, "EnableCheckBox"), CheckBox).Checked)
+            ClickNode(window, page.Nodes(0))
+            Assert.Equal({"ONE", "TWO"}, ListedItems(window))
         End Using
     End Sub
 
