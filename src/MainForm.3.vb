@@ -366,11 +366,11 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub ShowFrameInfo(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ShowFrameInfo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FrameInfoButton.Click
         MessageBox.Show(SettingKeys.Decode("rP[ZS" & ChrW(5)) & Settings1.Default.AnimationHeight & SettingKeys.Decode(ChrW(31) & ChrW(21)) & Settings1.Default.AnimationWidth, SettingKeys.Decode(""), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
     End Sub
 
-    Private Sub BrowseImage(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BrowseImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportButton.Click
         Try
             SourceFileDialog.Filter = SettingKeys.Decode("LHY" & ChrW(31) & "YVSZLC" & ChrW(21) & ChrW(17) & "LHY")
         Catch ex As ArgumentException
