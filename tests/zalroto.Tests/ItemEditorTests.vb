@@ -119,4 +119,48 @@ Public Class ItemEditorTests
             Assert.True(File.Exists(ItemFrame(window, 1, CInt(header(2)))))
         End Using
     End Sub
+
+    ''' <summary>Frame of the background set beside the program, as ImportForm saves it (hidden tokens as they are).</summary>
+    Private Shared Function SetFrame(ByVal number As Integer, ByVal frame As Integer) As String
+        Return Application.StartupPath & ChrW(16) & "^QVR^KVPQ" & ChrW(16) & number & ChrW(16) & frame & ChrW(17) & "]RO"
+    End Function
+
+    <Fact>
+    Public Sub ImportButtonSavesABackgroundSetTheNextEditorLists()
+        Settings1.Default.AnimationWidth = 32
+        Settings1.Default.AnimationHeight = 16
+        ' A three-frame GIF of 4 x 2: red, green, blue.
+        Dim gif As String = NewTempFolder() & "three.gif"
+        File.WriteAllBytes(gif, Convert.FromBase64String("R0lGODlhBAACAPAAAP8AAAAAACH5BAAAAAAAIf8LTkVUU0NBUEUyLjADAQAAACwAAAAABAACAAACA4RvBQAh+QQAAAAAACwAAAAABAACAIAA/wAAAAACA4RvBQAh+QQAAAAAACwAAAAABAACAIAAAP8AAAACA4RvBQA7"))
+        Dim number As Integer = 1
+        Do While File.Exists(SetFrame(number, 1))
+            number += 1
+        Loop
+        Try
+            Using editor As New MainForm()
+                editor.Show()
+                CType(Field(editor, "SourceFileDialog"), OpenFileDialog).FileName = gif
+                Dim import As Button = CType(Field(editor, "ImportButton"), Button)
+                AnswerDialogs(DialogResult.Cancel)
+                import.PerformClick()
+                Assert.False(File.Exists(SetFrame(number, 1)))
+                Dim answered As List(Of String) = AnswerDialogs(DialogResult.OK, 2)
+                import.PerformClick()
+                Assert.Equal("ImportForm", answered.Last())
+            End Using
+            Assert.False(File.Exists(SetFrame(number, 4)))
+            Using frame As New Bitmap(SetFrame(number, 3))
+                Assert.Equal(Color.Blue.ToArgb(), frame.GetPixel(1, 1).ToArgb())
+            End Using
+            Using editor As New MainForm()
+                editor.Show()
+                Dim sets As ComboBox = CType(Field(editor, "ThemeComboBox"), ComboBox)
+                Assert.Contains(CStr(number), sets.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
+            End Using
+        Finally
+            For frame As Integer = 1 To 4
+                File.Delete(SetFrame(number, frame))
+            Next
+        End Try
+    End Sub
 End Class
