@@ -140,6 +140,7 @@ Partial Public NotInheritable Class MainForm3
                     Do While trr > 1 And i1(trr) <> SettingKeys.Decode("c")
                         trr = trr - 1
                     Loop
+                    panel = 1
                     RefreshLayout()
                     Try
                         Do While True

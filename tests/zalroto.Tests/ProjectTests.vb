@@ -100,6 +100,23 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub AddPanelWithNoProjectAsksForThePathFirst()
+        Dim folder As String = NewTempFolder()
+        Using window As New MainForm3()
+            window.Show()
+            PumpUntil(Function() Not CType(Field(window, "StatusTimer"), Timer).Enabled AndAlso Not CType(Field(window, "PollTimer"), Timer).Enabled)
+            Dim dialog As SaveFileDialog = CType(Field(window, "ExportDialog"), SaveFileDialog)
+            AnswerDialogs(DialogResult.OK, 2, Sub(open As Form)
+                                                  If TypeOf open Is SettingsDialog Then PanelSize(4, 2)(open) Else TypeFileName(dialog, folder & "workcdemo2.zal")
+                                              End Sub)
+            Click(window, "AddPanel_Click")
+            Settle()
+            Assert.Equal({"0"}, PanelNodes(window))
+            Assert.Equal(folder & "workc", Settings1.Default.WorkFolder)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CancelledSettingsChangeNothing()
         Dim folder As String = NewTempFolder()
         Using window As New MainForm3()
