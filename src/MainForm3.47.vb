@@ -300,7 +300,7 @@ Partial Public NotInheritable Class MainForm3
         End If
         _isComplete = True
     End Function
-    Private Sub ShowSelectionPanel(ByVal d As Object, ByVal e As System.EventArgs)
+    Private Sub ShowSelectionPanel(ByVal d As Object, ByVal e As System.EventArgs) Handles SendToolButton.Click
         TransferGroupBox.Visible = True : EffectGroupBox.Visible = False : PreviewGroupBox.Visible = False : ListPageGroupBox.Visible = False
         RefreshEditorView()
     End Sub

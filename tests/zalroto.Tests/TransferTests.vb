@@ -32,6 +32,8 @@ Public Class TransferTests
         Dim board As Process = StartBoard(folder)
         Using window As New MainForm3()
             window.Show()
+            CType(Field(window, "SendToolButton"), ToolStripItem).PerformClick()
+            Assert.True(CType(Field(window, "TransferGroupBox"), Control).Visible)
             Choose(window, AcceptedName(folder))
             Assert.Equal(21, CInt(Field(window, "_channelId")))
             Assert.True(CType(Field(window, "SendGroupBox"), Control).Enabled)
