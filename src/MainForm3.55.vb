@@ -37,10 +37,18 @@ Partial Public NotInheritable Class MainForm3
         SendProgress.Value = 0
         SendButton.Enabled = False
         StopButton.Enabled = True
-        _transferThread = New Thread(AddressOf RunTransferLoop)
+        _transferThread = New Thread(AddressOf RunTransfer)
         _transferThread.IsBackground = True
         _transferThread.Start()
         AutoTimer.Enabled = True
+    End Sub
+
+    ''' <summary>RunTransferLoop on the worker thread: a socket error (no board listening) ends the loop, and AutoTimer's tick then ends the transfer as Stop does.</summary>
+    Private Sub RunTransfer()
+        Try
+            RunTransferLoop()
+        Catch ex As Net.Sockets.SocketException
+        End Try
     End Sub
 
     Private Sub OnStopClick(ByVal d As Object, ByVal e As EventArgs) Handles StopButton.Click

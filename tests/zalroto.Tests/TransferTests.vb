@@ -74,6 +74,26 @@ Public Class TransferTests
     End Sub
 
     <Fact>
+    Public Sub ASendWithNoBoardListeningEndsTheTransferAsStopDoes()
+        Dim folder As String = NewTempFolder()
+        File.WriteAllBytes(AcceptedName(folder), New Byte(400000) {})
+        Using window As New MainForm3()
+            window.Show()
+            Choose(window, AcceptedName(folder))
+            Dim addresses As ListBox = CType(Field(window, "PortListBox"), ListBox)
+            addresses.Items.Add("127.0.0.1")
+            addresses.SelectedIndex = 0
+            Click(window, "OnSendClick")
+            Settle(1000)
+            Assert.False(CType(Field(window, "StopButton"), Button).Enabled)
+            Assert.True(CType(Field(window, "SendButton"), Button).Enabled)
+            Assert.True(CType(Field(window, "SendProgress"), ProgressBar).Value < 400000 - 2000)
+            ' The test host outlives an error a thread leaves uncaught (the program does not): run the thread's work once more here.
+            Invoke(window, "RunTransfer")
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StopEndsATransfer()
         Dim folder As String = NewTempFolder()
         File.WriteAllBytes(AcceptedName(folder), New Byte(400000) {})
