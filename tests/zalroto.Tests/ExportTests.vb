@@ -58,7 +58,7 @@ Friend Module BoardOutputSetup
         Return window
     End Function
 
-    Private Sub SetEdges(ByVal window As MainForm3, ByVal slot As Integer, ByVal left As Short, ByVal right As Short)
+    Public Sub SetEdges(ByVal window As MainForm3, ByVal slot As Integer, ByVal left As Short, ByVal right As Short)
         CType(Field(window, "_leftEdge"), Short(,,))(1, 1, slot) = left
         CType(Field(window, "_rightEdge"), Short(,,))(1, 1, slot) = right
         CType(Field(window, "_originY"), Short(,,))(1, 1, slot) = 0

@@ -16,10 +16,30 @@ Public Class PreviewTests
         Return True
     End Function
 
+    Private Shared Function LitIn(ByVal image As Bitmap, ByVal left As Integer, ByVal right As Integer) As Boolean
+        For x As Integer = left To right - 1
+            For y As Integer = 0 To image.Height - 1
+                If image.GetPixel(x, y).ToArgb() <> Color.Black.ToArgb() Then Return True
+            Next
+        Next
+        Return False
+    End Function
+
     <Fact>
     Public Sub PlayAnimatesThePageOnTheBoardAndASecondClickStopsIt()
         ' A text item of 20 frames: the preview runs 20 steps of DelayTimer.
         Using window As MainForm3 = NewWindowWithTextAndClock(2, "l" & ChrW(12), 0, 20)
+            ' The clock area (analogue) at 40 to 52 and a digital one at 52 to 64; the analogue one is selected.
+            Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
+            Tree(window).SelectedNode = page
+            Click(window, "AddBranchNode")
+            SetEdges(window, 2, 40, 52)
+            SetEdges(window, 3, 52, 64)
+            Invoke(window, "RefreshLayout")
+            ClickNode(window, page.Nodes(2))
+            CType(Field(window, "EnableCheckBox"), CheckBox).Checked = False
+            CType(Field(window, "LoggingCheckBox"), CheckBox).Checked = True
+            ClickNode(window, page.Nodes(1))
             Dim delay As Timer = CType(Field(window, "DelayTimer"), Timer)
             Dim editButtons As ToolStripItem() = {"OpenToolButton", "SaveToolButton", "NewToolButton", "DeleteToolButton", "ToolbarButton", "SendToolButton"}.Select(Function(name) CType(Field(window, name), ToolStripItem)).ToArray()
             CType(Field(window, "PlayToolButton"), ToolStripItem).PerformClick()
@@ -31,12 +51,20 @@ Public Class PreviewTests
             Assert.True(PumpUntil(Function() CInt(Field(window, "_currentStep")) >= firstStep + 3))
             Assert.Equal(64, first.Width)
             Assert.False(Same(first, BoardImage(window)))
+            Assert.True(LitIn(first, 0, 40))
+            Assert.True(LitIn(first, 40, 52))
+            Assert.True(LitIn(first, 52, 64))
+            Assert.False(Same(first.Clone(New Rectangle(40, 0, 12, 16), first.PixelFormat), first.Clone(New Rectangle(52, 0, 12, 16), first.PixelFormat)))
 
             Click(window, "TogglePlayback")
             Assert.False(delay.Enabled)
             Assert.All(editButtons, Sub(button) Assert.True(button.Enabled))
             Assert.True(CType(Field(window, "TopMenuStrip"), Control).Enabled)
             Assert.True(CType(Field(window, "FooterPanel"), Control).Enabled)
+            ' The editors show the selected (analogue) area again.
+            Assert.Equal(2, CInt(Field(window, "_selectedSlot")))
+            Assert.True(CType(Field(window, "EnableCheckBox"), CheckBox).Checked)
+            Assert.False(CType(Field(window, "LoggingCheckBox"), CheckBox).Checked)
         End Using
     End Sub
 
