@@ -609,6 +609,7 @@ Partial Public NotInheritable Class MainForm3
                     _primaryData(dstIndex + 0) = buffer(srcIndex + 0)
                     _primaryData(dstIndex + 1) = buffer(srcIndex + 1)
                     _primaryData(dstIndex + 2) = buffer(srcIndex + 2)
+                    _sourceBitmap.SetPixel(x \ 3, y, Color.FromArgb(buffer(srcIndex + 2), buffer(srcIndex + 1), buffer(srcIndex + 0)))
                 End If
                 srcX = srcX + 3
             Next

@@ -114,6 +114,8 @@ Public Class ExportTests
             Assert.Equal({8, 30, 17, 45, 255, 255, 255, 255}, bytes.Skip(40).Take(8).Select(Function(b) CInt(b)).ToArray())
             Assert.Equal(&H37, CInt(bytes(HeaderLength - 1)))
             Assert.Equal(HeaderLength + ClockLength + (mark - 1) * FrameLength, bytes.Length)
+            ' The first clock frame carries the clock area's hour hand, on either kind of panel.
+            Assert.Contains(bytes.Skip(HeaderLength).Take(4096), Function(b) b <> 0)
             ' The page frames carry the lit item, through the brightness curve for a one-colour panel.
             Assert.Contains(bytes.Skip(HeaderLength + ClockLength), Function(b) b <> 0)
 
