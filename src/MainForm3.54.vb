@@ -6,10 +6,11 @@ Partial Public NotInheritable Class MainForm3
     ''' it on the canvas together with each area's picture.
     ''' </summary>
     Private Sub RefreshBoardCanvas(ByVal sender As Object, ByVal e As System.EventArgs) Handles AutoRefreshTimer.Tick
+        Dim shown As Bitmap = _loadedBitmap
         RenderPreviewImages()
-        ' RenderPreviewImages shows the next frame of an animated background on every tick:
-        ' after the last frame it starts again at the first.
-        If _animationMode = Byte.MaxValue OrElse Not System.IO.File.Exists(Application.StartupPath & SettingKeys.bem(ChrW(16) & "^QVR^KVPQ" & ChrW(16)) & BackgroundComboBox.Text & SettingKeys.bem(ChrW(16)) & (_animationMode + 1) & SettingKeys.bem(ChrW(17) & "]RO")) Then _animationMode = 0
+        ' RenderPreviewImages loads the next frame of an animated background on every tick:
+        ' when there is none, the set starts again at its first frame.
+        If BackgroundRadio3.Checked And (_loadedBitmap Is shown Or _animationMode = Byte.MaxValue) Then _animationMode = 0
         RenderPanelBitmap()
         RefreshPreviewImages(sender, e)
     End Sub
