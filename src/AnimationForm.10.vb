@@ -43,6 +43,8 @@ Partial Public NotInheritable Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
+            img.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
 
@@ -127,6 +129,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _offsetY(_rowIndex + _offsetBase), _rowIndex)
             Next
 
+            g.Dispose()
             ' The finished bitmap is stored and a fresh one is created for the next frame, so
             ' stored frames do not share pixels.
             _renderedFrames(_frameIndex) = _currentFrame
@@ -243,6 +246,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _offsetY(_rowIndex + _offsetBase), _rowIndex)
             Next
 
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
@@ -353,6 +357,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _offsetY(_rowIndex + _offsetBase), _rowIndex)
             Next
 
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
@@ -458,6 +463,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _offsetY(_rowIndex + _offsetBase), _rowIndex)
             Next
 
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
@@ -566,6 +572,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _offsetY(_rowIndex + _offsetBase), _rowIndex)
             Next
 
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
