@@ -48,7 +48,9 @@ Partial Public NotInheritable Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
             Dim start As New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
+            start.Dispose()
             start = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             ' The combo text is converted to a number, so text that isn't numeric throws. With 10
@@ -112,6 +114,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex + _cycleCounter * start.Width))
 
             Next
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         ' The step comes from the combo text again. Assigning to Int16 rounds half to even, so 10
@@ -158,7 +161,9 @@ Partial Public NotInheritable Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
             Dim start As New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
+            start.Dispose()
             start = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             If _cycleCounter + SelectionComboBox.Text < _frameCount Then
@@ -208,6 +213,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex + _cycleCounter * start.Width))
 
             Next
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameCount = _frameCount / SelectionComboBox.Text
@@ -247,7 +253,7 @@ Partial Public NotInheritable Class AnimationForm
         ' The first half scales the wave by the phase number. At phase 20 with an amplitude of
         ' 0.04, the peak shift is 15 * 0.04 * 20 = 12 pixels.
         For _rowIndex = 0 To _offsetBase / 2 + 1
-            For _columnIndex = 1 To btmstart.Width
+            For _columnIndex = 0 To btmstart.Width
                 _offsetY(_columnIndex + _rowIndex * btmstart.Width) = Math.Cos(Math.PI * (_columnIndex / (zoom / _baseScale / 2))) * 15 * _amplitude * _rowIndex
                 i = Math.Cos(Math.PI * (_columnIndex / (zoom / _baseScale / 2))) * (5120 / WindowsApplication1.Settings1.Default.AnimationWidth * _amplitude) * _rowIndex
                 ' For a width of 128 at phase 20, i = 40 * 0.04 * 20 = 32. The factor is then 0.52
@@ -258,7 +264,7 @@ Partial Public NotInheritable Class AnimationForm
         ' This loop rewrites the middle rows that the first loop wrote, so the strength peaks at
         ' phase 20 and returns to 0 at phase 40.
         For _rowIndex = _offsetBase / 2 To _offsetBase + 1
-            For _columnIndex = 1 To btmstart.Width
+            For _columnIndex = 0 To btmstart.Width
                 _offsetY(_columnIndex + _rowIndex * btmstart.Width) = Math.Cos(Math.PI * (_columnIndex / (zoom / _baseScale / 2))) * 15 * _amplitude * (_offsetBase - _rowIndex)
                 i = Math.Cos(Math.PI * (_columnIndex / (zoom / _baseScale / 2))) * (5120 / WindowsApplication1.Settings1.Default.AnimationWidth * _amplitude) * (_offsetBase - _rowIndex)
                 _scaleFactors(_columnIndex + _rowIndex * btmstart.Width) = 1 - _decayRate * i
@@ -267,11 +273,13 @@ Partial Public NotInheritable Class AnimationForm
         _cycleCounter = 0 : _frameIndex = 0
         For _frameIndex = 0 To _frameCount - 1
             Dim start As New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
+            start.Dispose()
             start = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            If _cycleCounter + SelectionComboBox.Text < _frameCount Then
-                If _cycleCounter + SelectionComboBox.Text < _frameCount Then
+            If _cycleCounter + SelectionComboBox.Text < _offsetBase Then
+                If _cycleCounter + SelectionComboBox.Text < _offsetBase Then
                     _cycleCounter = _cycleCounter + SelectionComboBox.Text
                 End If
             Else
@@ -315,6 +323,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex + _cycleCounter * start.Width))
 
             Next
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameCount = _frameCount / SelectionComboBox.Text
@@ -374,8 +383,10 @@ Partial Public NotInheritable Class AnimationForm
             Dim start As New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             ' The strip here is one row of the full width, because rows rather than columns are
             ' moved.
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, 1)
 
+            start.Dispose()
             start = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             ' The phase steps by 1 regardless of the combo box, cycling 1 to 20 and then 0, which
@@ -424,6 +435,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.TranslateTransform(0, 0, Drawing2D.MatrixOrder.Append)
                 g.DrawImage(_stripBitmap, _offsetY(_rowIndex + _cycleCounter * start.Height), _rowIndex)
             Next
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameIndex = 0
