@@ -115,6 +115,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex + _cycleCounter))
             Next
 
+            g.Dispose()
             ' Each frame gets its own bitmap, so later passes never overwrite a stored frame.
             _renderedFrames(_frameIndex) = _currentFrame
         Next
@@ -247,6 +248,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex + _cycleCounter * bmpta.Width))
             Next
 
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
@@ -370,6 +372,7 @@ Partial Public NotInheritable Class AnimationForm
 
                 g.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex + _cycleCounter * bmpta.Width))
             Next
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
@@ -473,6 +476,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex + _cycleCounter))
             Next
 
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
