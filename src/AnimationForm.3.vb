@@ -43,6 +43,7 @@ Partial Public NotInheritable Class AnimationForm
         _baseSpeed = CSng(ValueSpinner02.Value)
         ' The timer is switched off here and stays off after the sweep returns.
         AutoSaveTimer.Enabled = False
+        Dim Started As Boolean = False
         Do While True
             ' If the text never touches the edge, the loop stops once bottom reaches
             ' _imageRightEdge. With steps of 40 it can pass that bound by up to 39.
@@ -52,6 +53,11 @@ Partial Public NotInheritable Class AnimationForm
                 Exit Do
             End If
 
+            If Started Then
+                _sourceBitmap.Dispose()
+                _canvasBitmap.Dispose()
+            End If
+            Started = True
             _sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight, PixelFormat.Format24bppRgb)
             G = Graphics.FromImage(_sourceBitmap)
             transMatrix = New Drawing2D.Matrix
@@ -93,9 +99,14 @@ Partial Public NotInheritable Class AnimationForm
             ' background.
             Try
 
-                G.DrawString(Text, New Drawing.Font(LanguageComboBox.Text, 10, Me._fontStyle, Drawing.GraphicsUnit.Pixel), SolidBrush, 0, 0)
+                Using DrawFont As New Drawing.Font(LanguageComboBox.Text, 10, Me._fontStyle, Drawing.GraphicsUnit.Pixel)
+                    G.DrawString(Text, DrawFont, SolidBrush, 0, 0)
+                End Using
             Catch ex
             End Try
+            G.Dispose()
+            SolidBrush.Dispose()
+            transMatrix.Dispose()
             _canvasBitmap = New Drawing.Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight, PixelFormat.Format24bppRgb)
             MG = Graphics.FromImage(_canvasBitmap)
             MG.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
@@ -129,6 +140,7 @@ Partial Public NotInheritable Class AnimationForm
             W = (_canvasBitmap.Width Mod 4) + (_canvasBitmap.Width * 3)
             Dim limit As Integer
             limit = _canvasBitmap.Height - 1
+            MG.Dispose()
             Walk = 0
             ' Only column 0 is tested, down rows 0 to Height-2.
             For Loopy = 0 To limit - 1
@@ -192,6 +204,7 @@ Partial Public NotInheritable Class AnimationForm
         _scaleY = CSng(ValueSpinner01.Value)
         _baseSpeed = CSng(ValueSpinner02.Value)
         AutoSaveTimer.Enabled = False
+        Dim Started As Boolean = False
         Do While True
             ' The lower bound is _bottomLimit, which only SweepBottomToTop writes. Until that runs
             ' it is the field default of 0.
@@ -201,6 +214,11 @@ Partial Public NotInheritable Class AnimationForm
                 Exit Do
             End If
 
+            If Started Then
+                _sourceBitmap.Dispose()
+                _canvasBitmap.Dispose()
+            End If
+            Started = True
             _sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight, PixelFormat.Format24bppRgb)
             G = Graphics.FromImage(_sourceBitmap)
             transMatrix = New Drawing2D.Matrix
@@ -234,9 +252,14 @@ Partial Public NotInheritable Class AnimationForm
             G.Clear(Me._backColor)
             Try
 
-                G.DrawString(Text, New Drawing.Font(LanguageComboBox.Text, 10, Me._fontStyle, Drawing.GraphicsUnit.Pixel), SolidBrush, 0, 0)
+                Using DrawFont As New Drawing.Font(LanguageComboBox.Text, 10, Me._fontStyle, Drawing.GraphicsUnit.Pixel)
+                    G.DrawString(Text, DrawFont, SolidBrush, 0, 0)
+                End Using
             Catch ex
             End Try
+            G.Dispose()
+            SolidBrush.Dispose()
+            transMatrix.Dispose()
             _canvasBitmap = New Drawing.Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight, PixelFormat.Format24bppRgb)
             MG = Graphics.FromImage(_canvasBitmap)
             MG.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
@@ -262,6 +285,7 @@ Partial Public NotInheritable Class AnimationForm
             W = (_canvasBitmap.Width Mod 4) + (_canvasBitmap.Width * 3)
             Dim limit As Integer
             limit = _canvasBitmap.Height - 1
+            MG.Dispose()
             Loopy = 0
             PrevBottom = W * Loopy
             ' Only row 0 is tested, one pixel every 3 bytes. For a width of 320, W is 960 and Walk
@@ -324,6 +348,7 @@ Partial Public NotInheritable Class AnimationForm
         _scaleY = CSng(ValueSpinner01.Value)
         _baseSpeed = CSng(ValueSpinner02.Value)
         AutoSaveTimer.Enabled = False
+        Dim Started As Boolean = False
         Do While True
             ' The sweep is bounded above by _lastPositionDownward from SweepTopToBottom.
             If bottom < _lastPositionDownward Then
@@ -332,6 +357,11 @@ Partial Public NotInheritable Class AnimationForm
                 Exit Do
             End If
 
+            If Started Then
+                _sourceBitmap.Dispose()
+                _canvasBitmap.Dispose()
+            End If
+            Started = True
             _sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight, PixelFormat.Format24bppRgb)
             G = Graphics.FromImage(_sourceBitmap)
             transMatrix = New Drawing2D.Matrix
@@ -365,9 +395,14 @@ Partial Public NotInheritable Class AnimationForm
             G.Clear(Me._backColor)
             Try
 
-                G.DrawString(Text, New Drawing.Font(LanguageComboBox.Text, 10, Me._fontStyle, Drawing.GraphicsUnit.Pixel), SolidBrush, 0, 0)
+                Using DrawFont As New Drawing.Font(LanguageComboBox.Text, 10, Me._fontStyle, Drawing.GraphicsUnit.Pixel)
+                    G.DrawString(Text, DrawFont, SolidBrush, 0, 0)
+                End Using
             Catch ex
             End Try
+            G.Dispose()
+            SolidBrush.Dispose()
+            transMatrix.Dispose()
             _canvasBitmap = New Drawing.Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight, PixelFormat.Format24bppRgb)
             MG = Graphics.FromImage(_canvasBitmap)
             MG.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
@@ -393,6 +428,7 @@ Partial Public NotInheritable Class AnimationForm
             W = (_canvasBitmap.Width Mod 4) + (_canvasBitmap.Width * 3)
             Dim limit As Integer
             limit = _canvasBitmap.Height - 1
+            MG.Dispose()
             ' Only the last row, Height-1, is tested.
             Loopy = _canvasBitmap.Height - 1
             PrevBottom = W * Loopy
