@@ -65,6 +65,8 @@ Partial Public Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            sourceBitmap.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             ' sourceBitmap now refers to the stored frame itself, so the LockBits below acts
             ' on _sourceFrames(_frameIndex).
@@ -172,6 +174,7 @@ Partial Public Class AnimationForm
 
             Next
 
+            gr.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameIndex = 0
@@ -183,7 +186,7 @@ Partial Public Class AnimationForm
     ''' toward the edges, so the middle stands tallest.
     ''' </summary>
     Sub BuildRippleFrames()
-        _frameDelay = WindowsApplication1.Settings1.Default.AnimationWidth
+        _frameDelay = 20 * ThresholdInput.Value
         _isRunning = True
         _frameIndex = 0
         RenderFrame()
@@ -226,6 +229,8 @@ Partial Public Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            sourceBitmap.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             sourceBitmap = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
@@ -312,6 +317,7 @@ Partial Public Class AnimationForm
 
             Next
 
+            gr.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameIndex = 0
@@ -357,6 +363,8 @@ Partial Public Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            sourceBitmap.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             sourceBitmap = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
@@ -443,6 +451,7 @@ Partial Public Class AnimationForm
 
             Next
 
+            gr.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameIndex = 0
@@ -490,6 +499,8 @@ Partial Public Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            sourceBitmap.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             sourceBitmap = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
@@ -576,6 +587,7 @@ Partial Public Class AnimationForm
 
             Next
 
+            gr.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameIndex = 0
@@ -624,6 +636,8 @@ Partial Public Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            sourceBitmap.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             sourceBitmap = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
@@ -710,6 +724,7 @@ Partial Public Class AnimationForm
 
             Next
 
+            gr.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameIndex = 0
