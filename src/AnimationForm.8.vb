@@ -42,6 +42,8 @@ Partial Public NotInheritable Class AnimationForm
         ' body never runs and no frame is rebuilt.
         For _frameIndex = 0 To _frameCount - 1
             bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmp.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
 
@@ -128,6 +130,7 @@ Partial Public NotInheritable Class AnimationForm
                 gr.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex))
 
             Next
+            gr.Dispose()
             ' The finished frame replaces the entry at this index, so _renderedFrames must already
             ' hold at least _frameCount slots.
             _renderedFrames(_frameIndex) = _currentFrame
@@ -178,6 +181,8 @@ Partial Public NotInheritable Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
             bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmp.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
 
@@ -304,6 +309,8 @@ Partial Public NotInheritable Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
             bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmp.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
 
@@ -423,6 +430,8 @@ Partial Public NotInheritable Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
             bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmp.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
 
@@ -552,6 +561,8 @@ Partial Public NotInheritable Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
             bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmp.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
 
