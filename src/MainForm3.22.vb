@@ -102,7 +102,7 @@ Partial Public NotInheritable Class MainForm3
                     depth = CShort(reader.ReadLine())
                     reader.Dispose()
                     If File.Exists(work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.bem("cO^QZS") & panel & SettingKeys.bem("c") & _currentPage2 & SettingKeys.bem("c") & _frameIndex3 & SettingKeys.bem("c") & _attemptCounts(_frameIndex3) & SettingKeys.bem("c") & _matchCounts(_frameIndex3) & SettingKeys.bem(ChrW(17) & "]RO")) Then
-                        _loadedTile = New Bitmap(System.Drawing.Image.FromFile(work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.bem("cO^QZS") & panel & SettingKeys.bem("c") & _currentPage2 & SettingKeys.bem("c") & _frameIndex3 & SettingKeys.bem("c") & _attemptCounts(_frameIndex3) & SettingKeys.bem("c") & _matchCounts(_frameIndex3) & SettingKeys.bem(ChrW(17) & "]RO")))
+                        _loadedTile = LoadTileCopy(work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.bem("cO^QZS") & panel & SettingKeys.bem("c") & _currentPage2 & SettingKeys.bem("c") & _frameIndex3 & SettingKeys.bem("c") & _attemptCounts(_frameIndex3) & SettingKeys.bem("c") & _matchCounts(_frameIndex3) & SettingKeys.bem(ChrW(17) & "]RO"))
                         ' The header's stored size is compared with the cell, not the bitmap's
                         ' own size. An image whose header matches is accepted whatever its
                         ' pixel size.
@@ -129,6 +129,8 @@ Partial Public NotInheritable Class MainForm3
                                 ' fully covers it wherever the source is opaque.
                                 gr.DrawImage(sourceImage, New Point(0, 0))
                                 gr.DrawImage(_loadedTile, New Rectangle(0, 0, tileWidth, tileHeight), 0.0F, 0.0F, CSng(tileWidth), CSng(tileHeight), GraphicsUnit.Pixel, attributes)
+                                gr.Dispose()
+                                attributes.Dispose()
                                 ' Only slots 1 to 10 are stored. Any other _frameIndex3 leaves
                                 ' every slot array unchanged.
                                 If _frameIndex3 = 1 Then Slot1Images(0) = _composedTile
@@ -220,7 +222,7 @@ Partial Public NotInheritable Class MainForm3
                     depth = CShort(reader.ReadLine())
                     reader.Dispose()
                     If File.Exists(work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.bem("cO^QZS") & panel & SettingKeys.bem("c") & _currentPage2 & SettingKeys.bem("c") & _frameIndex3 & SettingKeys.bem("c") & _attemptCounts(_frameIndex3) & SettingKeys.bem("c") & _matchCounts(_frameIndex3) & SettingKeys.bem(ChrW(17) & "]RO")) Then
-                        _loadedTile = New Bitmap(System.Drawing.Image.FromFile(work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.bem("cO^QZS") & panel & SettingKeys.bem("c") & _currentPage2 & SettingKeys.bem("c") & _frameIndex3 & SettingKeys.bem("c") & _attemptCounts(_frameIndex3) & SettingKeys.bem("c") & _matchCounts(_frameIndex3) & SettingKeys.bem(ChrW(17) & "]RO")))
+                        _loadedTile = LoadTileCopy(work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.bem("cO^QZS") & panel & SettingKeys.bem("c") & _currentPage2 & SettingKeys.bem("c") & _frameIndex3 & SettingKeys.bem("c") & _attemptCounts(_frameIndex3) & SettingKeys.bem("c") & _matchCounts(_frameIndex3) & SettingKeys.bem(ChrW(17) & "]RO"))
                         If _expectedWidth = _rightEdge(panel, _currentPage2, _frameIndex3) - _leftEdge(panel, _currentPage2, _frameIndex3) And _expectedHeight = _bottomEdge(panel, _currentPage2, _frameIndex3) - _originY(panel, _currentPage2, _frameIndex3) Then
                             _hasPage = True
                             If _qwChecked(_currentPage2, _frameIndex3) Then
@@ -237,6 +239,8 @@ Partial Public NotInheritable Class MainForm3
                                 tileHeight = _loadedTile.Height
                                 gr.DrawImage(sourceImage, New Point(0, 0))
                                 gr.DrawImage(_loadedTile, New Rectangle(0, 0, tileWidth, tileHeight), 0.0F, 0.0F, CSng(tileWidth), CSng(tileHeight), GraphicsUnit.Pixel, attributes)
+                                gr.Dispose()
+                                attributes.Dispose()
                                 _previewTile = _composedTile
                             Else
                                 _previewTile = _loadedTile
@@ -268,5 +272,11 @@ Partial Public NotInheritable Class MainForm3
                 Exit Do
             End If
         Loop
+    End Function
+
+    Private Shared Function LoadTileCopy(ByVal path As String) As Bitmap
+        Using fileImage As System.Drawing.Image = System.Drawing.Image.FromFile(path)
+            Return New Bitmap(fileImage)
+        End Using
     End Function
 End Class

@@ -224,7 +224,7 @@ Partial Public NotInheritable Class MainForm3
 
                                     If (_folderPaths(_selectedSlot, _pageIndex) = (work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.Decode("cO^QZS") & panel & SettingKeys.Decode("c") & _currentPage2 & SettingKeys.Decode("c") & _selectedSlot & SettingKeys.Decode("c") & ss8 & SettingKeys.Decode("c"))) Then
 
-                                        Me._loadedTile = New Drawing.Bitmap(Image.FromFile(work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.Decode("cO^QZS") & panel & SettingKeys.Decode("c") & _currentPage2 & SettingKeys.Decode("c") & _selectedSlot & SettingKeys.Decode("c") & ss8 & SettingKeys.Decode("c") & 1 & SettingKeys.Decode(ChrW(17) & "]RO")))
+                                        Me._loadedTile = LoadTileCopy(work & WindowsApplication1.Settings1.Default.namfold & SettingKeys.Decode("cO^QZS") & panel & SettingKeys.Decode("c") & _currentPage2 & SettingKeys.Decode("c") & _selectedSlot & SettingKeys.Decode("c") & ss8 & SettingKeys.Decode("c") & 1 & SettingKeys.Decode(ChrW(17) & "]RO"))
 
                                     End If
 
@@ -265,6 +265,8 @@ Partial Public NotInheritable Class MainForm3
                                         g.DrawImage(CType(Me._loadedTile, Drawing.Image), New Drawing.Point(0, 0))
 
                                         g.DrawImage(CType(_loadedTile, Drawing.Bitmap), New Drawing.Rectangle(0, 0, width2, height2), 0.0F, 0.0F, CSng(width2), CSng(height2), Drawing.GraphicsUnit.Pixel, attributes4)
+                                        g.Dispose()
+                                        attributes4.Dispose()
 
 
                                         If _selectedSlot = 1 Then
