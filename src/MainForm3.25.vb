@@ -36,6 +36,8 @@ Partial Public NotInheritable Class MainForm3
                         'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
                         bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
                         bk = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
+                        bm.Dispose()
+                        bk.Dispose()
 
                         ' Each channel reads entry 0 of its own slot array, so that entry must
                         ' hold a bitmap before this runs.
@@ -185,6 +187,8 @@ Partial Public NotInheritable Class MainForm3
                         'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
                         bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
                         bk = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
+                        bm.Dispose()
+                        bk.Dispose()
 
                         If _frameIndex3 = 1 Then bk = Slot1Images(0) 'mouth
                         If _frameIndex3 = 2 Then bk = Slot2Images(0) 'highlights
@@ -290,6 +294,8 @@ Partial Public NotInheritable Class MainForm3
                         'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
                         bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
                         bk = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
+                        bm.Dispose()
+                        bk.Dispose()
 
                         If _frameIndex3 = 1 Then bk = Slot1Images(0) 'mouth
                         If _frameIndex3 = 2 Then bk = Slot2Images(0) 'highlights
@@ -394,6 +400,8 @@ Partial Public NotInheritable Class MainForm3
                         'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
                         bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
                         bk = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
+                        bm.Dispose()
+                        bk.Dispose()
 
                         If _frameIndex3 = 1 Then bk = Slot1Images(0) 'mouth
                         If _frameIndex3 = 2 Then bk = Slot2Images(0) 'highlights
@@ -514,6 +522,7 @@ Partial Public NotInheritable Class MainForm3
                     If _hasPage Then 'si está activo el ajuste, se hace el ajuste
                         'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
                         bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
+                        bm.Dispose()
 
                         ' The pixels read are those of _previewTile as left by BuildPreview.
                         bm = _previewTile
