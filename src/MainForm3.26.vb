@@ -18,6 +18,7 @@ Partial Public NotInheritable Class MainForm3
             heigth = _cellHeights2(_panelIndex)
             Dim ama As Bitmap
             ama = New Bitmap(width, heigth, Imaging.PixelFormat.Format24bppRgb)
+            ama.Dispose()
             ama = _bitmapSlots(_frameIndex2)
             ' After a slot is read, the index moves forward and wraps to 1. For example, with
             ' _frameCount = 3, successive calls read slots 1, 2, 3, 1, 2 and so on. Slot 0 is read
@@ -28,17 +29,17 @@ Partial Public NotInheritable Class MainForm3
             Dim bmData As Imaging.BitmapData
             bmData = ama.LockBits(bma, Imaging.ImageLockMode.ReadWrite, format2)
             Dim ptr As IntPtr = bmData.Scan0
-            ' This byte count assumes the rows are packed. GDI+ pads each 24bpp row to a multiple
-            ' of 4 bytes, so the flat copy matches the locked layout only when the width is a
-            ' multiple of 4. For example, width 32 gives 96-byte rows with no padding, while width
-            ' 10 gives 30 data bytes inside a 32-byte stride.
+            ' This byte count is for packed rows. GDI+ pads each 24bpp row to a multiple of 4
+            ' bytes, so the copy below reads one row at a time at the locked stride. For example,
+            ' width 32 gives 96-byte rows with no padding, while width 10 gives 30 data bytes
+            ' inside a 32-byte stride.
             Dim bytes As Integer = ama.Width * ama.Height * 3
             Dim rgbValues2 As Byte()
             ReDim rgbValues2(bytes - 1)
             ' The destination must hold at least Width × Height × 3 bytes of the slot bitmap, or
             ' Marshal.Copy throws on a null or shorter array. For example, a 32 × 16 slot needs
             ' 1536 bytes.
-            System.Runtime.InteropServices.Marshal.Copy(ptr, _primaryData, 0, bytes)
+            ReadRows(bmData, _primaryData)
             ' Unlock the bits.
 
             ama.UnlockBits(bmData)
@@ -49,6 +50,7 @@ Partial Public NotInheritable Class MainForm3
             heigth = _cellHeights2(_panelIndex)
             Dim amax As Bitmap
             amax = New Bitmap(width, heigth, Imaging.PixelFormat.Format24bppRgb)
+            amax.Dispose()
             amax = _bitmapSlots(_frameIndex2)
             If _frameIndex2 < _frameCount Then _frameIndex2 = _frameIndex2 + 1 Else _frameIndex2 = 1
             Dim format2 As Imaging.PixelFormat = System.Drawing.Imaging.PixelFormat.Format24bppRgb
@@ -59,7 +61,7 @@ Partial Public NotInheritable Class MainForm3
             Dim bytes As Integer = amax.Width * amax.Height * 3
             Dim rgbValues2 As Byte()
             ReDim rgbValues2(bytes - 1)
-            System.Runtime.InteropServices.Marshal.Copy(ptr, _secondaryData, 0, bytes)
+            ReadRows(bmData, _secondaryData)
             ' Unlock the bits.
             amax.UnlockBits(bmData)
 
@@ -71,6 +73,7 @@ Partial Public NotInheritable Class MainForm3
             heigth = _cellHeights2(_panelIndex)
             Dim amay As Bitmap
             amay = New Bitmap(width, heigth, Imaging.PixelFormat.Format24bppRgb)
+            amay.Dispose()
             amay = _bitmapSlots(_frameIndex2)
             If _frameIndex2 < _frameCount Then _frameIndex2 = _frameIndex2 + 1 Else _frameIndex2 = 1
             Dim format2 As Imaging.PixelFormat = System.Drawing.Imaging.PixelFormat.Format24bppRgb
@@ -81,7 +84,7 @@ Partial Public NotInheritable Class MainForm3
             Dim bytes As Integer = amay.Width * amay.Height * 3
             Dim rgbValues2 As Byte()
             ReDim rgbValues2(bytes - 1)
-            System.Runtime.InteropServices.Marshal.Copy(ptr, _bufferC, 0, bytes)
+            ReadRows(bmData, _bufferC)
             ' Unlock the bits.
             amay.UnlockBits(bmData)
 
@@ -92,6 +95,7 @@ Partial Public NotInheritable Class MainForm3
             heigth = _cellHeights2(_panelIndex)
             Dim amaz As Bitmap
             amaz = New Bitmap(width, heigth, Imaging.PixelFormat.Format24bppRgb)
+            amaz.Dispose()
             amaz = _bitmapSlots(_frameIndex2)
             If _frameIndex2 < _frameCount Then _frameIndex2 = _frameIndex2 + 1 Else _frameIndex2 = 1
             Dim format2 As Imaging.PixelFormat = System.Drawing.Imaging.PixelFormat.Format24bppRgb
@@ -102,7 +106,7 @@ Partial Public NotInheritable Class MainForm3
             Dim bytes As Integer = amaz.Width * amaz.Height * 3
             Dim rgbValues2 As Byte()
             ReDim rgbValues2(bytes - 1)
-            System.Runtime.InteropServices.Marshal.Copy(ptr, _bufferD, 0, bytes)
+            ReadRows(bmData, _bufferD)
             ' Unlock the bits.
             amaz.UnlockBits(bmData)
 
@@ -158,7 +162,7 @@ Partial Public NotInheritable Class MainForm3
                 ' PictureBox, because a bitmap that is still locked cannot be drawn. No Finally
                 ' block releases the lock, so an exception between LockBits and UnlockBits leaves
                 ' the bitmap locked.
-                System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                WriteRows(rgbValues2, bmData)
                 ' Unlock the bits.
                 _sourceBitmap.UnlockBits(bmData)
                 PointerPictureBox.Image = _sourceBitmap
@@ -230,7 +234,7 @@ Partial Public NotInheritable Class MainForm3
                         rgbValues2(k + 2) = _primaryData(k + 2)
 
                     Next
-                    System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                    WriteRows(rgbValues2, bmData)
                     ' Unlock the bits.
                     _sourceBitmap.UnlockBits(bmData)
                     PointerPictureBox.Image = _sourceBitmap
@@ -293,7 +297,7 @@ Partial Public NotInheritable Class MainForm3
                         rgbValues2(k + 2) = _secondaryData(k + 2)
 
                     Next
-                    System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                    WriteRows(rgbValues2, bmData)
                     ' Unlock the bits.
                     _sourceBitmap.UnlockBits(bmData)
                     PointerPictureBox.Image = _sourceBitmap
@@ -359,7 +363,7 @@ Partial Public NotInheritable Class MainForm3
                         rgbValues2(k + 2) = _secondaryData(k + 2)
 
                     Next
-                    System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                    WriteRows(rgbValues2, bmData)
                     ' Unlock the bits.
                     _sourceBitmap.UnlockBits(bmData)
                     PointerPictureBox.Image = _sourceBitmap
@@ -426,7 +430,7 @@ Partial Public NotInheritable Class MainForm3
                         rgbValues2(k + 2) = _primaryData(k + 2)
 
                     Next
-                    System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                    WriteRows(rgbValues2, bmData)
                     ' Unlock the bits.
                     _sourceBitmap.UnlockBits(bmData)
                     PointerPictureBox.Image = _sourceBitmap
@@ -508,7 +512,7 @@ Partial Public NotInheritable Class MainForm3
                 rgbValues2(k + 2) = _primaryData(k + 2)
 
             Next
-            System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+            WriteRows(rgbValues2, bmData)
             ' Unlock the bits.
             _sourceBitmap.UnlockBits(bmData)
             PointerPictureBox.Image = _sourceBitmap
@@ -532,7 +536,7 @@ Partial Public NotInheritable Class MainForm3
                     rgbValues2(k + 2) = _primaryData(k + 2)
 
                 Next
-                System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                WriteRows(rgbValues2, bmData)
                 ' Unlock the bits.
                 _sourceBitmap.UnlockBits(bmData)
                 PointerPictureBox.Image = _sourceBitmap
@@ -554,7 +558,7 @@ Partial Public NotInheritable Class MainForm3
                     rgbValues2(k + 2) = _secondaryData(k + 2)
 
                 Next
-                System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                WriteRows(rgbValues2, bmData)
                 ' Unlock the bits.
                 _sourceBitmap.UnlockBits(bmData)
                 PointerPictureBox.Image = _sourceBitmap
@@ -576,7 +580,7 @@ Partial Public NotInheritable Class MainForm3
                     rgbValues2(k + 2) = _secondaryData(k + 2)
 
                 Next
-                System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                WriteRows(rgbValues2, bmData)
                 ' Unlock the bits.
                 _sourceBitmap.UnlockBits(bmData)
                 PointerPictureBox.Image = _sourceBitmap
@@ -599,7 +603,7 @@ Partial Public NotInheritable Class MainForm3
 
                 Next
 
-                System.Runtime.InteropServices.Marshal.Copy(rgbValues2, 0, ptr, bytes)
+                WriteRows(rgbValues2, bmData)
                 ' Unlock the bits.
                 _sourceBitmap.UnlockBits(bmData)
                 PointerPictureBox.Image = _sourceBitmap
@@ -617,5 +621,24 @@ Partial Public NotInheritable Class MainForm3
 
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Copies the locked rows into a buffer of packed rows (Width × 3 bytes each), leaving out
+    ''' the padding GDI+ adds to each row.
+    ''' </summary>
+    Private Shared Sub ReadRows(ByVal bmData As Imaging.BitmapData, ByVal buffer As Byte())
+        For row As Integer = 0 To bmData.Height - 1
+            System.Runtime.InteropServices.Marshal.Copy(New IntPtr(bmData.Scan0.ToInt64() + CLng(row) * bmData.Stride), buffer, row * bmData.Width * 3, bmData.Width * 3)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Copies a buffer of packed rows back into the locked rows at their stride.
+    ''' </summary>
+    Private Shared Sub WriteRows(ByVal buffer As Byte(), ByVal bmData As Imaging.BitmapData)
+        For row As Integer = 0 To bmData.Height - 1
+            System.Runtime.InteropServices.Marshal.Copy(buffer, row * bmData.Width * 3, New IntPtr(bmData.Scan0.ToInt64() + CLng(row) * bmData.Stride), bmData.Width * 3)
+        Next
     End Sub
 End Class
