@@ -10,9 +10,11 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Function BuildFromBitmap()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
         ' All sizes and pixel reads below use the source bitmap, not the two bitmaps sized just
         ' above.
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         PointerPictureBox.Image = _outputBitmap
 
@@ -50,9 +52,9 @@ Partial Public NotInheritable Class MainForm3
                     Else
                         r1(_sampleIndex) = CurrentPixel.R
                     End If
-                    ' A band is read only when the image is tall enough to contain it. Otherwise
-                    ' its samples stay 0 and later become _lookupTable(0).
-                    If _outputBitmap.Size.Height > 16 Then
+                    ' A pixel is read only when the image is tall enough to contain its row. Otherwise
+                    ' its sample stays 0 and later becomes _lookupTable(0).
+                    If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then
                         CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2))
                         If PanelIsColor(panel) Then
                             r2(_sampleIndex) += CurrentPixel.R
@@ -62,7 +64,7 @@ Partial Public NotInheritable Class MainForm3
                             r2(_sampleIndex) = CurrentPixel.R
                         End If
                     End If
-                    If _outputBitmap.Size.Height > 32 Then
+                    If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then
                         CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2))
                         If PanelIsColor(panel) Then
                             r3(_sampleIndex) += CurrentPixel.R
@@ -72,7 +74,7 @@ Partial Public NotInheritable Class MainForm3
                             r3(_sampleIndex) = CurrentPixel.R
                         End If
                     End If
-                    If _outputBitmap.Size.Height > 48 Then
+                    If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then
                         CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2))
                         If PanelIsColor(panel) Then
                             r4(_sampleIndex) += CurrentPixel.R
@@ -82,7 +84,7 @@ Partial Public NotInheritable Class MainForm3
                             r4(_sampleIndex) = CurrentPixel.R
                         End If
                     End If
-                    If _outputBitmap.Size.Height > 64 Then
+                    If _outputBitmap.Size.Height > 79 - (_blockRow + _blockRow2) Then
                         CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 79 - (_blockRow + _blockRow2))
                         If PanelIsColor(panel) Then
                             r5(_sampleIndex) += CurrentPixel.R
@@ -92,7 +94,7 @@ Partial Public NotInheritable Class MainForm3
                             r5(_sampleIndex) = CurrentPixel.R
                         End If
                     End If
-                    If _outputBitmap.Size.Height > 80 Then
+                    If _outputBitmap.Size.Height > 95 - (_blockRow + _blockRow2) Then
                         CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 95 - (_blockRow + _blockRow2))
                         If PanelIsColor(panel) Then
                             r6(_sampleIndex) += CurrentPixel.R
@@ -102,7 +104,7 @@ Partial Public NotInheritable Class MainForm3
                             r6(_sampleIndex) = CurrentPixel.R
                         End If
                     End If
-                    If _outputBitmap.Size.Height > 96 Then
+                    If _outputBitmap.Size.Height > 111 - (_blockRow + _blockRow2) Then
                         CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 111 - (_blockRow + _blockRow2))
                         If PanelIsColor(panel) Then
                             r7(_sampleIndex) += CurrentPixel.R
@@ -112,7 +114,7 @@ Partial Public NotInheritable Class MainForm3
                             r7(_sampleIndex) = CurrentPixel.R
                         End If
                     End If
-                    If _outputBitmap.Size.Height > 112 Then
+                    If _outputBitmap.Size.Height > 127 - (_blockRow + _blockRow2) Then
                         CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 127 - (_blockRow + _blockRow2))
                         If PanelIsColor(panel) Then
                             r8(_sampleIndex) += CurrentPixel.R
@@ -195,6 +197,7 @@ Partial Public NotInheritable Class MainForm3
                 _blockRow2 += 1
             Loop Until _blockRow2 > 4095
 
+            Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
             ody = 0
             Do
                 _blockColumn = 0
@@ -233,6 +236,7 @@ Partial Public NotInheritable Class MainForm3
                 If r8(_blockRow2) > 50 Then _bitPlanes(_blockRow2, 0) += 128
                 _blockRow2 += 1
             Loop Until _blockRow2 > 4095
+            Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
             ody = 0
             _blockColumn = 0
             Do While _blockColumn <= (_outputBitmap.Size.Width * 16 - 1)
@@ -257,6 +261,7 @@ Partial Public NotInheritable Class MainForm3
     Public Function BuildFromRawBytes()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
 
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         Dim r1(8192) As Int16
@@ -286,13 +291,13 @@ Partial Public NotInheritable Class MainForm3
                     ' Takes the third byte of each 3-byte pixel. For example, with width 100,
                     ' column 4 and row 0 of band 1, the offset is 12 + 15 * 300 + 2 = 4514.
                     r1(_sampleIndex) = _primaryData(ColumnOffset + ((15 - _blockRow2) * _blockRow) + 2)
-                    If _outputBitmap.Size.Height > 16 Then r2(_sampleIndex) = _primaryData(ColumnOffset + ((31 - _blockRow2) * _blockRow) + 2)
-                    If _outputBitmap.Size.Height > 32 Then r3(_sampleIndex) = _primaryData(ColumnOffset + ((47 - _blockRow2) * _blockRow) + 2)
-                    If _outputBitmap.Size.Height > 48 Then r4(_sampleIndex) = _primaryData(ColumnOffset + ((63 - _blockRow2) * _blockRow) + 2)
-                    If _outputBitmap.Size.Height > 64 Then r5(_sampleIndex) = _primaryData(ColumnOffset + ((79 - _blockRow2) * _blockRow) + 2)
-                    If _outputBitmap.Size.Height > 80 Then r6(_sampleIndex) = _primaryData(ColumnOffset + ((95 - _blockRow2) * _blockRow) + 2)
-                    If _outputBitmap.Size.Height > 96 Then r7(_sampleIndex) = _primaryData(ColumnOffset + ((111 - _blockRow2) * _blockRow) + 2)
-                    If _outputBitmap.Size.Height > 112 Then r8(_sampleIndex) = _primaryData(ColumnOffset + ((127 - _blockRow2) * _blockRow) + 2)
+                    If _outputBitmap.Size.Height > 31 - _blockRow2 Then r2(_sampleIndex) = _primaryData(ColumnOffset + ((31 - _blockRow2) * _blockRow) + 2)
+                    If _outputBitmap.Size.Height > 47 - _blockRow2 Then r3(_sampleIndex) = _primaryData(ColumnOffset + ((47 - _blockRow2) * _blockRow) + 2)
+                    If _outputBitmap.Size.Height > 63 - _blockRow2 Then r4(_sampleIndex) = _primaryData(ColumnOffset + ((63 - _blockRow2) * _blockRow) + 2)
+                    If _outputBitmap.Size.Height > 79 - _blockRow2 Then r5(_sampleIndex) = _primaryData(ColumnOffset + ((79 - _blockRow2) * _blockRow) + 2)
+                    If _outputBitmap.Size.Height > 95 - _blockRow2 Then r6(_sampleIndex) = _primaryData(ColumnOffset + ((95 - _blockRow2) * _blockRow) + 2)
+                    If _outputBitmap.Size.Height > 111 - _blockRow2 Then r7(_sampleIndex) = _primaryData(ColumnOffset + ((111 - _blockRow2) * _blockRow) + 2)
+                    If _outputBitmap.Size.Height > 127 - _blockRow2 Then r8(_sampleIndex) = _primaryData(ColumnOffset + ((127 - _blockRow2) * _blockRow) + 2)
                 End If
                 _sampleIndex += 1
                 _blockRow2 += 1
