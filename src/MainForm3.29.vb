@@ -3,6 +3,7 @@ Partial Public NotInheritable Class MainForm3
 
     Public Function RenderPanelHighDensity() As Object
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim bitMask As Integer, bitIndex As Integer
         ' Only the first 4096 entries of each line are filled and used.
@@ -31,10 +32,9 @@ Partial Public NotInheritable Class MainForm3
                     Dim rowOffset7 As Integer = (111 - (_blockRow + _blockRow2)) * stride + 2
                     Dim rowOffset8 As Integer = (127 - (_blockRow + _blockRow2)) * stride + 2
                     For ColumnOffset = 0 To 7
-                        ' Only the block start is checked. When a block of 8 columns starts at
-                        ' or past the width, its samples keep the zero the new arrays start
+                        ' Columns at or past the width keep the zero the new arrays start
                         ' with.
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             pixelOffset = (_blockColumn + ColumnOffset) * 3
                             line1(_sampleIndex) = _primaryData((pixelOffset) + rowOffset1)
                             ' A band is read only when the image is tall enough to reach it.
@@ -84,6 +84,7 @@ Partial Public NotInheritable Class MainForm3
                 _bitPlanes(_blockRow2, ColumnOffset) = 0
             Next
         Next
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         bitMask = 0
         bitIndex = 0
         If BackupCheck.Checked Then
@@ -121,9 +122,8 @@ Partial Public NotInheritable Class MainForm3
                     ' Each 1024-sample quarter holds width*4 real samples (32 per 8-column
                     ' block: 4 row steps times 8 columns). These four copies move them to the
                     ' end of their quarter. With width 160, samples 0 to 639 land at 384 to
-                    ' 1023. Positions before that in each quarter are not written here and
-                    ' keep what _outputBuffer already held. A width above 256 makes the target
-                    ' index negative.
+                    ' 1023. Positions before that in each quarter stay zero, as _outputBuffer is
+                    ' cleared first. A width above 256 makes the target index negative.
                     _outputBuffer(_blockColumn + 1024 - (_outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
                 Next
                 For _blockColumn = 1024 To _outputBitmap.Size.Width * 4 + 1024 - 1
@@ -180,6 +180,7 @@ Partial Public NotInheritable Class MainForm3
 
     Public Function RenderPanelLowDensity() As Object
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim bitMask As Integer, bitIndex As Integer
         Dim line1(4096), line2(4096), line3(4096), line4(4096), line5(4096), line6(4096), line7(4096), line8(4096) As Short
@@ -194,15 +195,15 @@ Partial Public NotInheritable Class MainForm3
                 For _blockRow2 = 0 To 7 Step 4
                     ' Rows here are counted top-down from each band start. All three bytes of
                     ' each pixel are sampled as separate values. With _blockRow 2 and
-                    ' _blockRow2 4, line1 reads row 6 and line2 reads row 13.
+                    ' _blockRow2 4, line1 reads row 6 and line2 reads row 14.
                     Dim rowOffset1 As Integer = (0 + (_blockRow + _blockRow2)) * stride
-                    Dim rowOffset2 As Integer = (7 + (_blockRow + _blockRow2)) * stride
-                    Dim rowOffset3 As Integer = (15 + (_blockRow + _blockRow2)) * stride
-                    Dim rowOffset4 As Integer = (23 + (_blockRow + _blockRow2)) * stride
-                    Dim rowOffset5 As Integer = (31 + (_blockRow + _blockRow2)) * stride
-                    Dim rowOffset6 As Integer = (39 + (_blockRow + _blockRow2)) * stride
-                    Dim rowOffset7 As Integer = (47 + (_blockRow + _blockRow2)) * stride
-                    Dim rowOffset8 As Integer = (55 + (_blockRow + _blockRow2)) * stride
+                    Dim rowOffset2 As Integer = (8 + (_blockRow + _blockRow2)) * stride
+                    Dim rowOffset3 As Integer = (16 + (_blockRow + _blockRow2)) * stride
+                    Dim rowOffset4 As Integer = (24 + (_blockRow + _blockRow2)) * stride
+                    Dim rowOffset5 As Integer = (32 + (_blockRow + _blockRow2)) * stride
+                    Dim rowOffset6 As Integer = (40 + (_blockRow + _blockRow2)) * stride
+                    Dim rowOffset7 As Integer = (48 + (_blockRow + _blockRow2)) * stride
+                    Dim rowOffset8 As Integer = (56 + (_blockRow + _blockRow2)) * stride
                     For ColumnOffset = 0 To 7
                         pixelOffset = (_blockColumn + ColumnOffset) * 3
                         For channel As Integer = 0 To 2
@@ -248,6 +249,7 @@ Partial Public NotInheritable Class MainForm3
                 _bitPlanes(_blockRow2, ColumnOffset) = 0
             Next
         Next
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         bitMask = 0
         bitIndex = 0
         If BackupCheck.Checked Then
