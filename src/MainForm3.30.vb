@@ -8,22 +8,24 @@ Partial Public NotInheritable Class MainForm3
         Dim rect As Rectangle = New Rectangle(0, 0, board.Width, board.Height)
         BoardData = board.LockBits(rect, Imaging.ImageLockMode.ReadWrite, BoardPxFormat)
         Dim BoardPtr As IntPtr = BoardData.Scan0
-        Dim ByteCount As Integer = board.Width * board.Height * 3
+        Dim ByteCount As Integer = BoardData.Stride * board.Height
         Dim intbuffer(0 To ByteCount - 1) As Byte
         System.Runtime.InteropServices.Marshal.Copy(BoardPtr, intbuffer, 0, ByteCount)
 
         '' invert colors
-        For i As Integer = 0 To intbuffer.Length - 1 Step 3
-            ' Xor with 255 inverts every channel. All three bytes get the same treatment, so
-            ' channel order does not matter.
-            intbuffer(i + 0) = intbuffer(i + 0) Xor Convert.ToByte(255)
-            intbuffer(i + 1) = intbuffer(i + 1) Xor Convert.ToByte(255)
-            intbuffer(i + 2) = intbuffer(i + 2) Xor Convert.ToByte(255)
+        For y As Integer = 0 To board.Height - 1
+            For i As Integer = y * BoardData.Stride To y * BoardData.Stride + board.Width * 3 - 1 Step 3
+                ' Xor with 255 inverts every channel. All three bytes get the same treatment, so
+                ' channel order does not matter.
+                intbuffer(i + 0) = intbuffer(i + 0) Xor Convert.ToByte(255)
+                intbuffer(i + 1) = intbuffer(i + 1) Xor Convert.ToByte(255)
+                intbuffer(i + 2) = intbuffer(i + 2) Xor Convert.ToByte(255)
+            Next
         Next
 
         System.Runtime.InteropServices.Marshal.Copy(intbuffer, 0, BoardPtr, ByteCount)
         board.UnlockBits(BoardData)
-        PointerPictureBox.Image = board
+        PointerPictureBox.Image = New Bitmap(board)
         PointerPictureBox.Refresh()
         board.Dispose()
     End Sub
@@ -37,6 +39,7 @@ Partial Public NotInheritable Class MainForm3
 
 
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         Dim PICTUREbox As System.Drawing.Imaging.BitmapData
@@ -45,7 +48,7 @@ Partial Public NotInheritable Class MainForm3
         ' Locking as 24bpp gives three bytes per pixel whatever the source format is.
         PICTUREbox = _outputBitmap.LockBits(rect, Imaging.ImageLockMode.ReadWrite, PictureBoxPxFormat)
         Dim PicturePtr As IntPtr = PICTUREbox.Scan0
-        Dim count As Integer = _outputBitmap.Width * _outputBitmap.Height * 3
+        Dim count As Integer = PICTUREbox.Stride * _outputBitmap.Height
         Dim intbuffer(0 To count - 1) As Byte
         System.Runtime.InteropServices.Marshal.Copy(PicturePtr, intbuffer, 0, count)
 
@@ -59,48 +62,50 @@ Partial Public NotInheritable Class MainForm3
         Dim ARRAY4(8192), ARRAY5(8192), ARRAY6(8192), ARRAY7(8192) As Short
 
 
-        ' Row length in bytes. Being a Short, it overflows once the width passes 10922.
-        Dim KEYPLACE As Short = _outputBitmap.Size.Width * 3
+        ' Row length in bytes. Being a Short, it overflows once the stride passes 32767.
+        Dim KEYPLACE As Short = PICTUREbox.Stride
         For _blockRow = 0 To 3
             For _blockColumn = 0 To 511 Step 8
                 For _blockRow2 = 0 To 15 Step 4
                     For ColumnOffset = 0 To 7
 
                         Dim disx, disy As Short
-                        disx = _blockColumn + ColumnOffset
+                        disx = (_blockColumn + ColumnOffset) * 3
                         disy = _blockRow + _blockRow2
 
-                        If _outputBitmap.Size.Height > 0 Then
-                            ' Band k reads picture rows 16k to 16k+15, bottom row first (disy
-                            ' 0 maps to row 15). The lookup table is indexed by a byte, so it
-                            ' needs at least 256 entries.
-                            ARRAIY0(_sampleIndex) = _lookupTable(intbuffer(disx + (15 - disy) * KEYPLACE))
-                        End If
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
+                            If _outputBitmap.Size.Height > 15 - disy Then
+                                ' Band k reads picture rows 16k to 16k+15, bottom row first (disy
+                                ' 0 maps to row 15). The lookup table is indexed by a byte, so it
+                                ' needs at least 256 entries.
+                                ARRAIY0(_sampleIndex) = _lookupTable(intbuffer(disx + (15 - disy) * KEYPLACE))
+                            End If
 
-                        If _outputBitmap.Size.Height > 16 Then
-                            ARRAY1(_sampleIndex) = _lookupTable(intbuffer(disx + (31 - disy) * KEYPLACE))
-                        End If
+                            If _outputBitmap.Size.Height > 31 - disy Then
+                                ARRAY1(_sampleIndex) = _lookupTable(intbuffer(disx + (31 - disy) * KEYPLACE))
+                            End If
 
-                        If _outputBitmap.Size.Height > 32 Then
-                            ARRAY2(_sampleIndex) = _lookupTable(intbuffer(disx + (47 - disy) * KEYPLACE))
-                        End If
+                            If _outputBitmap.Size.Height > 47 - disy Then
+                                ARRAY2(_sampleIndex) = _lookupTable(intbuffer(disx + (47 - disy) * KEYPLACE))
+                            End If
 
-                        If _outputBitmap.Size.Height > 48 Then
-                            ARRAY3(_sampleIndex) = _lookupTable(intbuffer(disx + (63 - disy) * KEYPLACE))
-                        End If
+                            If _outputBitmap.Size.Height > 63 - disy Then
+                                ARRAY3(_sampleIndex) = _lookupTable(intbuffer(disx + (63 - disy) * KEYPLACE))
+                            End If
 
-                        If _outputBitmap.Size.Height > 64 Then
-                            ARRAY4(_sampleIndex) = _lookupTable(intbuffer(disx + (79 - disy) * KEYPLACE))
-                        End If
-                        If _outputBitmap.Size.Height > 80 Then
-                            ARRAY5(_sampleIndex) = _lookupTable(intbuffer(disx + (95 - disy) * KEYPLACE))
-                        End If
-                        If _outputBitmap.Size.Height > 96 Then
-                            ARRAY6(_sampleIndex) = _lookupTable(intbuffer(disx + (111 - disy) * KEYPLACE))
-                        End If
+                            If _outputBitmap.Size.Height > 79 - disy Then
+                                ARRAY4(_sampleIndex) = _lookupTable(intbuffer(disx + (79 - disy) * KEYPLACE))
+                            End If
+                            If _outputBitmap.Size.Height > 95 - disy Then
+                                ARRAY5(_sampleIndex) = _lookupTable(intbuffer(disx + (95 - disy) * KEYPLACE))
+                            End If
+                            If _outputBitmap.Size.Height > 111 - disy Then
+                                ARRAY6(_sampleIndex) = _lookupTable(intbuffer(disx + (111 - disy) * KEYPLACE))
+                            End If
 
-                        If _outputBitmap.Size.Height > 112 Then
-                            ARRAY7(_sampleIndex) = _lookupTable(intbuffer(disx + (127 - disy) * KEYPLACE))
+                            If _outputBitmap.Size.Height > 127 - disy Then
+                                ARRAY7(_sampleIndex) = _lookupTable(intbuffer(disx + (127 - disy) * KEYPLACE))
+                            End If
                         End If
 
 
@@ -163,11 +168,15 @@ Partial Public NotInheritable Class MainForm3
             Next
 
             For row = 0 To 10
+                For _blockColumn = 0 To 8191
+                    _outputBuffer(_blockColumn, row) = 0
+                Next
+
                 For _blockColumn = 0 To _outputBitmap.Size.Width * 4 - 1
                     ' Each 2048-sample segment is right-aligned: with width 128, 512 entries
                     ' are copied from 0..511 to 1536..2047. Width must not exceed 512, or the
                     ' shift goes negative. Entries left of the shift are not written here and
-                    ' keep what _outputBuffer already held.
+                    ' were cleared to 0 above.
                     _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4), row) = _bitPlanes(_blockColumn, row)
                 Next
 
@@ -223,6 +232,9 @@ Partial Public NotInheritable Class MainForm3
                 End If
             Next
             row = 0
+            For _blockColumn = 0 To 8191
+                _outputBuffer(_blockColumn, row) = 0
+            Next
 
             For _blockColumn = 0 To _outputBitmap.Size.Width * 4 - 1
                 _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4), row) = _bitPlanes(_blockColumn, row)
