@@ -3,6 +3,7 @@ Partial Public NotInheritable Class MainForm3
 
     Function ExportDitheredImage()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        _outputBitmap.Dispose()
         ' From here on, every Size read is that of the _sourceBitmap object.
         _outputBitmap = _sourceBitmap
         Dim red(8192) As Int16, green(8192) As Int16, blue(8192) As Int16, de(8192) As Int16
@@ -37,12 +38,14 @@ Partial Public NotInheritable Class MainForm3
                         ' ColumnOffset. So the first Width*4 samples of each 2048-sample quarter
                         ' cover picture columns 0 to Width-1.
                         x = (_blockColumn + ColumnOffset) * 3
-                        red(_sampleIndex) = _primaryData(x + xR)
-                        ' A band is read only if the picture is taller than that band's first row.
-                        ' Otherwise it stays 0.
-                        If _outputBitmap.Size.Height > 16 Then green(_sampleIndex) = _primaryData(x + xG)
-                        If _outputBitmap.Size.Height > 32 Then blue(_sampleIndex) = _primaryData(x + xB)
-                        If _outputBitmap.Size.Height > 48 Then de(_sampleIndex) = _primaryData(x + xD)
+                        If x < stride Then
+                            red(_sampleIndex) = _primaryData(x + xR)
+                            ' A band is read only if the picture is taller than that band's first row.
+                            ' Otherwise it stays 0.
+                            If _outputBitmap.Size.Height > 16 Then green(_sampleIndex) = _primaryData(x + xG)
+                            If _outputBitmap.Size.Height > 32 Then blue(_sampleIndex) = _primaryData(x + xB)
+                            If _outputBitmap.Size.Height > 48 Then de(_sampleIndex) = _primaryData(x + xD)
+                        End If
                         ' Columns past the picture's width leave the right-half sample at its
                         ' initial 0.
                         y = ((_blockColumn + 512 + ColumnOffset) * 3)
@@ -156,9 +159,12 @@ Partial Public NotInheritable Class MainForm3
                 If dh(_blockRow2) > 50 Then _bitPlanes(_blockRow2, 0) = _bitPlanes(_blockRow2, 0) + 128
             Next
             P17 = 0
+            For _blockRow = 0 To 8191
+                _outputBuffer(_blockRow, P17) = 0
+            Next
             ' Right-aligns the picture's columns in each quarter: for Width 400, bytes 448-2047
-            ' are filled. Bytes 0-447 of each quarter are not written here, so they keep what
-            ' _outputBuffer already held. Width above 512 makes the index negative.
+            ' are filled. Bytes 0-447 of each quarter are not written here, so they stay at the
+            ' 0 set just above. Width above 512 makes the index negative.
             For _blockColumn = 0 To ((_outputBitmap.Size.Width * 4) - 1)
                 _outputBuffer(_blockColumn + (2048 - (_outputBitmap.Size.Width * 4)), P17) = _bitPlanes(_blockColumn, P17)
             Next
