@@ -13,6 +13,7 @@ Partial Public NotInheritable Class MainForm3
     Function ExportImage()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         ' Entries 0..8191 are used. Sample order is _blockRow, then 8-column block, then row
@@ -56,7 +57,7 @@ Partial Public NotInheritable Class MainForm3
                         ' Columns past the width are not sampled, but _sampleIndex still
                         ' advances. Every block keeps its fixed position and the skipped
                         ' entries stay 0.
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             uii = (_blockColumn + ColumnOffset) * 3
                             g1(_sampleIndex) = _primaryData(uii + nox1)
 
@@ -115,6 +116,8 @@ Partial Public NotInheritable Class MainForm3
             Loop While _blockRow2 <= 8191
             ColumnOffset = ColumnOffset + 1
         Loop While ColumnOffset <= 11
+
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
 
         uui = 0
         zxw = 0
