@@ -16,6 +16,7 @@ Partial Public NotInheritable Class MainForm3
 
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
 
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         Dim mask As Int32, plane As Int32
@@ -121,9 +122,8 @@ Partial Public NotInheritable Class MainForm3
                     ' first sample at 96+48+12 = 156.
                     For ColumnOffset = 0 To 7
 
-                        ' Only the start of the block is compared with the width. Blocks that
-                        ' start past the picture leave their samples at zero.
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        ' Columns past the picture leave their samples at zero.
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             gal = (_blockColumn + ColumnOffset) * 3
                             family(_sampleIndex) = _primaryData(gal + blueB0)
 
@@ -181,7 +181,7 @@ Partial Public NotInheritable Class MainForm3
                         ' position depends only on the loop counters.
                         _sampleIndex = _sampleIndex + 1
 
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             gal = (_blockColumn + ColumnOffset) * 3
                             family(_sampleIndex) = _primaryData(gal + greenB0)
 
@@ -231,7 +231,7 @@ Partial Public NotInheritable Class MainForm3
                         End If
                         _sampleIndex = _sampleIndex + 1
 
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             gal = (_blockColumn + ColumnOffset) * 3
                             family(_sampleIndex) = _primaryData(gal + redB0)
 
@@ -281,7 +281,7 @@ Partial Public NotInheritable Class MainForm3
                         End If
                         _sampleIndex = _sampleIndex + 1
 
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             gal = (_blockColumn + ColumnOffset) * 3
                             family(_sampleIndex) = _primaryData(gal + blueA0)
 
@@ -331,7 +331,7 @@ Partial Public NotInheritable Class MainForm3
                         End If
                         _sampleIndex = _sampleIndex + 1
 
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             gal = (_blockColumn + ColumnOffset) * 3
                             family(_sampleIndex) = _primaryData(gal + greenA0)
 
@@ -381,7 +381,7 @@ Partial Public NotInheritable Class MainForm3
                         End If
                         _sampleIndex = _sampleIndex + 1
 
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             gal = (_blockColumn + ColumnOffset) * 3
                             family(_sampleIndex) = _primaryData(gal + redA0)
 
@@ -534,6 +534,7 @@ Partial Public NotInheritable Class MainForm3
             ' is shifted so that it ends on the next 2048 boundary. Example: width 320 gives
             ' runs of 1280 shifted by 768, so bytes 0..1279 land at 768..2047. The shift stays
             ' non-negative only for widths up to 512.
+            Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
             plane = 0
             For _blockColumn = 0 To _outputBitmap.Size.Width * 4 - 1
                 _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4), plane) = _bitPlanes(_blockColumn, plane)
