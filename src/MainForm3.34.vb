@@ -15,6 +15,7 @@ Partial Public NotInheritable Class MainForm3
 
         ' From here _outputBitmap is the same object as _sourceBitmap, so every width and
         ' height test below uses the source image's size.
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
 
@@ -43,12 +44,12 @@ Partial Public NotInheritable Class MainForm3
                     ' 7, b2 row 15 and c2 row 40.
                     Dim a1 As Integer = ((0 + _blockRow + _blockRow2) * st) + 2
                     Dim b1 As Integer = ((8 + _blockRow + _blockRow2) * st) + 2
-                    Dim c1 As Integer = ((16 - _blockRow - _blockRow2) * st) + 2
-                    Dim d1 As Integer = ((24 - _blockRow - _blockRow2) * st) + 2
-                    Dim e1 As Integer = ((32 - _blockRow - _blockRow2) * st) + 2
-                    Dim f1 As Integer = ((40 - _blockRow - _blockRow2) * st) + 2
-                    Dim g1 As Integer = ((48 - _blockRow - _blockRow2) * st) + 2
-                    Dim h1 As Integer = ((56 - _blockRow - _blockRow2) * st) + 2
+                    Dim c1 As Integer = ((47 - _blockRow - _blockRow2) * st) + 2
+                    Dim d1 As Integer = ((63 - _blockRow - _blockRow2) * st) + 2
+                    Dim e1 As Integer = ((79 - _blockRow - _blockRow2) * st) + 2
+                    Dim f1 As Integer = ((95 - _blockRow - _blockRow2) * st) + 2
+                    Dim g1 As Integer = ((111 - _blockRow - _blockRow2) * st) + 2
+                    Dim h1 As Integer = ((127 - _blockRow - _blockRow2) * st) + 2
 
 
                     Dim a1b As Integer = ((0 + _blockRow + _blockRow2) * st) + 1
@@ -73,9 +74,9 @@ Partial Public NotInheritable Class MainForm3
 
                     ColumnOffset = 0
                     While ColumnOffset < 8
-                        ' This only tests the block's first column. _sampleIndex still
-                        ' advances when it fails, so every sample keeps a fixed position.
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        ' _sampleIndex still advances for a column past the width, so every
+                        ' sample keeps a fixed position.
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
 
                             Dim k2 As Integer = ((_blockColumn + ColumnOffset) * 3)
 
@@ -104,7 +105,7 @@ Partial Public NotInheritable Class MainForm3
 
                         _sampleIndex += 1
 
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             Dim k2 As Integer = ((_blockColumn + ColumnOffset) * 3)
                             v1(_sampleIndex) = _primaryData(k2 + a1b)
                             If _outputBitmap.Size.Height > 16 Then v2(_sampleIndex) = _primaryData(k2 + b1b)
@@ -127,7 +128,7 @@ Partial Public NotInheritable Class MainForm3
 
                         _sampleIndex += 1
 
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             Dim k2 As Integer = ((_blockColumn + ColumnOffset) * 3)
 
 
@@ -245,25 +246,27 @@ Partial Public NotInheritable Class MainForm3
                 _blockRow2 += 1
             End While
 
+            Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
             rc = 0
-            ' Each of the four 2048-byte segments is copied right-aligned, shifted by 2048 -
-            ' width*4. At width 320 the shift is 768, so bytes 0..1279 land at 768..2047.
-            ' Widths above 512 make the shift negative.
-            For _blockColumn = 0 To (_outputBitmap.Size.Width * 4) - 1
-                _outputBuffer(_blockColumn + ((1024 * 2) - (_outputBitmap.Size.Width * 4)), rc) = _bitPlanes(_blockColumn, rc)
+            ' Each block row holds 1920 samples, six a column (2 rows x 3 bytes) for columns
+            ' 0..319. The image's columns are copied right-aligned into the block row's
+            ' 2048-byte segment; at width 320 the samples land at 128..2047.
+            Dim copyLength As Integer = Math.Min(_outputBitmap.Size.Width, 320) * 2 * 3
+            For _blockColumn = 0 To copyLength - 1
+                _outputBuffer(_blockColumn + ((1024 * 2) - copyLength), rc) = _bitPlanes(_blockColumn, rc)
             Next
 
-            For _blockColumn = (1024 * 2) To (_outputBitmap.Size.Width * 4) + (1024 * 2) - 1
-                _outputBuffer(_blockColumn + ((1024 * 2) - (_outputBitmap.Size.Width * 4)), rc) = _bitPlanes(_blockColumn, rc)
+            For _blockColumn = (1024 * 2) To copyLength + (1024 * 2) - 1
+                _outputBuffer(_blockColumn + ((1024 * 2) - copyLength), rc) = _bitPlanes(_blockColumn - ((1024 * 2) - 1920), rc)
             Next
 
 
-            For _blockColumn = (1024 * 4) To (_outputBitmap.Size.Width * 4) + (1024 * 4) - 1
-                _outputBuffer(_blockColumn + ((1024 * 2) - (_outputBitmap.Size.Width * 4)), rc) = _bitPlanes(_blockColumn, rc)
+            For _blockColumn = (1024 * 4) To copyLength + (1024 * 4) - 1
+                _outputBuffer(_blockColumn + ((1024 * 2) - copyLength), rc) = _bitPlanes(_blockColumn - 2 * ((1024 * 2) - 1920), rc)
             Next
 
-            For _blockColumn = (1024 * 6) To (_outputBitmap.Size.Width * 4) + (1024 * 6) - 1
-                _outputBuffer(_blockColumn + ((1024 * 2) - (_outputBitmap.Size.Width * 4)), rc) = _bitPlanes(_blockColumn, rc)
+            For _blockColumn = (1024 * 6) To copyLength + (1024 * 6) - 1
+                _outputBuffer(_blockColumn + ((1024 * 2) - copyLength), rc) = _bitPlanes(_blockColumn - 3 * ((1024 * 2) - 1920), rc)
             Next
 
             rc = 0
