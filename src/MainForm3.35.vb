@@ -11,6 +11,7 @@ Partial Public NotInheritable Class MainForm3
     Public Sub ExportTiles()
 
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        _outputBitmap.Dispose()
         ' From here on, width and height come from _sourceBitmap.
         _outputBitmap = _sourceBitmap
 
@@ -46,37 +47,36 @@ Partial Public NotInheritable Class MainForm3
             Do
                 _blockRow2 = 0
                 Do
-                    ' Row offsets for the second triple: band base rows 0, 7, 15 … 55 plus
+                    ' Row offsets for the second triple: band base rows 0, 8, 16 … 56 plus
                     ' _blockRow and _blockRow2 (0 or 4).
                     Dim t1 As Integer = ((0) + (_blockRow + _blockRow2)) * width
-                    Dim t2 As Integer = ((7) + (_blockRow + _blockRow2)) * width
-                    Dim t3 As Integer = ((15) + (_blockRow + _blockRow2)) * width
-                    Dim t4 As Integer = ((23) + (_blockRow + _blockRow2)) * width
-                    Dim t5 As Integer = ((31) + (_blockRow + _blockRow2)) * width
-                    Dim t6 As Integer = ((39) + (_blockRow + _blockRow2)) * width
-                    Dim t7 As Integer = ((47) + (_blockRow + _blockRow2)) * width
-                    Dim t8 As Integer = ((55) + (_blockRow + _blockRow2)) * width
+                    Dim t2 As Integer = ((8) + (_blockRow + _blockRow2)) * width
+                    Dim t3 As Integer = ((16) + (_blockRow + _blockRow2)) * width
+                    Dim t4 As Integer = ((24) + (_blockRow + _blockRow2)) * width
+                    Dim t5 As Integer = ((32) + (_blockRow + _blockRow2)) * width
+                    Dim t6 As Integer = ((40) + (_blockRow + _blockRow2)) * width
+                    Dim t7 As Integer = ((48) + (_blockRow + _blockRow2)) * width
+                    Dim t8 As Integer = ((56) + (_blockRow + _blockRow2)) * width
 
-                    ' Row offsets for the first triple. Only the first band differs from t1, using
-                    ' row 7 instead of 0.
-                    Dim off As Integer = ((7) + (_blockRow + _blockRow2)) * width
-                    Dim off2 As Integer = ((7) + (_blockRow + _blockRow2)) * width
-                    Dim off3 As Integer = ((15) + (_blockRow + _blockRow2)) * width
-                    Dim off4 As Integer = ((23) + (_blockRow + _blockRow2)) * width
-                    Dim off5 As Integer = ((31) + (_blockRow + _blockRow2)) * width
-                    Dim off6 As Integer = ((39) + (_blockRow + _blockRow2)) * width
-                    Dim off7 As Integer = ((47) + (_blockRow + _blockRow2)) * width
-                    Dim off8 As Integer = ((55) + (_blockRow + _blockRow2)) * width
+                    ' Row offsets for the first triple, using the same band base rows as t1 to t8.
+                    Dim off As Integer = ((0) + (_blockRow + _blockRow2)) * width
+                    Dim off2 As Integer = ((8) + (_blockRow + _blockRow2)) * width
+                    Dim off3 As Integer = ((16) + (_blockRow + _blockRow2)) * width
+                    Dim off4 As Integer = ((24) + (_blockRow + _blockRow2)) * width
+                    Dim off5 As Integer = ((32) + (_blockRow + _blockRow2)) * width
+                    Dim off6 As Integer = ((40) + (_blockRow + _blockRow2)) * width
+                    Dim off7 As Integer = ((48) + (_blockRow + _blockRow2)) * width
+                    Dim off8 As Integer = ((56) + (_blockRow + _blockRow2)) * width
 
                     ColumnOffset = 0
                     Do
                         color = (_blockColumn + ColumnOffset) * 3
 
                         For b = 0 To 2
-                            ' Only the block's first column is tested against the width.
+                            ' Each column of the block is tested against the width.
                             ' _sampleIndex still advances when a read is skipped, so sample
                             ' positions stay fixed.
-                            If _blockColumn < _outputBitmap.Size.Width Then
+                            If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                                 sa(_sampleIndex) = _primaryData(color + off + b)
                                 If _outputBitmap.Size.Height > 8 Then sb(_sampleIndex) = _primaryData(color + off2 + b)
                                 If _outputBitmap.Size.Height > 16 Then sc(_sampleIndex) = _primaryData(color + off3 + b)
@@ -99,7 +99,7 @@ Partial Public NotInheritable Class MainForm3
                         Next b
 
                         For b = 0 To 2
-                            If _blockColumn < _outputBitmap.Size.Width Then
+                            If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                                 sa(_sampleIndex) = _primaryData(color + t1 + b)
                                 If _outputBitmap.Size.Height > 8 Then sb(_sampleIndex) = _primaryData(color + t2 + b)
                                 If _outputBitmap.Size.Height > 16 Then sc(_sampleIndex) = _primaryData(color + t3 + b)
@@ -214,6 +214,7 @@ Partial Public NotInheritable Class MainForm3
             If sh(_blockRow2) > 50 Then _bitPlanes(_blockRow2, 0) = _bitPlanes(_blockRow2, 0) + 128
             _blockRow2 += 1
         Loop While _blockRow2 <= 16383
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
 
         ' Copies four segments of width × 4 bytes so that each ends at the close of its 2048-byte
         ' slot. Width 320 gives 1280 bytes placed at 768–2047. Width must not exceed 512.
