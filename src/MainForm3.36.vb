@@ -6,6 +6,7 @@ Partial Public NotInheritable Class MainForm3
     Function DitherImage()
         _outputBitmap = New Drawing.Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
 
@@ -39,13 +40,13 @@ Partial Public NotInheritable Class MainForm3
                     ' is _blockRow + _blockRow2, so one _blockRow pass covers that row and the
                     ' row four below it.
                     uu = (0 + _blockRow + _blockRow2) * yt
-                    r = (7 + _blockRow + _blockRow2) * yt
-                    t = (15 + _blockRow + _blockRow2) * yt
-                    w = (23 + _blockRow + _blockRow2) * yt
-                    y = (31 + _blockRow + _blockRow2) * yt
-                    i = (39 + _blockRow + _blockRow2) * yt
-                    q = (47 + _blockRow + _blockRow2) * yt
-                    erh = (55 + _blockRow + _blockRow2) * yt
+                    r = (8 + _blockRow + _blockRow2) * yt
+                    t = (16 + _blockRow + _blockRow2) * yt
+                    w = (24 + _blockRow + _blockRow2) * yt
+                    y = (32 + _blockRow + _blockRow2) * yt
+                    i = (40 + _blockRow + _blockRow2) * yt
+                    q = (48 + _blockRow + _blockRow2) * yt
+                    erh = (56 + _blockRow + _blockRow2) * yt
 
 
                     ColumnOffset = 0
@@ -53,10 +54,10 @@ Partial Public NotInheritable Class MainForm3
                         col = (_blockColumn + ColumnOffset) * 3
                         n = 0
                         Do While n <= 2
-                            ' _sampleIndex still advances when the block lies past the image
+                            ' _sampleIndex still advances when the column lies past the image
                             ' width, so every sample keeps a fixed position and the skipped
                             ' ones stay zero.
-                            If _blockColumn < _outputBitmap.Size.Width Then
+                            If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                                 red1(_sampleIndex) = _primaryData(col + uu + n)
                                 If _outputBitmap.Size.Height > 8 Then green1(_sampleIndex) = _primaryData(col + r + n)
                                 If _outputBitmap.Size.Height > 16 Then blue1(_sampleIndex) = _primaryData(col + t + n)
@@ -119,6 +120,7 @@ Partial Public NotInheritable Class MainForm3
         Dim a As Integer, d As Integer
         d = 0
         a = 0
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
 
         ' When checked, eleven brightness planes are written. Otherwise one on/off plane is
         ' written.
