@@ -10,9 +10,11 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Function ExportPanelData()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
         ' All later reads and the width and height tests use the source bitmap's own size.
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         ' Each array holds one 16-row band: shadow1 rows 0-15, shadow2 16-31, shadowh3 32-47,
@@ -31,7 +33,7 @@ Partial Public NotInheritable Class MainForm3
             For _blockColumn = 0 To 255 Step 8
                 For _blockRow2 = 0 To 15 Step 4
                     For ColumnOffset = 0 To 7
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             ' Samples are ordered by pass (_blockRow), then 8-column block,
                             ' then four rows 4 apart, then 8 pixels. So index = _blockRow*1024
                             ' + (_blockColumn/8)*32 + (_blockRow2/4)*8 + ColumnOffset. Rows
@@ -48,7 +50,7 @@ Partial Public NotInheritable Class MainForm3
 
                             ' A band below the image height is not read and stays zero, which
                             ' is then mapped through _lookupTable(0).
-                            If _outputBitmap.Size.Height > 16 Then
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2))
 
 
@@ -56,7 +58,7 @@ Partial Public NotInheritable Class MainForm3
 
 
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2))
 
                                 If PanelIsColor(panel) Then
@@ -75,7 +77,7 @@ Partial Public NotInheritable Class MainForm3
                             End If
 
 
-                            If _outputBitmap.Size.Height > 48 Then
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2))
 
 
@@ -90,7 +92,7 @@ Partial Public NotInheritable Class MainForm3
                                 End If
                             End If
 
-                            If _outputBitmap.Size.Height > 64 Then
+                            If _outputBitmap.Size.Height > 79 - (_blockRow + _blockRow2) Then
 
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 79 - (_blockRow + _blockRow2))
 
@@ -104,7 +106,7 @@ Partial Public NotInheritable Class MainForm3
                                     shadowl3(_sampleIndex) = CurrentPixel.R
                                 End If
                             End If
-                            If _outputBitmap.Size.Height > 80 Then
+                            If _outputBitmap.Size.Height > 95 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 95 - (_blockRow + _blockRow2))
                                 If PanelIsColor(panel) Then
 
@@ -117,7 +119,7 @@ Partial Public NotInheritable Class MainForm3
                                 End If
                             End If
 
-                            If _outputBitmap.Size.Height > 96 Then
+                            If _outputBitmap.Size.Height > 111 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 111 - (_blockRow + _blockRow2))
                                 If PanelIsColor(panel) Then
 
@@ -131,7 +133,7 @@ Partial Public NotInheritable Class MainForm3
                             End If
 
 
-                            If _outputBitmap.Size.Height > 112 Then
+                            If _outputBitmap.Size.Height > 127 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 127 - (_blockRow + _blockRow2))
 
                                 If PanelIsColor(panel) Then
@@ -177,6 +179,8 @@ Partial Public NotInheritable Class MainForm3
 
         Dim bitMask As Integer = 0
         Dim bitIndex As Integer = 0
+        Dim copyWidth As Integer = Math.Min(_outputBitmap.Size.Width, 256)
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         ' Checked gives eleven grey-level planes; unchecked gives a single on/off plane.
         If BackupCheck.Checked Then
 
@@ -213,27 +217,27 @@ Partial Public NotInheritable Class MainForm3
             Next
 
             For bitIndex = 0 To 10
-                For _blockColumn = 0 To _outputBitmap.Size.Width * 4 - 1
+                For _blockColumn = 0 To copyWidth * 4 - 1
                     ' Each 1024-byte quarter holds one _blockRow pass. A W-pixel-wide image
                     ' fills only W*4 bytes of it (W/8 blocks of 32 bytes), so the data is
                     ' shifted to end at the quarter's last byte. With W = 64 the offset is
-                    ' 768, and bytes 0..255 land at 768..1023. A width above 256 makes the
-                    ' offset negative.
-                    _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+                    ' 768, and bytes 0..255 land at 768..1023. A width above 256 is taken as
+                    ' 256.
+                    _outputBuffer(_blockColumn + (1024 - copyWidth * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
 
 
 
                 Next
-                For _blockColumn = 1024 To _outputBitmap.Size.Width * 4 + 1024 - 1
-                    _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+                For _blockColumn = 1024 To copyWidth * 4 + 1024 - 1
+                    _outputBuffer(_blockColumn + (1024 - copyWidth * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
 
                 Next
-                For _blockColumn = 2048 To _outputBitmap.Size.Width * 4 + 2048 - 1
-                    _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+                For _blockColumn = 2048 To copyWidth * 4 + 2048 - 1
+                    _outputBuffer(_blockColumn + (1024 - copyWidth * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
 
                 Next
-                For _blockColumn = 3072 To _outputBitmap.Size.Width * 4 + 3072 - 1
-                    _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+                For _blockColumn = 3072 To copyWidth * 4 + 3072 - 1
+                    _outputBuffer(_blockColumn + (1024 - copyWidth * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
 
                 Next
             Next
@@ -261,17 +265,17 @@ Partial Public NotInheritable Class MainForm3
             Next
 
             bitIndex = 0
-            For _blockColumn = 0 To _outputBitmap.Size.Width * 4 - 1
-                _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+            For _blockColumn = 0 To copyWidth * 4 - 1
+                _outputBuffer(_blockColumn + (1024 - copyWidth * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
             Next
-            For _blockColumn = 1024 To _outputBitmap.Size.Width * 4 + 1024 - 1
-                _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+            For _blockColumn = 1024 To copyWidth * 4 + 1024 - 1
+                _outputBuffer(_blockColumn + (1024 - copyWidth * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
             Next
-            For _blockColumn = 2048 To _outputBitmap.Size.Width * 4 + 2048 - 1
-                _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+            For _blockColumn = 2048 To copyWidth * 4 + 2048 - 1
+                _outputBuffer(_blockColumn + (1024 - copyWidth * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
             Next
-            For _blockColumn = 3072 To _outputBitmap.Size.Width * 4 + 3072 - 1
-                _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+            For _blockColumn = 3072 To copyWidth * 4 + 3072 - 1
+                _outputBuffer(_blockColumn + (1024 - copyWidth * 4), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
             Next
 
             bitIndex = 0
