@@ -5,14 +5,16 @@ Partial Public NotInheritable Class MainForm3
     ''' Builds the sign data from _sourceBitmap. It samples 128 columns of 32 slots each into
     ''' eight bands of 8 rows, maps each sample onto an 11-bit brightness curve, and packs the
     ''' eight bands into bytes one bit plane at a time. It then writes either 11 planes (45056
-    ''' bytes) or one on/off plane (4096 bytes) to _outputStream. The image width must not
-    ''' exceed 128.
+    ''' bytes) or one on/off plane (4096 bytes) to _outputStream. Columns past 128 are not
+    ''' read.
     ''' </summary>
     Public Function ExportTiles2()
 
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
+        _outputBitmap.Dispose()
         ' Every GetPixel below reads _sourceBitmap through this reference.
         _outputBitmap = _sourceBitmap
         Dim bitMask As Integer, bitIndex As Integer
@@ -41,50 +43,49 @@ Partial Public NotInheritable Class MainForm3
                             ' Rows are read bottom-up inside a band: row 0 reads y = 7 and row
                             ' 7 reads y = 0.
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2)) : band0(_sampleIndex) = CurrentPixel.R
-                            ' Band k is read only when the height exceeds 8k, and it then
-                            ' reads y from 8k+7 down to 8k. The image needs all eight rows of
-                            ' any band it starts.
-                            If _outputBitmap.Size.Height > 8 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : band1(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 16 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : band2(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 24 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : band3(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 32 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : band4(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 40 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : band5(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 48 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : band6(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 56 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : band7(_sampleIndex) = CurrentPixel.R
+                            ' Band k reads y from 8k+7 down to 8k; a row past the bottom of
+                            ' the image is not read and its sample stays 0.
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : band1(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : band2(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : band3(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : band4(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : band5(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : band6(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : band7(_sampleIndex) = CurrentPixel.R
                         End If
                         _sampleIndex = _sampleIndex + 1
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2)) : band0(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 8 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : band1(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 16 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : band2(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 24 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : band3(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 32 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : band4(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 40 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : band5(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 48 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : band6(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 56 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : band7(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : band1(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : band2(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : band3(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : band4(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : band5(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : band6(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : band7(_sampleIndex) = CurrentPixel.G
                         End If
                         _sampleIndex = _sampleIndex + 1
                     Else
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2)) : band0(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 8 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : band1(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 16 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : band2(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 24 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : band3(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 32 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : band4(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 40 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : band5(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 48 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : band6(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 56 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : band7(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : band1(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : band2(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : band3(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : band4(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : band5(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : band6(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : band7(_sampleIndex) = CurrentPixel.B
                         End If
                         _sampleIndex = _sampleIndex + 1
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2)) : band0(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 8 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : band1(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 16 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : band2(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 24 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : band3(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 32 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : band4(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 40 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : band5(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 48 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : band6(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 56 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : band7(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : band1(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : band2(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : band3(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : band4(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : band5(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : band6(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : band7(_sampleIndex) = CurrentPixel.R
                         End If
                         _sampleIndex = _sampleIndex + 1
                     End If
@@ -491,6 +492,7 @@ Partial Public NotInheritable Class MainForm3
         bitMask = 0 : bitIndex = 0
         ' Checked writes 11 brightness bit planes. Unchecked writes one plane where each LED
         ' is simply on or off.
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         If BackupCheck.Checked = True Then
             For _blockRow2 = 0 To 4095
                 ' 2047 needs 11 bits, so plane indexes 0 to 10 cover every mapped value.
@@ -564,10 +566,10 @@ Partial Public NotInheritable Class MainForm3
             For bitIndex = 0 To 10
                 ' Only the first Width*32 samples are copied, and they go to the end of the
                 ' 4096-entry buffer. Width 100 gives 3200 samples at indexes 896 to 4095.
-                ' Entries before that are not written here and keep their earlier contents. A
-                ' width above 128 makes the start index negative.
-                For _blockColumn = 0 To _outputBitmap.Size.Width * 2 * 16 - 1
-                    _outputBuffer(_blockColumn + (4096 - (_outputBitmap.Size.Width * 2 * 16)), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+                ' Entries before that stay zero, as _outputBuffer is cleared first. A width
+                ' above 128 is treated as 128, matching the crop applied during sampling.
+                For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16 - 1
+                    _outputBuffer(_blockColumn + (4096 - (Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16)), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
                 Next _blockColumn
             Next bitIndex
             ' Output is plane-major: 4096 bytes of plane 0, then plane 1, up to plane 10, for
@@ -608,8 +610,8 @@ Partial Public NotInheritable Class MainForm3
             Next _blockRow2
             bitIndex = 0
             ' Uses the same right alignment as the 11-plane branch, for plane 0 only.
-            For _blockColumn = 0 To _outputBitmap.Size.Width * 2 * 16 - 1
-                _outputBuffer(_blockColumn + (4096 - (_outputBitmap.Size.Width * 2 * 16)), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
+            For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16 - 1
+                _outputBuffer(_blockColumn + (4096 - (Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16)), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
             Next _blockColumn
             bitIndex = 0
             ' Writes a single plane of 4096 bytes.
