@@ -5,9 +5,11 @@ Partial Public Class MainForm3
 
     Public Function ExportDitheredBitmap2()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
         ' From here on every read and size check uses _sourceBitmap, because _outputBitmap now
         ' refers to it rather than to the bitmap just allocated.
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
 
@@ -41,35 +43,33 @@ Partial Public Class MainForm3
                             ' _blockRow2 = 7 reads row 0. Each later band adds 8 to the row.
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (7 - (_blockRow + _blockRow2)))
                             i1(_sampleIndex) = CurrentPixel.B
-                            ' A band is sampled only when the height exceeds that band's first
-                            ' row, and then all 8 of its rows are read. The height must therefore
-                            ' be a multiple of 8 from 8 to 64, or GetPixel is asked for a row
-                            ' outside the bitmap and throws. Rows past 63 are never read.
-                            If _outputBitmap.Size.Height > 8 Then
+                            ' A row of a band is sampled only when it lies inside the picture;
+                            ' otherwise its sample stays 0. Rows past 63 are never read.
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (15 - (_blockRow + _blockRow2)))
                                 i2(_sampleIndex) = CurrentPixel.B
                             End If
-                            If _outputBitmap.Size.Height > 16 Then
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (23 - (_blockRow + _blockRow2)))
                                 i3(_sampleIndex) = CurrentPixel.B
                             End If
-                            If _outputBitmap.Size.Height > 24 Then
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (31 - (_blockRow + _blockRow2)))
                                 i4(_sampleIndex) = CurrentPixel.B
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (39 - (_blockRow + _blockRow2)))
                                 i5(_sampleIndex) = CurrentPixel.B
                             End If
-                            If _outputBitmap.Size.Height > 40 Then
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (47 - (_blockRow + _blockRow2)))
                                 i6(_sampleIndex) = CurrentPixel.B
                             End If
-                            If _outputBitmap.Size.Height > 48 Then
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (55 - (_blockRow + _blockRow2)))
                                 i7(_sampleIndex) = CurrentPixel.B
                             End If
-                            If _outputBitmap.Size.Height > 56 Then
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (63 - (_blockRow + _blockRow2)))
                                 i8(_sampleIndex) = CurrentPixel.B
                             End If
@@ -78,31 +78,31 @@ Partial Public Class MainForm3
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (7 - (_blockRow + _blockRow2)))
                             i1(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 8 Then
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (15 - (_blockRow + _blockRow2)))
                                 i2(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 16 Then
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (23 - (_blockRow + _blockRow2)))
                                 i3(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 24 Then
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (31 - (_blockRow + _blockRow2)))
                                 i4(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (39 - (_blockRow + _blockRow2)))
                                 i5(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 40 Then
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (47 - (_blockRow + _blockRow2)))
                                 i6(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 48 Then
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (55 - (_blockRow + _blockRow2)))
                                 i7(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 56 Then
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (63 - (_blockRow + _blockRow2)))
                                 i8(_sampleIndex) = CurrentPixel.R
                             End If
@@ -113,31 +113,31 @@ Partial Public Class MainForm3
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (7 - (_blockRow + _blockRow2)))
                             i1(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 8 Then
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (15 - (_blockRow + _blockRow2)))
                                 i2(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 16 Then
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (23 - (_blockRow + _blockRow2)))
                                 i3(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 24 Then
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (31 - (_blockRow + _blockRow2)))
                                 i4(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (39 - (_blockRow + _blockRow2)))
                                 i5(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 40 Then
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (47 - (_blockRow + _blockRow2)))
                                 i6(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 48 Then
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (55 - (_blockRow + _blockRow2)))
                                 i7(_sampleIndex) = CurrentPixel.R
                             End If
-                            If _outputBitmap.Size.Height > 56 Then
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (63 - (_blockRow + _blockRow2)))
                                 i8(_sampleIndex) = CurrentPixel.R
                             End If
@@ -146,31 +146,31 @@ Partial Public Class MainForm3
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (7 - (_blockRow + _blockRow2)))
                             i1(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 8 Then
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (15 - (_blockRow + _blockRow2)))
                                 i2(_sampleIndex) = CurrentPixel.G
                             End If
-                            If _outputBitmap.Size.Height > 16 Then
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (23 - (_blockRow + _blockRow2)))
                                 i3(_sampleIndex) = CurrentPixel.G
                             End If
-                            If _outputBitmap.Size.Height > 24 Then
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (31 - (_blockRow + _blockRow2)))
                                 i4(_sampleIndex) = CurrentPixel.G
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (39 - (_blockRow + _blockRow2)))
                                 i5(_sampleIndex) = CurrentPixel.G
                             End If
-                            If _outputBitmap.Size.Height > 40 Then
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (47 - (_blockRow + _blockRow2)))
                                 i6(_sampleIndex) = CurrentPixel.G
                             End If
-                            If _outputBitmap.Size.Height > 48 Then
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (55 - (_blockRow + _blockRow2)))
                                 i7(_sampleIndex) = CurrentPixel.G
                             End If
-                            If _outputBitmap.Size.Height > 56 Then
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, (63 - (_blockRow + _blockRow2)))
                                 i8(_sampleIndex) = CurrentPixel.G
                             End If
@@ -325,6 +325,7 @@ Partial Public Class MainForm3
         fw = 0
         ' When checked, the output is 11 greyscale bit planes. Otherwise it is a single on/off
         ' plane.
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         If BackupCheck.Checked = True Then
             For _blockRow2 = 0 To 4095
                 For fw = 0 To 10
@@ -358,11 +359,11 @@ Partial Public Class MainForm3
             Next _blockRow2
             ' The used samples, width * 32 of them, are right-aligned at the end of each 4096-byte
             ' plane. For a width of 100 that is 3200 samples, written to slots 896 to 4095. Slots
-            ' before the offset are not written by this method. A width above 128 makes the offset
-            ' negative and the index out of range.
+            ' before the offset are not written by this method. A width above 128 is treated as
+            ' 128, matching the crop applied during sampling.
             For fw = 0 To 10
-                For _blockColumn = 0 To _outputBitmap.Size.Width * 2 * 16 - 1
-                    _outputBuffer(_blockColumn + (4096 - (_outputBitmap.Size.Width * 2 * 16)), fw) = _bitPlanes(_blockColumn, fw)
+                For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16 - 1
+                    _outputBuffer(_blockColumn + (4096 - (Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16)), fw) = _bitPlanes(_blockColumn, fw)
                 Next _blockColumn
             Next fw
 
@@ -388,8 +389,8 @@ Partial Public Class MainForm3
             Next _blockRow2
             fw = 0
             ' The same right alignment as the greyscale path, for plane 0 only.
-            For _blockColumn = 0 To _outputBitmap.Size.Width * 2 * 16 - 1
-                _outputBuffer(_blockColumn + (4096 - (_outputBitmap.Size.Width * 2 * 16)), fw) = _bitPlanes(_blockColumn, fw)
+            For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16 - 1
+                _outputBuffer(_blockColumn + (4096 - (Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16)), fw) = _bitPlanes(_blockColumn, fw)
             Next _blockColumn
             fw = 0
             ' Exactly one 4096-byte plane is written in this mode.
