@@ -3,8 +3,10 @@ Partial Public NotInheritable Class MainForm3
 
     Public Function ExportDitheredBitmap3()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)   'create temporal bitmaps
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
+        _outputBitmap.Dispose()
         ' From here on, every pixel is read straight from _sourceBitmap through this reference.
         _outputBitmap = _sourceBitmap
 
@@ -33,40 +35,39 @@ Partial Public NotInheritable Class MainForm3
                             ' bottom row up, because _blockRow is 0 and _blockRow2 runs 0 to 7.
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2))
                             band0(_sampleIndex) = CurrentPixel.R
-                            ' A band is read only when the bitmap is taller than the strips before
-                            ' it. GetPixel throws on a row past the bottom, so the height has to
-                            ' be a multiple of 8, and at most 64 rows are used.
-                            If _outputBitmap.Size.Height > 8 Then
+                            ' A row of a band is read only when it lies inside the bitmap, so rows
+                            ' past the bottom contribute 0, and at most 64 rows are used.
+                            If 15 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2))
                                 band1(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 16 Then
+                            If 23 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2))
                                 band2(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 24 Then
+                            If 31 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2))
                                 band3(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If 39 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2))
                                 band4(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 40 Then
+                            If 47 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2))
                                 band5(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 48 Then
+                            If 55 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2))
                                 band6(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 56 Then
+                            If 63 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2))
                                 band7(_sampleIndex) = CurrentPixel.R
 
@@ -77,37 +78,37 @@ Partial Public NotInheritable Class MainForm3
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2))
                             band0(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 8 Then
+                            If 15 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2))
                                 band1(_sampleIndex) = CurrentPixel.G
 
                             End If
-                            If _outputBitmap.Size.Height > 16 Then
+                            If 23 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2))
                                 band2(_sampleIndex) = CurrentPixel.G
 
                             End If
-                            If _outputBitmap.Size.Height > 24 Then
+                            If 31 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2))
                                 band3(_sampleIndex) = CurrentPixel.G
 
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If 39 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2))
                                 band4(_sampleIndex) = CurrentPixel.G
 
                             End If
-                            If _outputBitmap.Size.Height > 40 Then
+                            If 47 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2))
                                 band5(_sampleIndex) = CurrentPixel.G
 
                             End If
-                            If _outputBitmap.Size.Height > 48 Then
+                            If 55 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2))
                                 band6(_sampleIndex) = CurrentPixel.G
 
                             End If
-                            If _outputBitmap.Size.Height > 56 Then
+                            If 63 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2))
                                 band7(_sampleIndex) = CurrentPixel.G
 
@@ -118,37 +119,37 @@ Partial Public NotInheritable Class MainForm3
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2))
                             band0(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 8 Then
+                            If 15 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2))
                                 band1(_sampleIndex) = CurrentPixel.B
 
                             End If
-                            If _outputBitmap.Size.Height > 16 Then
+                            If 23 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2))
                                 band2(_sampleIndex) = CurrentPixel.B
 
                             End If
-                            If _outputBitmap.Size.Height > 24 Then
+                            If 31 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2))
                                 band3(_sampleIndex) = CurrentPixel.B
 
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If 39 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2))
                                 band4(_sampleIndex) = CurrentPixel.B
 
                             End If
-                            If _outputBitmap.Size.Height > 40 Then
+                            If 47 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2))
                                 band5(_sampleIndex) = CurrentPixel.B
 
                             End If
-                            If _outputBitmap.Size.Height > 48 Then
+                            If 55 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2))
                                 band6(_sampleIndex) = CurrentPixel.B
 
                             End If
-                            If _outputBitmap.Size.Height > 56 Then
+                            If 63 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2))
                                 band7(_sampleIndex) = CurrentPixel.B
 
@@ -159,37 +160,37 @@ Partial Public NotInheritable Class MainForm3
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2))
                             band0(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 8 Then
+                            If 15 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2))
                                 band1(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 16 Then
+                            If 23 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2))
                                 band2(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 24 Then
+                            If 31 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2))
                                 band3(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 32 Then
+                            If 39 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2))
                                 band4(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 40 Then
+                            If 47 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2))
                                 band5(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 48 Then
+                            If 55 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2))
                                 band6(_sampleIndex) = CurrentPixel.R
 
                             End If
-                            If _outputBitmap.Size.Height > 56 Then
+                            If 63 - (_blockRow + _blockRow2) < _outputBitmap.Size.Height Then
                                 CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2))
                                 band7(_sampleIndex) = CurrentPixel.R
 
@@ -385,6 +386,7 @@ Partial Public NotInheritable Class MainForm3
         Next
         Dim bitMask As Integer = 0
         Dim y As Integer = 0
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         If BackupCheck.Checked = True Then
 
             ' Plane y gets one byte per sample, and bit k of that byte is bit y of band k. So
@@ -458,10 +460,10 @@ Partial Public NotInheritable Class MainForm3
             For y = 0 To 10
                 ' Only the first width * 32 samples belong to real columns, and they are copied to
                 ' the end of the 8192-entry plane. With a width of 64, samples 0 to 2047 go to
-                ' 6144 to 8191. A width over 256 makes the start index negative. Entries before
-                ' the start index are not written here.
-                For _blockColumn = 0 To (_outputBitmap.Size.Width * 2 * 16 - 1)
-                    _outputBuffer(_blockColumn + (8192 - (_outputBitmap.Size.Width * 2 * 16)), y) = _bitPlanes(_blockColumn, y)
+                ' 6144 to 8191. A width over 256 counts as 256, as only 256 columns are sampled.
+                ' Entries before the start index are not written here.
+                For _blockColumn = 0 To (Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16 - 1)
+                    _outputBuffer(_blockColumn + (8192 - (Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16)), y) = _bitPlanes(_blockColumn, y)
                 Next
             Next y
             ' Output is plane-major: all 8192 bytes of plane 0, then plane 1, and so on up to
@@ -504,8 +506,8 @@ Partial Public NotInheritable Class MainForm3
             Next _blockRow2
             y = 0
             ' Same right alignment as in the eH branch, for plane 0 only.
-            For _blockColumn = 0 To (_outputBitmap.Size.Width * 2 * 16 - 1)
-                _outputBuffer(_blockColumn + (8192 - (_outputBitmap.Size.Width * 2 * 16)), y) = _bitPlanes(_blockColumn, y)
+            For _blockColumn = 0 To (Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16 - 1)
+                _outputBuffer(_blockColumn + (8192 - (Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16)), y) = _bitPlanes(_blockColumn, y)
             Next
             y = 0
             ' This branch writes a single plane of 8192 bytes.
