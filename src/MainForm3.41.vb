@@ -9,10 +9,12 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Function ExportBitmap()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
         ' From here on every pixel read and every Width or Height check goes through
         ' _sourceBitmap via this field, so its size, not the cell sizes above, decides what is
         ' sampled.
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim mola, holu As Integer
         ' One array per 8-row band: shbit holds rows 0-7, shbit1 rows 8-15, up to shbit7 for
@@ -50,16 +52,16 @@ Partial Public NotInheritable Class MainForm3
                             ' and so on).
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2))
                             shbit(_sampleIndex) = CurrentPixel.B
-                            ' A band is read only when the height passes its top row.
+                            ' A band row is read only when the height passes that row.
                             ' Otherwise its array keeps the default 0 for this sample, and
                             ' that maps to an unlit bit later.
-                            If _outputBitmap.Size.Height > 8 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : shbit1(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 16 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : shbit2(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 24 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : shbit3(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 32 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : shbit4(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 40 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : shbit5(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 48 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : shbit6(_sampleIndex) = CurrentPixel.B
-                            If _outputBitmap.Size.Height > 56 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : shbit7(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : shbit1(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : shbit2(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : shbit3(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : shbit4(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : shbit5(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : shbit6(_sampleIndex) = CurrentPixel.B
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : shbit7(_sampleIndex) = CurrentPixel.B
                         End If
                         ' The index advances even when the column lies past the picture width,
                         ' so every column keeps its fixed 32-slot span and the skipped slots
@@ -68,13 +70,13 @@ Partial Public NotInheritable Class MainForm3
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2))
                             shbit(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 8 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : shbit1(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 16 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : shbit2(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 24 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : shbit3(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 32 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : shbit4(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 40 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : shbit5(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 48 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : shbit6(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 56 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : shbit7(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : shbit1(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : shbit2(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : shbit3(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : shbit4(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : shbit5(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : shbit6(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : shbit7(_sampleIndex) = CurrentPixel.R
                         End If
                         _sampleIndex += 1
                     Else
@@ -83,26 +85,26 @@ Partial Public NotInheritable Class MainForm3
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2))
                             shbit(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 8 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : shbit1(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 16 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : shbit2(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 24 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : shbit3(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 32 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : shbit4(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : shbit1(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : shbit2(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : shbit3(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : shbit4(_sampleIndex) = CurrentPixel.R
 
-                            If _outputBitmap.Size.Height > 40 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : shbit5(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 48 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : shbit6(_sampleIndex) = CurrentPixel.R
-                            If _outputBitmap.Size.Height > 56 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : shbit7(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : shbit5(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : shbit6(_sampleIndex) = CurrentPixel.R
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : shbit7(_sampleIndex) = CurrentPixel.R
                         End If
                         _sampleIndex += 1
                         If _blockColumn < _outputBitmap.Size.Width Then
                             CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 7 - (_blockRow + _blockRow2))
                             shbit(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 8 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : shbit1(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 16 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : shbit2(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 24 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : shbit3(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 32 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : shbit4(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 40 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : shbit5(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 48 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : shbit6(_sampleIndex) = CurrentPixel.G
-                            If _outputBitmap.Size.Height > 56 Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : shbit7(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 15 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 15 - (_blockRow + _blockRow2)) : shbit1(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 23 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 23 - (_blockRow + _blockRow2)) : shbit2(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 31 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 31 - (_blockRow + _blockRow2)) : shbit3(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 39 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 39 - (_blockRow + _blockRow2)) : shbit4(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 47 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 47 - (_blockRow + _blockRow2)) : shbit5(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 55 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 55 - (_blockRow + _blockRow2)) : shbit6(_sampleIndex) = CurrentPixel.G
+                            If _outputBitmap.Size.Height > 63 - (_blockRow + _blockRow2) Then CurrentPixel = _outputBitmap.GetPixel(_blockColumn + ColumnOffset, 63 - (_blockRow + _blockRow2)) : shbit7(_sampleIndex) = CurrentPixel.G
                         End If
                         _sampleIndex += 1
 
@@ -291,6 +293,8 @@ Partial Public NotInheritable Class MainForm3
         Loop While ColumnOffset <= 11
         holu = 0
         mola = 0
+        ' Bytes before the right-aligned copy start must read as zero in every plane.
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
 
         ' Grayscale path: plane n gets bit n of every curved sample, giving 11 planes of 8192
         ' bytes.
@@ -331,14 +335,14 @@ Partial Public NotInheritable Class MainForm3
             Loop While _blockRow2 <= 8191
 
             ' A picture W columns wide fills W*32 samples. They are copied right-aligned so
-            ' the last sample lands at 8191. Example: W = 100 gives 3200 bytes at 4992-8191. W
-            ' must be at most 256 for the start index to stay at or above zero. Entries before
-            ' the start are not written here.
+            ' the last sample lands at 8191. Example: W = 100 gives 3200 bytes at 4992-8191. A W
+            ' above 256 counts as 256. Entries before the start stay zero, as _outputBuffer is
+            ' cleared first.
             mola = 0
             Do
-                For _blockColumn = 0 To _outputBitmap.Size.Width * 2 * 16 - 1
+                For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16 - 1
                     ' Only planes 0-10 are copied; plane 11 was cleared but is never used.
-                    _outputBuffer(_blockColumn + (8192 - _outputBitmap.Size.Width * 2 * 16), mola) = _bitPlanes(_blockColumn, mola)
+                    _outputBuffer(_blockColumn + (8192 - Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16), mola) = _bitPlanes(_blockColumn, mola)
                 Next
 
                 mola += 1
@@ -374,8 +378,8 @@ Partial Public NotInheritable Class MainForm3
             Loop While _blockRow2 <= 8191
             mola = 0
             ' Same right-aligned copy as the grayscale path, into plane 0 only.
-            For _blockColumn = 0 To _outputBitmap.Size.Width * 2 * 16 - 1
-                _outputBuffer(_blockColumn + (8192 - _outputBitmap.Size.Width * 2 * 16), mola) = _bitPlanes(_blockColumn, mola)
+            For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16 - 1
+                _outputBuffer(_blockColumn + (8192 - Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16), mola) = _bitPlanes(_blockColumn, mola)
             Next
 
             mola = 0
