@@ -9,9 +9,11 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Function DecodeFrame() As Object
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
         ' All sizes below are read from _sourceBitmap, since this assignment replaces the bitmap
         ' created above.
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         ' Each band has 4097 elements, and only indices 0..4095 are used.
         Dim band1(4096) As Short
@@ -157,6 +159,7 @@ Partial Public NotInheritable Class MainForm3
                 _bitPlanes(_blockRow2, ColumnOffset) = 0
             Next
         Next
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         Dim val As Integer = 0, y1 As Integer = 0
 
         If (BackupCheck.Checked) Then
@@ -193,8 +196,8 @@ Partial Public NotInheritable Class MainForm3
             ' samples of image columns 0..W-1, where W is the bitmap width, at 8 bytes per column.
             ' Those bytes move to the end of the quarter. For W = 64, bitPlanes 0..511 land at
             ' 512..1023 and 1024..1535 land at 1536..2047. W must be at most 128 or the target
-            ' index goes negative. The leading 1024 - W*8 bytes of each quarter are not written
-            ' here and keep the buffer's earlier contents.
+            ' index goes negative. The leading 1024 - W*8 bytes of each quarter stay zero, as
+            ' the buffer is cleared first.
             For y1 = 0 To 10
                 For _blockColumn = 0 To _outputBitmap.Size.Width * 4 * 2 - 1
                     _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4 * 2), y1) = _bitPlanes(_blockColumn, y1)
