@@ -12,12 +12,14 @@ Partial Public Class MainForm3
     ''' </summary>
     Public Function EncodeToStream()
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
         ' This replaces the bitmap made just above, so every width and height check below uses
         ' _sourceBitmap.
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim bitMask, bitIndex As Integer
-        ' Each band holds one group of 8 rows. The loops fill exactly 4096 samples (2 x 2 x 32 x 4
+        ' Each band holds one group of 8 rows. The loops fill at most 4096 samples (2 x 2 x 32 x 4
         ' x 4 x 2), so index 4096 is never written or mapped.
         Dim band0(4096) As Short
         Dim band1(4096) As Short
@@ -32,14 +34,15 @@ Partial Public Class MainForm3
         _sampleIndex = 0
         Dim pixelOffset As Integer
         ' _primaryData and _secondaryData are indexed as 3-byte pixels in rows of exactly Width*3
-        ' bytes. The sampled columns run 0 to 127, so rows shorter than 128 pixels read into the
-        ' next row or past the end.
+        ' bytes. The sampled blocks of 4 columns start below the image width and end by column
+        ' 127.
         Dim rowStride = _outputBitmap.Size.Width * 3
         ' Each (_blockRow, pass) pair fills one 1024-sample block in order: row 0 pass 0, row 0
         ' pass 1, row 1 pass 0, row 1 pass 1. The copy into _outputBuffer depends on this layout.
         For _blockRow = 0 To 1
             For pass = 0 To 1
-                For _blockColumn = 0 To 127 Step 4
+                _sampleIndex = (_blockRow * 2 + pass) * 1024
+                For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 128) - 1 Step 4
                     For _blockRow2 = 0 To 7 Step 2
                         ' Rows are read bottom-up within each band. _blockRow (0 or 1) plus
                         ' _blockRow2 (0, 2, 4, 6) covers all 8 rows, so for band 0 the pair
@@ -164,6 +167,7 @@ Partial Public Class MainForm3
             Loop
             ColumnOffset = ColumnOffset + 1
         Loop
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         bitMask = 0
         bitIndex = 0
         ' Grey-level mode writes 11 planes, one for each bit 0 to 10 of the looked-up value. Bits
