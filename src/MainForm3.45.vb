@@ -13,8 +13,10 @@ Partial Public NotInheritable Class MainForm3
     Public Function ExportImage2() As Object
 
         _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
+        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
         _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
         ' Every size used from here on is that of _sourceBitmap.
+        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         ' One array per 8-row band: rr holds rows 0 to 7, ee rows 8 to 15, through uu for rows
@@ -198,12 +200,15 @@ Partial Public NotInheritable Class MainForm3
                 Next
             Next
             For yi = 0 To 10
+                For _blockColumn = 0 To 8191
+                    _outputBuffer(_blockColumn, yi) = 0
+                Next
                 For _blockColumn = 0 To _outputBitmap.Size.Width * 4 * 2 - 1
                     ' Copies the first width*8 samples of each 2048-sample quarter so they end
                     ' at that quarter's last slot. Example: width 100 gives 800 samples
                     ' shifted by 1248 into slots 1248 to 2047. Width must be at most 256 or
                     ' the shift goes negative. Slots before the shifted run are not written
-                    ' here and keep their old contents.
+                    ' here and stay 0 from the clearing loop above.
                     _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4 * 2), yi) = _bitPlanes(_blockColumn, yi)
                 Next
                 For _blockColumn = 2048 To _outputBitmap.Size.Width * 4 * 2 + 2048 - 1
@@ -238,6 +243,9 @@ Partial Public NotInheritable Class MainForm3
                 If uu(_blockRow2) > 50 Then _bitPlanes(_blockRow2, 0) += 128
             Next
             yi = 0
+            For _blockColumn = 0 To 8191
+                _outputBuffer(_blockColumn, yi) = 0
+            Next
             For _blockColumn = 0 To _outputBitmap.Size.Width * 4 * 2 - 1
                 _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4 * 2), yi) = _bitPlanes(_blockColumn, yi)
             Next
