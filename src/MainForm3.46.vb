@@ -9,6 +9,7 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Function RenderFrame() As Object
         Me._outputBitmap = New Bitmap(Me._cellWidths2(Me.panel) * Me._scaleX(Me.panel), Me._cellHeights2(Me.panel) * Me._scaleY(Me.panel), Drawing.Imaging.PixelFormat.Format24bppRgb)
+        Me._outputBitmap.Dispose()
         ' From here on, width and height are those of _sourceBitmap.
         Me._outputBitmap = Me._sourceBitmap
         Dim maxbyte() As Short
@@ -68,7 +69,7 @@ Partial Public NotInheritable Class MainForm3
 
                         ' Columns past the image width are not read, but _sampleIndex still
                         ' advances, so every sample keeps its fixed slot.
-                        If Me._blockColumn < Me._outputBitmap.Size.Width Then
+                        If Me._blockColumn + Me.ColumnOffset < Me._outputBitmap.Size.Width Then
                             Dim tPos As Int32
 
                             ' The -2 and -1 adjustments move the read to byte 0 or byte 1 of
@@ -164,6 +165,7 @@ Partial Public NotInheritable Class MainForm3
             Next
 
         Next
+        Array.Clear(Me._outputBuffer, 0, Me._outputBuffer.Length)
 
 
         Dim r As Integer = 0
@@ -209,8 +211,8 @@ Partial Public NotInheritable Class MainForm3
 
             ' Each block uses width*4 slots, which are shifted right by 2048 - width*4. For
             ' example, width 128 moves slots 0..511 to 1536..2047. The width must stay at or
-            ' below 512. The leading bytes are not written here and keep the earlier contents
-            ' of _outputBuffer.
+            ' below 512. The leading bytes stay zero, as _outputBuffer is cleared
+            ' first.
             For g = 0 To 10
                 For _blockColumn = 0 To Me._outputBitmap.Size.Width * 4 - 1
                     Me._outputBuffer(Me._blockColumn + (2048 - (Me._outputBitmap.Size.Width * 4)), g) = Me._bitPlanes(Me._blockColumn, g)
