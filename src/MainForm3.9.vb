@@ -14,6 +14,8 @@ Partial Public NotInheritable Class MainForm3
             _outputBitmap = New Bitmap(_tileWidths(_selectedSlot), _cellHeights3(_selectedSlot),
                                        Imaging.PixelFormat.Format24bppRgb)
             MainPreview.Image = _outputBitmap
+            MainPreview.Image = _pageBitmaps(_writeOffset)
+            _outputBitmap.Dispose()
             ' _outputBitmap now refers to the stored page itself, and that is what the
             ' sampling below reads.
             _outputBitmap = _pageBitmaps(_writeOffset)
@@ -55,13 +57,10 @@ Partial Public NotInheritable Class MainForm3
                             For ColumnOffset = 0 To 3
                                 stepCount += 1
                                 If passIndex = 0 Then
-                                    ' Only the start of each block is tested against the
-                                    ' width, but the reads reach up to three columns further.
-                                    ' The page width must therefore be a multiple of four, or
-                                    ' GetPixel throws. Blocks at or past the width leave
-                                    ' zeros, because the band arrays are new on every call.
+                                    ' Columns at or past the width leave zeros, because the
+                                    ' band arrays are new on every call.
                                     ' Only columns 0 to 255 are ever sampled.
-                                    If _blockColumn < _outputBitmap.Size.Width Then
+                                    If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                                         ' Band 0 is read with no height test, so every page
                                         ' must be at least eight rows tall.
                                         CurrentPixel = _outputBitmap.GetPixel((_blockColumn + ColumnOffset), 7 - (_blockRow + _blockRow2))
@@ -100,7 +99,7 @@ Partial Public NotInheritable Class MainForm3
                                         End If
                                     End If
                                     _sampleIndex += 1
-                                    If _blockColumn < _outputBitmap.Size.Width Then
+                                    If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                                         CurrentPixel = _outputBitmap.GetPixel((_blockColumn + ColumnOffset), 7 - (_blockRow + _blockRow2))
                                         band0(_sampleIndex) = CurrentPixel.G
                                         If _outputBitmap.Size.Height > 8 Then
@@ -134,7 +133,7 @@ Partial Public NotInheritable Class MainForm3
                                     End If
                                     _sampleIndex += 1
                                 Else
-                                    If _blockColumn < _outputBitmap.Size.Width Then
+                                    If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                                         CurrentPixel = _outputBitmap.GetPixel((_blockColumn + ColumnOffset), 7 - (_blockRow + _blockRow2))
                                         band0(_sampleIndex) = CurrentPixel.G
                                         If _outputBitmap.Size.Height > 8 Then
@@ -167,7 +166,7 @@ Partial Public NotInheritable Class MainForm3
                                         End If
                                     End If
                                     _sampleIndex += 1
-                                    If _blockColumn < _outputBitmap.Size.Width Then
+                                    If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                                         CurrentPixel = _outputBitmap.GetPixel((_blockColumn + ColumnOffset), 7 - (_blockRow + _blockRow2))
                                         band0(_sampleIndex) = CurrentPixel.R
                                         If _outputBitmap.Size.Height > 8 Then
@@ -591,6 +590,7 @@ Partial Public NotInheritable Class MainForm3
                     _bitPlanes(_blockRow2, ColumnOffset) = 0
                 Next
             Next
+            Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
             bitMask = 0
             plane = 0
             For _blockRow2 = 0 To 8191
@@ -642,23 +642,24 @@ Partial Public NotInheritable Class MainForm3
                     End If
                 Next
             Next
-            ' Each 2048-entry quarter is right-aligned in _outputBuffer: its first width * 4
-            ' entries are copied to offset 2048 - width * 4. Example: with width 128, entries
-            ' 0..511 go to 1536..2047, and entries 2048..2559 go to 3584..4095. The width must
-            ' not exceed 512, or the offset turns negative. Entries below the offset in each
-            ' quarter are not written here and keep what the buffer already held.
+            ' Each 2048-entry quarter is right-aligned in _outputBuffer: its first width * 8
+            ' entries are copied to offset 2048 - width * 8. Example: with width 128, entries
+            ' 0..1023 go to 1024..2047, and entries 2048..3071 go to 3072..4095. Widths past
+            ' 256 are taken as 256, since only columns 0 to 255 are sampled. Entries below the
+            ' offset in each quarter stay zero, as the buffer is cleared first.
+            Dim quarterLength As Integer = Math.Min(_outputBitmap.Size.Width * 8, 2048)
             For plane = 0 To 10
-                For _blockColumn = 0 To _outputBitmap.Size.Width * 4 - 1
-                    _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4), plane) = _bitPlanes(_blockColumn, plane)
+                For _blockColumn = 0 To quarterLength - 1
+                    _outputBuffer(_blockColumn + (2048 - quarterLength), plane) = _bitPlanes(_blockColumn, plane)
                 Next
-                For _blockColumn = 2048 To _outputBitmap.Size.Width * 4 + 2048 - 1
-                    _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4), plane) = _bitPlanes(_blockColumn, plane)
+                For _blockColumn = 2048 To quarterLength + 2048 - 1
+                    _outputBuffer(_blockColumn + (2048 - quarterLength), plane) = _bitPlanes(_blockColumn, plane)
                 Next
-                For _blockColumn = 4096 To _outputBitmap.Size.Width * 4 + 4096 - 1
-                    _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4), plane) = _bitPlanes(_blockColumn, plane)
+                For _blockColumn = 4096 To quarterLength + 4096 - 1
+                    _outputBuffer(_blockColumn + (2048 - quarterLength), plane) = _bitPlanes(_blockColumn, plane)
                 Next
-                For _blockColumn = 6144 To _outputBitmap.Size.Width * 4 + 6144 - 1
-                    _outputBuffer(_blockColumn + (2048 - _outputBitmap.Size.Width * 4), plane) = _bitPlanes(_blockColumn, plane)
+                For _blockColumn = 6144 To quarterLength + 6144 - 1
+                    _outputBuffer(_blockColumn + (2048 - quarterLength), plane) = _bitPlanes(_blockColumn, plane)
                 Next
             Next
 
