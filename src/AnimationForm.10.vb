@@ -182,6 +182,8 @@ Partial Public NotInheritable Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
+            img.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
 
@@ -293,6 +295,8 @@ Partial Public NotInheritable Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
+            img.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
 
@@ -399,6 +403,8 @@ Partial Public NotInheritable Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
+            img.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
 
@@ -508,6 +514,8 @@ Partial Public NotInheritable Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
+            img.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
 

@@ -41,6 +41,8 @@ Partial Public NotInheritable Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             bmpta = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmpta.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmpta = _sourceFrames(_frameIndex)
 
@@ -183,6 +185,8 @@ Partial Public NotInheritable Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
             bmpta = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmpta.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
 
             bmpta = _sourceFrames(_frameIndex)
@@ -310,6 +314,8 @@ Partial Public NotInheritable Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
             bmpta = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmpta.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
 
             bmpta = _sourceFrames(_frameIndex)
@@ -417,6 +423,8 @@ Partial Public NotInheritable Class AnimationForm
         For _frameIndex = 0 To _frameCount - 1
 
             bmpta = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            bmpta.Dispose()
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmpta = _sourceFrames(_frameIndex)
 

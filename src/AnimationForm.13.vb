@@ -36,6 +36,7 @@ Partial Public NotInheritable Class AnimationForm
         _frameIndex = 0
         For _frameIndex = 0 To _frameCount - 1
             Ys = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             Ys = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
@@ -91,7 +92,9 @@ Partial Public NotInheritable Class AnimationForm
                 g.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex + _cycleCounter))
             Next
 
+            g.Dispose()
             Ys = _currentFrame
+            If _rowBitmap IsNot Nothing Then _rowBitmap.Dispose()
             _rowBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, 1)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             Dim h As Graphics = Graphics.FromImage(_currentFrame)
@@ -132,6 +135,7 @@ Partial Public NotInheritable Class AnimationForm
                 h.TranslateTransform(0, 0, Drawing2D.MatrixOrder.Append)
                 h.DrawImage(_rowBitmap, _offsetY(_rowIndex + _cycleCounter), _rowIndex)
             Next
+            h.Dispose()
 
             _renderedFrames(_frameIndex) = _currentFrame
 
@@ -164,6 +168,7 @@ Partial Public NotInheritable Class AnimationForm
         _frameIndex = 0
         For _frameIndex = 0 To _frameCount - 1
             Ys = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, 1)
             Ys = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
@@ -212,6 +217,7 @@ Partial Public NotInheritable Class AnimationForm
                 g.TranslateTransform(0, 0, Drawing2D.MatrixOrder.Append)
                 g.DrawImage(_stripBitmap, _offsetY(_rowIndex + _cycleCounter), _rowIndex)
             Next
+            g.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameCount = _frameCount

@@ -409,6 +409,7 @@ Partial Public NotInheritable Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
             frameImage = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
 
             frameImage = _sourceFrames(_frameIndex)
@@ -457,6 +458,7 @@ Partial Public NotInheritable Class AnimationForm
 
                 canvas.DrawImage(_stripBitmap, _offsetY(_rowIndex + _offsetBase), _rowIndex)
             Next
+            canvas.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
         _frameIndex = 0

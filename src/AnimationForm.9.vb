@@ -72,6 +72,7 @@ Partial Public Class AnimationForm
         'Vendosja e pozicionit...
         For _frameIndex = 0 To _frameCount - 1
             frame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             frame = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
@@ -142,6 +143,7 @@ Partial Public Class AnimationForm
                 frameGraphics.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex))
             Next
 
+            frameGraphics.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
@@ -212,6 +214,7 @@ Partial Public Class AnimationForm
         'Vendosja e pozicionit...
         For _frameIndex = 0 To _frameCount - 1
             frame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             frame = _sourceFrames(_frameIndex)
 
@@ -264,6 +267,7 @@ Partial Public Class AnimationForm
 
                 frameGraphics.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex))
             Next
+            frameGraphics.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
@@ -325,6 +329,7 @@ Partial Public Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
             frame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             frame = _sourceFrames(_frameIndex)
 
@@ -379,6 +384,7 @@ Partial Public Class AnimationForm
                 frameGraphics.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex))
             Next
 
+            frameGraphics.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
@@ -446,6 +452,7 @@ Partial Public Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
             frame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             frame = _sourceFrames(_frameIndex)
 
@@ -501,6 +508,7 @@ Partial Public Class AnimationForm
                 frameGraphics.DrawImage(_stripBitmap, _columnIndex, _offsetY(_columnIndex))
             Next
 
+            frameGraphics.Dispose()
             _renderedFrames(_frameIndex) = _currentFrame
         Next
 
