@@ -45,7 +45,7 @@ Partial Public NotInheritable Class MainForm3
 
                     ColumnOffset = 0
                     Do
-                        If _blockColumn < _outputBitmap.Size.Width Then
+                        If _blockColumn + ColumnOffset < _outputBitmap.Size.Width Then
                             If _checkValues(panel) = 0 Then
                                 ' Picks one byte per pixel in a checkerboard. With
                                 ' _checkValues(panel) = 0, even rows take byte 2 on even
@@ -164,6 +164,7 @@ Partial Public NotInheritable Class MainForm3
             ColumnOffset += 1
 
         Loop Until ColumnOffset > 11
+        Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
 
 
         d = 0 : e = 0
@@ -230,8 +231,8 @@ Partial Public NotInheritable Class MainForm3
 
                 ' Right-aligns the image in each 1024-byte chunk by moving the chunk's first
                 ' width*4 samples to its end. Width 128 gives 512, so samples 0..511 land at
-                ' 512..1023. Entries below the offset are not written here and keep earlier
-                ' contents. Width must not exceed 256, or the offset turns negative.
+                ' 512..1023. Entries below the offset stay zero, as the buffer is cleared
+                ' first. Width must not exceed 256, or the offset turns negative.
                 For _blockColumn = 0 To (_outputBitmap.Size.Width * 4 - 1)
                     _outputBuffer(_blockColumn + (1024 - _outputBitmap.Size.Width * 4), e) = _bitPlanes(_blockColumn, e)
                 Next
