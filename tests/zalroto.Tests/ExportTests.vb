@@ -134,18 +134,32 @@ Public Class ExportTests
     ''' A known page as AdvanceFrame hands it to the writer: a 64 × 16 board, black but for a red
     ''' pixel at (5, 3) and a green one at (20, 12). With BackupCheck off the frame is one plane of
     ''' 4096 bytes: the 64 columns right-aligned (from 2048), 32 bytes a column (2 passes × 8 rows ×
-    ''' 2 samples), rows bottom-up, bit k of a byte for the rows 8k to 8k+7.
+    ''' 2 samples), rows bottom-up, bit k of a byte for the rows 8k to 8k+7. With an earlier page
+    ''' (a white one wider than 128 columns) the writer crops it and leaves nothing of it behind, and
+    ''' rows below 16 that are black add nothing.
     ''' </summary>
     <Theory>
     <InlineData(0, "ExportTiles2", 2048 + 5 * 32 + 4 * 2, 2048 + 5 * 32 + 16 + 4 * 2 + 1, 2048 + 20 * 32 + 3 * 2 + 1)>
     <InlineData(1, "ExportDitheredBitmap2", 2048 + 5 * 32 + 4 * 2 + 1, 2048 + 5 * 32 + 16 + 4 * 2, 2048 + 20 * 32 + 16 + 3 * 2 + 1)>
-    Public Sub WriterPutsAKnownPageIntoTheFrameBytes(ByVal cheed As Short, ByVal writer As String, ByVal red1 As Integer, ByVal red2 As Integer, ByVal green As Integer)
+    <InlineData(0, "ExportTiles2", 2048 + 5 * 32 + 4 * 2, 2048 + 5 * 32 + 16 + 4 * 2 + 1, 2048 + 20 * 32 + 3 * 2 + 1, 20, 160)>
+    <InlineData(1, "ExportDitheredBitmap2", 2048 + 5 * 32 + 4 * 2 + 1, 2048 + 5 * 32 + 16 + 4 * 2, 2048 + 20 * 32 + 16 + 3 * 2 + 1, 20, 160)>
+    Public Sub WriterPutsAKnownPageIntoTheFrameBytes(ByVal cheed As Short, ByVal writer As String, ByVal red1 As Integer, ByVal red2 As Integer, ByVal green As Integer, Optional ByVal height As Integer = 16, Optional ByVal earlierWidth As Integer = 0)
         Using window As MainForm3 = NewWindowWithTextAndClock(2, "l" & ChrW(12), cheed)
-            Dim page As New Bitmap(64, 16, PixelFormat.Format24bppRgb)
+            CType(Field(window, "BackupCheck"), CheckBox).Checked = False
+            If earlierWidth > 0 Then
+                Dim earlier As New Bitmap(earlierWidth, 16, PixelFormat.Format24bppRgb)
+                Using g As Graphics = Graphics.FromImage(earlier)
+                    g.Clear(Color.White)
+                End Using
+                SetField(window, "_sourceBitmap", earlier)
+                SetField(window, "_outputStream", New FileStream(NewTempFolder() & "earlier", FileMode.Create))
+                Invoke(window, "DispatchPanelAction")
+                CType(Field(window, "_outputStream"), FileStream).Close()
+            End If
+            Dim page As New Bitmap(64, height, PixelFormat.Format24bppRgb)
             page.SetPixel(5, 3, Color.FromArgb(255, 0, 0))
             page.SetPixel(20, 12, Color.FromArgb(0, 255, 0))
             SetField(window, "_sourceBitmap", page)
-            CType(Field(window, "BackupCheck"), CheckBox).Checked = False
             Dim target As String = NewTempFolder() & writer
             SetField(window, "_outputStream", New FileStream(target, FileMode.Create))
             Invoke(window, "DispatchPanelAction")
