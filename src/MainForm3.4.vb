@@ -633,7 +633,7 @@ Partial Public NotInheritable Class MainForm3
                 Do While rt > 1 And yt(rt) <> SettingKeys.bem("c")
                     rt -= 1
                 Loop
-                fv()
+                ReadProjectFile()
                 _frameIndex = 0
                 Dim yl As Single = rt
                 Do While _frameIndex <= yl

@@ -4,7 +4,7 @@ Partial Public NotInheritable Class MainForm3
     Inherits Form
 
 #Region "fields"
-    Private withluaautogen As Boolean
+    Private _savedBackupCheck As Boolean
 #End Region
 
 
@@ -13,7 +13,7 @@ Partial Public NotInheritable Class MainForm3
     ''' _tickCounter from 0 to 11. The order of the groups in the file follows the order of the
     ''' ticks.
     ''' </summary>
-    Private Sub nazheles(ByVal d As System.Object, ByVal e As System.EventArgs) Handles EffectTimer1.Tick
+    Private Sub WriteClockFrames(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EffectTimer1.Tick
         Dim drawDigits As Boolean
         Dim drawSuffix As Boolean
         Dim drawFiveMinute As Boolean
@@ -28,7 +28,7 @@ Partial Public NotInheritable Class MainForm3
         If _tickCounter = 0 Then
             ' The user's BackupCheck setting is saved before it is cleared for the run. Only tick
             ' 11 puts it back, so a run stopped early leaves the box unchecked.
-            withluaautogen = BackupCheck.Checked
+            _savedBackupCheck = BackupCheck.Checked
             BackupCheck.Checked = False
             For _frameIndex = 1 To 10
                 If _boolGrid07(panel, _currentPage2, _frameIndex) Or _boolGrid02(panel, _currentPage2, _frameIndex) Then
@@ -305,7 +305,7 @@ Partial Public NotInheritable Class MainForm3
                     _outputStream.WriteByte(0)
                 Next
             End If
-            BackupCheck.Checked = withluaautogen
+            BackupCheck.Checked = _savedBackupCheck
             ' Once frameTimer is disabled it raises no further ticks, and idleTimer takes over.
             EffectTimer1.Enabled = False
             WaitTimer.Enabled = True
@@ -315,7 +315,7 @@ Partial Public NotInheritable Class MainForm3
         _tickCounter = _tickCounter + 1
     End Sub
 
-    Private Sub nazhetp(ByVal d As System.Object, ByVal e As System.EventArgs) Handles InvertCheckBox.CheckedChanged
+    Private Sub OnInvertCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InvertCheckBox.CheckedChanged
         ' Stores the checkbox state for the current panel, page and slot. The selection fields
         ' must already point at the intended cell.
         _boolGrid11(panel, _currentPage2, _selectedSlot) = InvertCheckBox.Checked
@@ -323,11 +323,11 @@ Partial Public NotInheritable Class MainForm3
         RefreshTimer2.Enabled = Me.Enabled
     End Sub
 
-    Private Sub nazhezz(ByVal d As System.Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
+    Private Sub ShowAboutWindow(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
         DialogHost.occ.refr.Show()
     End Sub
 
-    Private Sub nazhefx(ByVal d As System.Object, ByVal e As System.EventArgs) Handles LoopCheckBox.CheckedChanged
+    Private Sub OnLoopCheckChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoopCheckBox.CheckedChanged
         ' Writes the checkbox state to _activeFlags at the current panel, page and slot, replacing
         ' any earlier value there.
         If LoopCheckBox.Checked Then

@@ -9,7 +9,7 @@ Partial Public NotInheritable Class MainForm3
     Private _isMouseDown As Boolean
     Private _lastPageIndex As Integer
     Private _closeAfterExport As Boolean
-    ''' <summary>The project that fv read, applied to the arrays by Reposition.</summary>
+    ''' <summary>The project that ReadProjectFile read, applied to the arrays by Reposition.</summary>
     Private _pendingProject As Dictionary(Of String, Array)
 
     ''' <summary>
@@ -52,7 +52,7 @@ Partial Public NotInheritable Class MainForm3
     End Sub
 
     ''' <summary>Reads the project file that ImportDialog chose; Reposition applies it.</summary>
-    Private Sub fv()
+    Private Sub ReadProjectFile()
         _pendingProject = Nothing
         If File.Exists(ImportDialog.FileName) Then
             Using stream As New FileStream(ImportDialog.FileName, FileMode.Open, FileAccess.Read)

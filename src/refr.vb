@@ -1,5 +1,5 @@
 ''' <summary>
-''' The window MainForm3.nazhezz shows modeless (DialogHost.occ.refr.Show()). Nothing in the
+''' The window MainForm3.ShowAboutWindow shows modeless (DialogHost.occ.refr.Show()). Nothing in the
 ''' code tells what it holds: the caller uses only Show, pushes and reads no setting and no
 ''' file, and no other code names it. It is therefore only an empty window.
 ''' </summary>

@@ -76,14 +76,14 @@ Friend Module BoardOutputSetup
 End Module
 
 ''' <summary>
-''' Export (the toolbar's large button): the header SaveFile writes, the clock frames nazheles writes
+''' Export (the toolbar's large button): the header SaveFile writes, the clock frames WriteClockFrames writes
 ''' on EffectTimer1, the page frames AdvanceFrame writes on WaitTimer through the writer that
 ''' DispatchPanelAction picks.
 ''' </summary>
 Public Class ExportTests
     ' 233 bytes of settings, the 807 bytes of _inputBuffer (nothing fills it: zeros) and &H37.
     Private Const HeaderLength As Integer = 1041
-    ' nazheles: 633 clock frames and 27 frames of padding, 4096 bytes each on a panel of 8 modules or less.
+    ' WriteClockFrames: 633 clock frames and 27 frames of padding, 4096 bytes each on a panel of 8 modules or less.
     Private Const ClockLength As Integer = 660 * 4096
     ' A page frame while BackupCheck is checked (as the designer sets it): 11 planes of 4096 bytes.
     Private Const FrameLength As Integer = 11 * 4096

@@ -13,7 +13,7 @@ Public Class InfoTests
     Public Sub AboutMenuShowsItsWindowBesideTheMainWindow()
         Using window As New MainForm3()
             window.Show()
-            Click(window, "nazhezz")
+            Click(window, "ShowAboutWindow")
             Dim shown As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) TypeOf f Is refr)
             Assert.False(shown.Modal)
             shown.Close()
