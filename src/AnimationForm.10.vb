@@ -42,8 +42,6 @@ Partial Public NotInheritable Class AnimationForm
         ' Each source frame produces one output frame at the same index.
         For _frameIndex = 0 To _frameCount - 1
 
-            img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
-            img.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
@@ -181,8 +179,6 @@ Partial Public NotInheritable Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
 
-            img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
-            img.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
@@ -294,8 +290,6 @@ Partial Public NotInheritable Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
 
-            img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
-            img.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
@@ -402,8 +396,6 @@ Partial Public NotInheritable Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
 
-            img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
-            img.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)
@@ -513,8 +505,6 @@ Partial Public NotInheritable Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
 
-            img = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight)
-            img.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(Settings1.Default.AnimationWidth, 1)
             img = _sourceFrames(_frameIndex)

@@ -47,10 +47,9 @@ Partial Public NotInheritable Class AnimationForm
             Next
         Next
         For _frameIndex = 0 To _frameCount - 1
-            Dim start As New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            Dim start As Bitmap
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
-            start.Dispose()
             start = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             ' The combo text is converted to a number, so text that isn't numeric throws. With 10
@@ -160,10 +159,9 @@ Partial Public NotInheritable Class AnimationForm
             Next
         Next
         For _frameIndex = 0 To _frameCount - 1
-            Dim start As New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            Dim start As Bitmap
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
-            start.Dispose()
             start = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             If _cycleCounter + SelectionComboBox.Text < _frameCount Then
@@ -272,10 +270,9 @@ Partial Public NotInheritable Class AnimationForm
         Next
         _cycleCounter = 0 : _frameIndex = 0
         For _frameIndex = 0 To _frameCount - 1
-            Dim start As New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            Dim start As Bitmap
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
-            start.Dispose()
             start = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             If _cycleCounter + SelectionComboBox.Text < _offsetBase Then
@@ -380,13 +377,12 @@ Partial Public NotInheritable Class AnimationForm
 
         _cycleCounter = 0 : _frameIndex = 0
         For _frameIndex = 0 To _frameCount - 1
-            Dim start As New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
+            Dim start As Bitmap
             ' The strip here is one row of the full width, because rows rather than columns are
             ' moved.
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, 1)
 
-            start.Dispose()
             start = _sourceFrames(_frameIndex)
             _currentFrame = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
             ' The phase steps by 1 regardless of the combo box, cycling 1 to 20 and then 0, which

@@ -40,8 +40,6 @@ Partial Public NotInheritable Class AnimationForm
         _cycleCounter = 0
         For _frameIndex = 0 To _frameCount - 1
 
-            bmpta = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmpta.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmpta = _sourceFrames(_frameIndex)
@@ -184,8 +182,6 @@ Partial Public NotInheritable Class AnimationForm
         Next
 
         For _frameIndex = 0 To _frameCount - 1
-            bmpta = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmpta.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
 
@@ -313,8 +309,6 @@ Partial Public NotInheritable Class AnimationForm
 
         Next
         For _frameIndex = 0 To _frameCount - 1
-            bmpta = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmpta.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
 
@@ -422,8 +416,6 @@ Partial Public NotInheritable Class AnimationForm
 
         For _frameIndex = 0 To _frameCount - 1
 
-            bmpta = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmpta.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmpta = _sourceFrames(_frameIndex)

@@ -64,8 +64,6 @@ Partial Public Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
 
-            sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            sourceBitmap.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             ' sourceBitmap now refers to the stored frame itself, so the LockBits below acts
@@ -228,8 +226,6 @@ Partial Public Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
 
-            sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            sourceBitmap.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             sourceBitmap = _sourceFrames(_frameIndex)
@@ -362,8 +358,6 @@ Partial Public Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
 
-            sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            sourceBitmap.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             sourceBitmap = _sourceFrames(_frameIndex)
@@ -498,8 +492,6 @@ Partial Public Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
 
-            sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            sourceBitmap.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             sourceBitmap = _sourceFrames(_frameIndex)
@@ -635,8 +627,6 @@ Partial Public Class AnimationForm
         Next
         For _frameIndex = 0 To _frameCount - 1
 
-            sourceBitmap = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            sourceBitmap.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             sourceBitmap = _sourceFrames(_frameIndex)

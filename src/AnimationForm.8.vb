@@ -41,8 +41,6 @@ Partial Public NotInheritable Class AnimationForm
         ' _frameIndex and _columnIndex are fields used as loop counters. When _frameCount is 0 the
         ' body never runs and no frame is rebuilt.
         For _frameIndex = 0 To _frameCount - 1
-            bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmp.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
@@ -180,8 +178,6 @@ Partial Public NotInheritable Class AnimationForm
             _scaleFactors(_columnIndex) = 1
         Next
         For _frameIndex = 0 To _frameCount - 1
-            bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmp.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
@@ -308,8 +304,6 @@ Partial Public NotInheritable Class AnimationForm
         Next
 
         For _frameIndex = 0 To _frameCount - 1
-            bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmp.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
@@ -429,8 +423,6 @@ Partial Public NotInheritable Class AnimationForm
             _scaleFactors(_columnIndex) = 1
         Next
         For _frameIndex = 0 To _frameCount - 1
-            bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmp.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)
@@ -560,8 +552,6 @@ Partial Public NotInheritable Class AnimationForm
             _scaleFactors(_columnIndex) = 1
         Next
         For _frameIndex = 0 To _frameCount - 1
-            bmp = New Bitmap(WindowsApplication1.Settings1.Default.AnimationWidth, WindowsApplication1.Settings1.Default.AnimationHeight)
-            bmp.Dispose()
             If _stripBitmap IsNot Nothing Then _stripBitmap.Dispose()
             _stripBitmap = New Bitmap(1, WindowsApplication1.Settings1.Default.AnimationHeight)
             bmp = _sourceFrames(_frameIndex)

@@ -249,7 +249,6 @@ Partial Public NotInheritable Class MainForm3
     Dim _sampleBufferA(4096) As Byte
     Dim _sampleBufferB(4096) As Byte
 
-    Dim _previewBitmap As New Bitmap(128, 32, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
 
     Dim _gridBitmapA As New Bitmap(256, 128, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
     Dim _gridBitmapB As New Bitmap(256, 128, System.Drawing.Imaging.PixelFormat.Format24bppRgb)

@@ -8,10 +8,7 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Sub RenderTileLayers()
 
-        Dim s2 As Int16
-        Dim s3 As Int16  'se crean dos variables worck
 
-        Dim bm As Bitmap  'aquí se va a crear una variable de tipo bitmap
         Dim bk As Bitmap
 
 
@@ -30,14 +27,7 @@ Partial Public NotInheritable Class MainForm3
                 If _flagTable(_frameIndex3) <= _countsPerSlot(_frameIndex3) Then
                     'entonces se van a aplicar los frames de estos canales 
                     ProcessStrips()  'recuperas el ancho y el alto, así como los indicadores de ancho y alto
-                    s2 = _expectedWidth
-                    s3 = _expectedHeight
                     If _hasPage Then 'si está activo el ajuste, se hace el ajuste
-                        'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
-                        bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bk = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bm.Dispose()
-                        bk.Dispose()
 
                         ' Each channel reads entry 0 of its own slot array, so that entry must
                         ' hold a bitmap before this runs.
@@ -181,14 +171,7 @@ Partial Public NotInheritable Class MainForm3
                 If _flagTable(_frameIndex3) <= _countsPerSlot(_frameIndex3) Then
                     'entonces se van a aplicar los frames de estos canales 
                     ProcessStrips()  'recuperas el ancho y el alto, así como los indicadores de ancho y alto
-                    s2 = _expectedWidth
-                    s3 = _expectedHeight
                     If _hasPage Then 'si está activo el ajuste, se hace el ajuste
-                        'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
-                        bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bk = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bm.Dispose()
-                        bk.Dispose()
 
                         If _frameIndex3 = 1 Then bk = Slot1Images(0) 'mouth
                         If _frameIndex3 = 2 Then bk = Slot2Images(0) 'highlights
@@ -288,14 +271,7 @@ Partial Public NotInheritable Class MainForm3
                 If _flagTable(_frameIndex3) <= _countsPerSlot(_frameIndex3) Then
                     'entonces se van a aplicar los frames de estos canales 
                     ProcessStrips()  'recuperas el ancho y el alto, así como los indicadores de ancho y alto
-                    s2 = _expectedWidth
-                    s3 = _expectedHeight
                     If _hasPage Then 'si está activo el ajuste, se hace el ajuste
-                        'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
-                        bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bk = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bm.Dispose()
-                        bk.Dispose()
 
                         If _frameIndex3 = 1 Then bk = Slot1Images(0) 'mouth
                         If _frameIndex3 = 2 Then bk = Slot2Images(0) 'highlights
@@ -394,14 +370,7 @@ Partial Public NotInheritable Class MainForm3
                 If _flagTable(_frameIndex3) <= _countsPerSlot(_frameIndex3) Then
                     'entonces se van a aplicar los frames de estos canales 
                     ProcessStrips()  'recuperas el ancho y el alto, así como los indicadores de ancho y alto
-                    s2 = _expectedWidth
-                    s3 = _expectedHeight
                     If _hasPage Then 'si está activo el ajuste, se hace el ajuste
-                        'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
-                        bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bk = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bm.Dispose()
-                        bk.Dispose()
 
                         If _frameIndex3 = 1 Then bk = Slot1Images(0) 'mouth
                         If _frameIndex3 = 2 Then bk = Slot2Images(0) 'highlights
@@ -504,8 +473,6 @@ Partial Public NotInheritable Class MainForm3
 
         'esta función servirá para poner las imágenes de los canales , que son estáticas o sea que no son animadas .
 
-        Dim s2 As Int16
-        Dim s3 As Int16  'se crean dos variables worck
 
         Dim bm As Bitmap  'aquí se va a crear una variable de tipo bitmap
 
@@ -517,12 +484,7 @@ Partial Public NotInheritable Class MainForm3
                 If _flagTable(_frameIndex3) <= _countsPerSlot(_frameIndex3) Then
                     'entonces se van a aplicar los frames de estos canales 
                     BuildPreview()  'recuperas el ancho y el alto, así como los indicadores de ancho y alto
-                    s2 = _expectedWidth
-                    s3 = _expectedHeight
                     If _hasPage Then 'si está activo el ajuste, se hace el ajuste
-                        'en esta instrucción, bm tendrá el tamaño y formato  del bitmap del panel que se está registrando
-                        bm = New Bitmap(s2, s3, Imaging.PixelFormat.Format24bppRgb)
-                        bm.Dispose()
 
                         ' The pixels read are those of _previewTile as left by BuildPreview.
                         bm = _previewTile

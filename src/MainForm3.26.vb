@@ -13,12 +13,7 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Sub PrepareBuffers()
         If _renderMode = 0 Then
-            Dim width, heigth As Short
-            width = _cellWidths2(_panelIndex)
-            heigth = _cellHeights2(_panelIndex)
             Dim ama As Bitmap
-            ama = New Bitmap(width, heigth, Imaging.PixelFormat.Format24bppRgb)
-            ama.Dispose()
             ama = _bitmapSlots(_frameIndex2)
             ' After a slot is read, the index moves forward and wraps to 1. For example, with
             ' _frameCount = 3, successive calls read slots 1, 2, 3, 1, 2 and so on. Slot 0 is read
@@ -28,14 +23,10 @@ Partial Public NotInheritable Class MainForm3
             Dim bma As Rectangle = New Rectangle(0, 0, ama.Width, ama.Height)
             Dim bmData As Imaging.BitmapData
             bmData = ama.LockBits(bma, Imaging.ImageLockMode.ReadWrite, format2)
-            Dim ptr As IntPtr = bmData.Scan0
-            ' This byte count is for packed rows. GDI+ pads each 24bpp row to a multiple of 4
-            ' bytes, so the copy below reads one row at a time at the locked stride. For example,
-            ' width 32 gives 96-byte rows with no padding, while width 10 gives 30 data bytes
-            ' inside a 32-byte stride.
-            Dim bytes As Integer = ama.Width * ama.Height * 3
-            Dim rgbValues2 As Byte()
-            ReDim rgbValues2(bytes - 1)
+            ' The buffer takes packed rows. GDI+ pads each 24bpp row to a multiple of 4 bytes, so
+            ' the copy reads one row at a time at the locked stride. For example, width 32 gives
+            ' 96-byte rows with no padding, while width 10 gives 30 data bytes inside a 32-byte
+            ' stride.
             ' The destination must hold at least Width × Height × 3 bytes of the slot bitmap, or
             ' Marshal.Copy throws on a null or shorter array. For example, a 32 × 16 slot needs
             ' 1536 bytes.
@@ -45,22 +36,13 @@ Partial Public NotInheritable Class MainForm3
             ama.UnlockBits(bmData)
         End If
         If _renderMode = 1 Then
-            Dim width, heigth As Short
-            width = _cellWidths2(_panelIndex)
-            heigth = _cellHeights2(_panelIndex)
             Dim amax As Bitmap
-            amax = New Bitmap(width, heigth, Imaging.PixelFormat.Format24bppRgb)
-            amax.Dispose()
             amax = _bitmapSlots(_frameIndex2)
             If _frameIndex2 < _frameCount Then _frameIndex2 = _frameIndex2 + 1 Else _frameIndex2 = 1
             Dim format2 As Imaging.PixelFormat = System.Drawing.Imaging.PixelFormat.Format24bppRgb
             Dim bma As Rectangle = New Rectangle(0, 0, amax.Width, amax.Height)
             Dim bmData As Imaging.BitmapData
             bmData = amax.LockBits(bma, Imaging.ImageLockMode.ReadWrite, format2)
-            Dim ptr As IntPtr = bmData.Scan0
-            Dim bytes As Integer = amax.Width * amax.Height * 3
-            Dim rgbValues2 As Byte()
-            ReDim rgbValues2(bytes - 1)
             ReadRows(bmData, _secondaryData)
             ' Unlock the bits.
             amax.UnlockBits(bmData)
@@ -68,44 +50,26 @@ Partial Public NotInheritable Class MainForm3
         End If
 
         If _renderMode = 2 Then
-            Dim width, heigth As Short
-            width = _cellWidths2(_panelIndex)
-            heigth = _cellHeights2(_panelIndex)
             Dim amay As Bitmap
-            amay = New Bitmap(width, heigth, Imaging.PixelFormat.Format24bppRgb)
-            amay.Dispose()
             amay = _bitmapSlots(_frameIndex2)
             If _frameIndex2 < _frameCount Then _frameIndex2 = _frameIndex2 + 1 Else _frameIndex2 = 1
             Dim format2 As Imaging.PixelFormat = System.Drawing.Imaging.PixelFormat.Format24bppRgb
             Dim bma As Rectangle = New Rectangle(0, 0, amay.Width, amay.Height)
             Dim bmData As Imaging.BitmapData
             bmData = amay.LockBits(bma, Imaging.ImageLockMode.ReadWrite, format2)
-            Dim ptr As IntPtr = bmData.Scan0
-            Dim bytes As Integer = amay.Width * amay.Height * 3
-            Dim rgbValues2 As Byte()
-            ReDim rgbValues2(bytes - 1)
             ReadRows(bmData, _bufferC)
             ' Unlock the bits.
             amay.UnlockBits(bmData)
 
         End If
         If _renderMode = 3 Then
-            Dim width, heigth As Short
-            width = _cellWidths2(_panelIndex)
-            heigth = _cellHeights2(_panelIndex)
             Dim amaz As Bitmap
-            amaz = New Bitmap(width, heigth, Imaging.PixelFormat.Format24bppRgb)
-            amaz.Dispose()
             amaz = _bitmapSlots(_frameIndex2)
             If _frameIndex2 < _frameCount Then _frameIndex2 = _frameIndex2 + 1 Else _frameIndex2 = 1
             Dim format2 As Imaging.PixelFormat = System.Drawing.Imaging.PixelFormat.Format24bppRgb
             Dim bma As Rectangle = New Rectangle(0, 0, amaz.Width, amaz.Height)
             Dim bmData As Imaging.BitmapData
             bmData = amaz.LockBits(bma, Imaging.ImageLockMode.ReadWrite, format2)
-            Dim ptr As IntPtr = bmData.Scan0
-            Dim bytes As Integer = amaz.Width * amaz.Height * 3
-            Dim rgbValues2 As Byte()
-            ReDim rgbValues2(bytes - 1)
             ReadRows(bmData, _bufferD)
             ' Unlock the bits.
             amaz.UnlockBits(bmData)

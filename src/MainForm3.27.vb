@@ -166,8 +166,6 @@ Partial Public Class MainForm3
 
 
     Public Function ExportBitplanes()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim bl(4096), gr(4096), rd(4096), rds(4096), aro(4096), sabz(4096), lajvar(4096), soft(4096) As Short
         Dim color(8192, 12) As Byte

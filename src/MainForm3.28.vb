@@ -9,12 +9,7 @@ Partial Public NotInheritable Class MainForm3
     ''' then appends them to _outputStream.
     ''' </summary>
     Public Function BuildFromBitmap()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
-        ' All sizes and pixel reads below use the source bitmap, not the two bitmaps sized just
-        ' above.
-        _outputBitmap.Dispose()
+        ' All sizes and pixel reads below use the source bitmap.
         _outputBitmap = _sourceBitmap
         PointerPictureBox.Image = _outputBitmap
 
@@ -259,9 +254,7 @@ Partial Public NotInheritable Class MainForm3
     ''' handles up to 512 columns, or 8192 samples.
     ''' </summary>
     Public Function BuildFromRawBytes()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
 
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         Dim r1(8192) As Int16

@@ -2,8 +2,6 @@ Partial Public NotInheritable Class MainForm3
     Inherits System.Windows.Forms.Form
 
     Public Function RenderPanelHighDensity() As Object
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim bitMask As Integer, bitIndex As Integer
         ' Only the first 4096 entries of each line are filled and used.
@@ -179,8 +177,6 @@ Partial Public NotInheritable Class MainForm3
     End Function
 
     Public Function RenderPanelLowDensity() As Object
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim bitMask As Integer, bitIndex As Integer
         Dim line1(4096), line2(4096), line3(4096), line4(4096), line5(4096), line6(4096), line7(4096), line8(4096) As Short

@@ -38,8 +38,6 @@ Partial Public NotInheritable Class MainForm3
     Public Function ExportDitheredBitmap()
 
 
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         Dim PICTUREbox As System.Drawing.Imaging.BitmapData

@@ -2,8 +2,6 @@ Partial Public NotInheritable Class MainForm3
     Inherits System.Windows.Forms.Form
 
     Function ExportDitheredImage()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-        _outputBitmap.Dispose()
         ' From here on, every Size read is that of the _sourceBitmap object.
         _outputBitmap = _sourceBitmap
         Dim red(8192) As Int16, green(8192) As Int16, blue(8192) As Int16, de(8192) As Int16

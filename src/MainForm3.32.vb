@@ -11,9 +11,7 @@ Partial Public NotInheritable Class MainForm3
     ''' written.
     ''' </summary>
     Function ExportImage()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         ' Entries 0..8191 are used. Sample order is _blockRow, then 8-column block, then row

@@ -14,9 +14,7 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Function BuildPrinterImage() As Object
 
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
 
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         Dim mask As Int32, plane As Int32

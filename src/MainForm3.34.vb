@@ -11,11 +11,9 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Function ProcessImage()
 
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
         ' From here _outputBitmap is the same object as _sourceBitmap, so every width and
         ' height test below uses the source image's size.
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
 

@@ -10,8 +10,6 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Sub ExportTiles()
 
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        _outputBitmap.Dispose()
         ' From here on, width and height come from _sourceBitmap.
         _outputBitmap = _sourceBitmap
 

@@ -4,9 +4,7 @@ Partial Public NotInheritable Class MainForm3
     Inherits System.Windows.Forms.Form
 
     Function DitherImage()
-        _outputBitmap = New Drawing.Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
 

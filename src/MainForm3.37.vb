@@ -9,12 +9,8 @@ Partial Public NotInheritable Class MainForm3
     ''' returns Nothing.
     ''' </summary>
     Public Function ExportPanelData()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
         ' All later reads and the width and height tests use the source bitmap's own size.
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         ' Each array holds one 16-row band: shadow1 rows 0-15, shadow2 16-31, shadowh3 32-47,

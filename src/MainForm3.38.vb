@@ -10,11 +10,7 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Function ExportTiles2()
 
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
-        _outputBitmap.Dispose()
         ' Every GetPixel below reads _sourceBitmap through this reference.
         _outputBitmap = _sourceBitmap
         Dim bitMask As Integer, bitIndex As Integer

@@ -4,12 +4,8 @@ Partial Public Class MainForm3
     Inherits System.Windows.Forms.Form
 
     Public Function ExportDitheredBitmap2()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        ' From here on every read and size check uses _sourceBitmap, because _outputBitmap now
-        ' refers to it rather than to the bitmap just allocated.
-        _outputBitmap.Dispose()
+        ' From here on every read and size check uses _sourceBitmap, because _outputBitmap
+        ' refers to it.
         _outputBitmap = _sourceBitmap
 
 

@@ -2,11 +2,7 @@ Partial Public NotInheritable Class MainForm3
     Inherits Form
 
     Public Function ExportDitheredBitmap3()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)   'create temporal bitmaps
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
 
-        _outputBitmap.Dispose()
         ' From here on, every pixel is read straight from _sourceBitmap through this reference.
         _outputBitmap = _sourceBitmap
 

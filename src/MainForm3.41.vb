@@ -8,13 +8,9 @@ Partial Public NotInheritable Class MainForm3
     ''' Returns Nothing and sets _isComplete once the bytes are written.
     ''' </summary>
     Function ExportBitmap()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), System.Drawing.Imaging.PixelFormat.Format24bppRgb)
         ' From here on every pixel read and every Width or Height check goes through
         ' _sourceBitmap via this field, so its size, not the cell sizes above, decides what is
         ' sampled.
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim mola, holu As Integer
         ' One array per 8-row band: shbit holds rows 0-7, shbit1 rows 8-15, up to shbit7 for

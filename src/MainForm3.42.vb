@@ -8,12 +8,8 @@ Partial Public NotInheritable Class MainForm3
     ''' appends them to _outputStream. It always returns Nothing, as it has no Return.
     ''' </summary>
     Public Function DecodeFrame() As Object
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
         ' All sizes below are read from _sourceBitmap, since this assignment replaces the bitmap
         ' created above.
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         ' Each band has 4097 elements, and only indices 0..4095 are used.
         Dim band1(4096) As Short

@@ -11,12 +11,8 @@ Partial Public Class MainForm3
     ''' ready.
     ''' </summary>
     Public Function EncodeToStream()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), PixelFormat.Format24bppRgb)
         ' This replaces the bitmap made just above, so every width and height check below uses
         ' _sourceBitmap.
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim bitMask, bitIndex As Integer
         ' Each band holds one group of 8 rows. The loops fill at most 4096 samples (2 x 2 x 32 x 4

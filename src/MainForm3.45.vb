@@ -12,11 +12,7 @@ Partial Public NotInheritable Class MainForm3
     ''' </summary>
     Public Function ExportImage2() As Object
 
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
         ' Every size used from here on is that of _sourceBitmap.
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
 
         ' One array per 8-row band: rr holds rows 0 to 7, ee rows 8 to 15, through uu for rows

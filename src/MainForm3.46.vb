@@ -8,8 +8,6 @@ Partial Public NotInheritable Class MainForm3
     ''' eight bands into bit-plane bytes and appends them to _outputStream.
     ''' </summary>
     Public Function RenderFrame() As Object
-        Me._outputBitmap = New Bitmap(Me._cellWidths2(Me.panel) * Me._scaleX(Me.panel), Me._cellHeights2(Me.panel) * Me._scaleY(Me.panel), Drawing.Imaging.PixelFormat.Format24bppRgb)
-        Me._outputBitmap.Dispose()
         ' From here on, width and height are those of _sourceBitmap.
         Me._outputBitmap = Me._sourceBitmap
         Dim maxbyte() As Short

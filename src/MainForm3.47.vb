@@ -3,10 +3,6 @@ Imports System.IO
 Partial Public NotInheritable Class MainForm3
     Inherits System.Windows.Forms.Form
     Public Function BuildDitheredOutput()
-        _outputBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        If _previewBitmap IsNot Nothing Then _previewBitmap.Dispose()
-        _previewBitmap = New Bitmap(_cellWidths2(panel) * _scaleX(panel), _cellHeights2(panel) * _scaleY(panel), Imaging.PixelFormat.Format24bppRgb)
-        _outputBitmap.Dispose()
         _outputBitmap = _sourceBitmap
         Dim line0(8192) As Int16
         Dim line1(8192) As Int16
