@@ -9,7 +9,7 @@ Partial Public Class MainForm3
         _outputBitmap = _sourceBitmap
 
 
-        Dim fv, fw As Integer
+        Dim bitMask, bitIndex As Integer
         ' Each array holds one 8-row band: i1 holds rows 0-7, i2 rows 8-15, and so on up to i8 for
         ' rows 56-63. Only indices 0-4095 are filled. Being locals, the arrays start at zero on
         ' every call.
@@ -317,58 +317,58 @@ Partial Public Class MainForm3
                 _bitPlanes(_blockRow2, ColumnOffset) = 0
             Next _blockRow2
         Next ColumnOffset
-        fv = 0
-        fw = 0
+        bitMask = 0
+        bitIndex = 0
         ' When checked, the output is 11 greyscale bit planes. Otherwise it is a single on/off
         ' plane.
         Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
         If BackupCheck.Checked = True Then
             For _blockRow2 = 0 To 4095
-                For fw = 0 To 10
+                For bitIndex = 0 To 10
 
-                    ' fv is 2 ^ fw, the mask for bit fw of the curve value.
-                    fv = 0
-                    If fw = 0 Then fv = 1
-                    If fw = 1 Then fv = 2
-                    If fw = 2 Then fv = 4
-                    If fw = 3 Then fv = 8
-                    If fw = 4 Then fv = 16
-                    If fw = 5 Then fv = 32
-                    If fw = 6 Then fv = 64
-                    If fw = 7 Then fv = 128
-                    If fw = 8 Then fv = 256
-                    If fw = 9 Then fv = 512
-                    If fw = 10 Then fv = 1024
+                    ' bitMask is 2 ^ bitIndex, the mask for bit bitIndex of the curve value.
+                    bitMask = 0
+                    If bitIndex = 0 Then bitMask = 1
+                    If bitIndex = 1 Then bitMask = 2
+                    If bitIndex = 2 Then bitMask = 4
+                    If bitIndex = 3 Then bitMask = 8
+                    If bitIndex = 4 Then bitMask = 16
+                    If bitIndex = 5 Then bitMask = 32
+                    If bitIndex = 6 Then bitMask = 64
+                    If bitIndex = 7 Then bitMask = 128
+                    If bitIndex = 8 Then bitMask = 256
+                    If bitIndex = 9 Then bitMask = 512
+                    If bitIndex = 10 Then bitMask = 1024
 
                     ' Band k supplies bit k - 1 of the byte, so i1 is the least significant bit
                     ' and i8 the most. Each byte gathers the same pixel position from all 8 bands,
                     ' and its largest value is 255.
-                    If (i1(_blockRow2) And (fv)) Then _bitPlanes(_blockRow2, fw) += 1
-                    If (i2(_blockRow2) And (fv)) Then _bitPlanes(_blockRow2, fw) += 2
-                    If (i3(_blockRow2) And (fv)) Then _bitPlanes(_blockRow2, fw) += 4
-                    If (i4(_blockRow2) And (fv)) Then _bitPlanes(_blockRow2, fw) += 8
-                    If (i5(_blockRow2) And (fv)) Then _bitPlanes(_blockRow2, fw) += 16
-                    If (i6(_blockRow2) And (fv)) Then _bitPlanes(_blockRow2, fw) += 32
-                    If (i7(_blockRow2) And (fv)) Then _bitPlanes(_blockRow2, fw) += 64
-                    If (i8(_blockRow2) And (fv)) Then _bitPlanes(_blockRow2, fw) += 128
-                Next fw
+                    If (i1(_blockRow2) And (bitMask)) Then _bitPlanes(_blockRow2, bitIndex) += 1
+                    If (i2(_blockRow2) And (bitMask)) Then _bitPlanes(_blockRow2, bitIndex) += 2
+                    If (i3(_blockRow2) And (bitMask)) Then _bitPlanes(_blockRow2, bitIndex) += 4
+                    If (i4(_blockRow2) And (bitMask)) Then _bitPlanes(_blockRow2, bitIndex) += 8
+                    If (i5(_blockRow2) And (bitMask)) Then _bitPlanes(_blockRow2, bitIndex) += 16
+                    If (i6(_blockRow2) And (bitMask)) Then _bitPlanes(_blockRow2, bitIndex) += 32
+                    If (i7(_blockRow2) And (bitMask)) Then _bitPlanes(_blockRow2, bitIndex) += 64
+                    If (i8(_blockRow2) And (bitMask)) Then _bitPlanes(_blockRow2, bitIndex) += 128
+                Next bitIndex
             Next _blockRow2
             ' The used samples, width * 32 of them, are right-aligned at the end of each 4096-byte
             ' plane. For a width of 100 that is 3200 samples, written to slots 896 to 4095. Slots
             ' before the offset are not written by this method. A width above 128 is treated as
             ' 128, matching the crop applied during sampling.
-            For fw = 0 To 10
+            For bitIndex = 0 To 10
                 For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16 - 1
-                    _outputBuffer(_blockColumn + (4096 - (Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16)), fw) = _bitPlanes(_blockColumn, fw)
+                    _outputBuffer(_blockColumn + (4096 - (Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16)), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
                 Next _blockColumn
-            Next fw
+            Next bitIndex
 
             ' Planes are written least significant first, 11 * 4096 = 45056 bytes in total.
-            For fw = 0 To 10
+            For bitIndex = 0 To 10
                 For _blockRow = 0 To 4095
-                    _outputStream.WriteByte(_outputBuffer(_blockRow, fw))
+                    _outputStream.WriteByte(_outputBuffer(_blockRow, bitIndex))
                 Next _blockRow
-            Next fw
+            Next bitIndex
         Else
             For _blockRow2 = 0 To 4095
                 ' The on/off test applies to the curve value, not the raw channel. The curve value
@@ -383,15 +383,15 @@ Partial Public Class MainForm3
                 If i7(_blockRow2) > 50 Then _bitPlanes(_blockRow2, 0) += 64
                 If i8(_blockRow2) > 50 Then _bitPlanes(_blockRow2, 0) += 128
             Next _blockRow2
-            fw = 0
+            bitIndex = 0
             ' The same right alignment as the greyscale path, for plane 0 only.
             For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16 - 1
-                _outputBuffer(_blockColumn + (4096 - (Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16)), fw) = _bitPlanes(_blockColumn, fw)
+                _outputBuffer(_blockColumn + (4096 - (Math.Min(_outputBitmap.Size.Width, 128) * 2 * 16)), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
             Next _blockColumn
-            fw = 0
+            bitIndex = 0
             ' Exactly one 4096-byte plane is written in this mode.
             For _blockRow = 0 To 4095
-                _outputStream.WriteByte(_outputBuffer(_blockRow, fw))
+                _outputStream.WriteByte(_outputBuffer(_blockRow, bitIndex))
             Next _blockRow
         End If
         ' This is reached only when no GetPixel, index or write call has thrown.

@@ -56,7 +56,7 @@ Partial Public NotInheritable Class MainForm3
         ' 4 band rows × 64 column blocks × 4 row steps × 8 columns = 8192 samples, index 0 to
         ' 8191. Each array holds one 16-row band of the picture. Bands the height test skips
         ' stay 0.
-        Dim ARRAIY0(8192), ARRAY1(8192), ARRAY2(8192), ARRAY3(8192) As Short
+        Dim ARRAY0(8192), ARRAY1(8192), ARRAY2(8192), ARRAY3(8192) As Short
         Dim ARRAY4(8192), ARRAY5(8192), ARRAY6(8192), ARRAY7(8192) As Short
 
 
@@ -76,7 +76,7 @@ Partial Public NotInheritable Class MainForm3
                                 ' Band k reads picture rows 16k to 16k+15, bottom row first (disy
                                 ' 0 maps to row 15). The lookup table is indexed by a byte, so it
                                 ' needs at least 256 entries.
-                                ARRAIY0(_sampleIndex) = _lookupTable(intbuffer(disx + (15 - disy) * KEYPLACE))
+                                ARRAY0(_sampleIndex) = _lookupTable(intbuffer(disx + (15 - disy) * KEYPLACE))
                             End If
 
                             If _outputBitmap.Size.Height > 31 - disy Then
@@ -152,7 +152,7 @@ Partial Public NotInheritable Class MainForm3
                     ' Band k adds 2^k, and each band adds a different bit, so += acts as Or
                     ' and the total stays at or below 255. Example: bit 1024 set in bands 2
                     ' and 5 makes plane 2 equal 4 + 32 = 36.
-                    If (ARRAIY0(_blockRow2) And bit) Then _bitPlanes(_blockRow2, row) += 1
+                    If (ARRAY0(_blockRow2) And bit) Then _bitPlanes(_blockRow2, row) += 1
                     If (ARRAY1(_blockRow2) And bit) Then _bitPlanes(_blockRow2, row) += 2
                     If (ARRAY2(_blockRow2) And bit) Then _bitPlanes(_blockRow2, row) += 4
                     If (ARRAY3(_blockRow2) And bit) Then _bitPlanes(_blockRow2, row) += 8
@@ -204,7 +204,7 @@ Partial Public NotInheritable Class MainForm3
             For _blockRow2 = 0 To 8191
                 ' A sample lights its band's bit only when its looked-up value is above 50.
                 ' Only plane 0 is used here.
-                If (ARRAIY0(_blockRow2) > 50) Then
+                If (ARRAY0(_blockRow2) > 50) Then
                     _bitPlanes(_blockRow2, 0) += 1
                 End If
                 If (ARRAY1(_blockRow2) > 50) Then

@@ -53,8 +53,8 @@ Partial Public NotInheritable Class MainForm3
                         Dim rec As System.Drawing.Rectangle = New Rectangle(0, 0, bk.Width, bk.Height)
                         ' Locking as Format24bppRgb gives 3 bytes per pixel in blue, green, red
                         ' order, which the 3-byte stepping below relies on.
-                        Dim BoobData As System.Drawing.Imaging.BitmapData = bk.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
-                        Dim ptr As IntPtr = BoobData.Scan0
+                        Dim tileData As System.Drawing.Imaging.BitmapData = bk.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
+                        Dim ptr As IntPtr = tileData.Scan0
                         ' A locked 24bpp row is padded to a multiple of 4 bytes, and at 3 bytes
                         ' per pixel that padding equals Width Mod 4. So this is the full stride
                         ' times the height. Example: width 10 gives 30 + 2 = 32 bytes per row, so
@@ -63,7 +63,7 @@ Partial Public NotInheritable Class MainForm3
                         Dim values(bytes - 1) As Byte
                         System.Runtime.InteropServices.Marshal.Copy(ptr, values, 0, bytes) 'se copian en values 
                         System.Runtime.InteropServices.Marshal.Copy(values, 0, ptr, bytes)
-                        bk.UnlockBits(BoobData)
+                        bk.UnlockBits(tileData)
 
                         Dim w_y0 As Integer = 0
                         Dim w_x0 As Integer = 0
@@ -193,13 +193,13 @@ Partial Public NotInheritable Class MainForm3
                         Dim _y1 As Integer = 0
                         Dim items As System.Drawing.Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
                         Dim rec As System.Drawing.Rectangle = New Rectangle(0, 0, bk.Width, bk.Height)
-                        Dim BoobData As System.Drawing.Imaging.BitmapData = bk.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
-                        Dim ptr As IntPtr = BoobData.Scan0
+                        Dim tileData As System.Drawing.Imaging.BitmapData = bk.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
+                        Dim ptr As IntPtr = tileData.Scan0
                         Dim bytes As Integer = (bk.Width * bk.Height * 3) + (bk.Width Mod 4) * bk.Height ' se leen los bytes
                         Dim values(bytes - 1) As Byte
                         System.Runtime.InteropServices.Marshal.Copy(ptr, values, 0, bytes) 'se copian en values 
                         System.Runtime.InteropServices.Marshal.Copy(values, 0, ptr, bytes)
-                        bk.UnlockBits(BoobData)
+                        bk.UnlockBits(tileData)
 
                         Dim w_y0 As Integer = 0
                         Dim w_x0 As Integer = 0
@@ -293,13 +293,13 @@ Partial Public NotInheritable Class MainForm3
                         Dim _y1 As Integer = 0
                         Dim items As System.Drawing.Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
                         Dim rec As System.Drawing.Rectangle = New Rectangle(0, 0, bk.Width, bk.Height)
-                        Dim BoobData As System.Drawing.Imaging.BitmapData = bk.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
-                        Dim ptr As IntPtr = BoobData.Scan0
+                        Dim tileData As System.Drawing.Imaging.BitmapData = bk.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
+                        Dim ptr As IntPtr = tileData.Scan0
                         Dim bytes As Integer = (bk.Width * bk.Height * 3) + (bk.Width Mod 4) * bk.Height ' se leen los bytes
                         Dim values(bytes - 1) As Byte
                         System.Runtime.InteropServices.Marshal.Copy(ptr, values, 0, bytes) 'se copian en values 
                         System.Runtime.InteropServices.Marshal.Copy(values, 0, ptr, bytes)
-                        bk.UnlockBits(BoobData)
+                        bk.UnlockBits(tileData)
 
                         Dim w_y0 As Integer = 0
                         Dim w_x0 As Integer = 0
@@ -392,13 +392,13 @@ Partial Public NotInheritable Class MainForm3
                         Dim _y1 As Integer = 0
                         Dim items As System.Drawing.Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
                         Dim rec As System.Drawing.Rectangle = New Rectangle(0, 0, bk.Width, bk.Height)
-                        Dim BoobData As System.Drawing.Imaging.BitmapData = bk.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
-                        Dim ptr As IntPtr = BoobData.Scan0
+                        Dim tileData As System.Drawing.Imaging.BitmapData = bk.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
+                        Dim ptr As IntPtr = tileData.Scan0
                         Dim bytes As Integer = (bk.Width * bk.Height * 3) + (bk.Width Mod 4) * bk.Height ' se leen los bytes
                         Dim values(bytes - 1) As Byte
                         System.Runtime.InteropServices.Marshal.Copy(ptr, values, 0, bytes) 'se copian en values 
                         System.Runtime.InteropServices.Marshal.Copy(values, 0, ptr, bytes)
-                        bk.UnlockBits(BoobData)
+                        bk.UnlockBits(tileData)
 
                         Dim w_y0 As Integer = 0
                         Dim w_x0 As Integer = 0
@@ -497,13 +497,13 @@ Partial Public NotInheritable Class MainForm3
                         Dim _y1 As Integer = 0
                         Dim items As System.Drawing.Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
                         Dim rec As System.Drawing.Rectangle = New Rectangle(0, 0, bm.Width, bm.Height)
-                        Dim BoobData As System.Drawing.Imaging.BitmapData = bm.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
-                        Dim ptr As IntPtr = BoobData.Scan0
+                        Dim tileData As System.Drawing.Imaging.BitmapData = bm.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
+                        Dim ptr As IntPtr = tileData.Scan0
                         Dim bytes As Integer = (bm.Width * bm.Height * 3) + (bm.Width Mod 4) * bm.Height ' se leen los bytes
                         Dim values(bytes - 1) As Byte
                         System.Runtime.InteropServices.Marshal.Copy(ptr, values, 0, bytes) 'se copian en values 
                         System.Runtime.InteropServices.Marshal.Copy(values, 0, ptr, bytes)
-                        bm.UnlockBits(BoobData)
+                        bm.UnlockBits(tileData)
 
                         Dim w_y0 As Integer = 0
                         Dim w_x0 As Integer = 0
@@ -580,15 +580,15 @@ Partial Public NotInheritable Class MainForm3
                 Dim _y1 As Integer = 0
                 Dim items As System.Drawing.Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
                 Dim rec As System.Drawing.Rectangle = New Rectangle(0, 0, _previewTile.Width, _previewTile.Height)
-                Dim BoobData As System.Drawing.Imaging.BitmapData = _previewTile.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
-                Dim ptr As IntPtr = BoobData.Scan0
+                Dim tileData As System.Drawing.Imaging.BitmapData = _previewTile.LockBits(rec, Imaging.ImageLockMode.ReadWrite, items)
+                Dim ptr As IntPtr = tileData.Scan0
                 ' Same stride rule: width 7 gives 21 + 3 = 24 bytes per row.
                 Dim bytes As Integer = (_previewTile.Width * _previewTile.Height * 3) + (_previewTile.Width Mod 4) * _previewTile.Height ' se leen los bytes
 
                 Dim values(bytes - 1) As Byte
                 System.Runtime.InteropServices.Marshal.Copy(ptr, values, 0, bytes) 'se copian en values 
                 System.Runtime.InteropServices.Marshal.Copy(values, 0, ptr, bytes)
-                _previewTile.UnlockBits(BoobData)
+                _previewTile.UnlockBits(tileData)
                 Dim w_y0 As Integer = 0
                 Dim w_x0 As Integer = 0
 

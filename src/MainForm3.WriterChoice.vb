@@ -167,7 +167,7 @@ Partial Public Class MainForm3
 
     Public Function ExportBitplanes()
         _outputBitmap = _sourceBitmap
-        Dim bl(4096), gr(4096), rd(4096), rds(4096), aro(4096), sabz(4096), lajvar(4096), soft(4096) As Short
+        Dim band0(4096), band1(4096), band2(4096), band3(4096), band4(4096), band5(4096), band6(4096), band7(4096) As Short
         Dim color(8192, 12) As Byte
         Dim c(8192, 12) As Byte
         ColumnOffset = 0
@@ -182,29 +182,29 @@ Partial Public Class MainForm3
                 If _blockColumn < _outputBitmap.Width Then
 
                     ColumnOffset = _blockColumn * 3
-                    bl(_sampleIndex) = _primaryData(ColumnOffset + (15 - _blockRow2) * _blockRow + 2)
+                    band0(_sampleIndex) = _primaryData(ColumnOffset + (15 - _blockRow2) * _blockRow + 2)
                     If _outputBitmap.Height > 16 Then
-                        gr(_sampleIndex) = _primaryData(ColumnOffset + (31 - _blockRow2) * _blockRow + 2)
+                        band1(_sampleIndex) = _primaryData(ColumnOffset + (31 - _blockRow2) * _blockRow + 2)
                     End If
                     If _outputBitmap.Height > 32 Then
-                        rd(_sampleIndex) = _primaryData(ColumnOffset + (47 - _blockRow2) * _blockRow + 2)
+                        band2(_sampleIndex) = _primaryData(ColumnOffset + (47 - _blockRow2) * _blockRow + 2)
                     End If
                     If _outputBitmap.Height > 48 Then
-                        rds(_sampleIndex) = _primaryData(ColumnOffset + (63 - _blockRow2) * _blockRow + 2)
+                        band3(_sampleIndex) = _primaryData(ColumnOffset + (63 - _blockRow2) * _blockRow + 2)
                     End If
                     If _outputBitmap.Height > 64 Then
-                        aro(_sampleIndex) = _primaryData(ColumnOffset + (79 - _blockRow2) * _blockRow + 2)
+                        band4(_sampleIndex) = _primaryData(ColumnOffset + (79 - _blockRow2) * _blockRow + 2)
                     End If
                     If _outputBitmap.Height > 80 Then
-                        sabz(_sampleIndex) = _primaryData(ColumnOffset + (95 - _blockRow2) * _blockRow + 2)
+                        band5(_sampleIndex) = _primaryData(ColumnOffset + (95 - _blockRow2) * _blockRow + 2)
 
                     End If
                     If _outputBitmap.Height > 96 Then
-                        lajvar(_sampleIndex) = _primaryData(ColumnOffset + (111 - _blockRow2) * _blockRow + 2)
+                        band6(_sampleIndex) = _primaryData(ColumnOffset + (111 - _blockRow2) * _blockRow + 2)
 
                     End If
                     If _outputBitmap.Height > 112 Then
-                        soft(_sampleIndex) = _primaryData(ColumnOffset + (127 - _blockRow2) * _blockRow + 2)
+                        band7(_sampleIndex) = _primaryData(ColumnOffset + (127 - _blockRow2) * _blockRow + 2)
                     End If
                 End If
 
@@ -215,14 +215,14 @@ Partial Public Class MainForm3
         Loop
         _blockRow = 0
         Do Until _blockRow >= 4096
-            bl(_blockRow) = _lookupTable(bl(_blockRow))
-            gr(_blockRow) = _lookupTable(gr(_blockRow))
-            rd(_blockRow) = _lookupTable(rd(_blockRow))
-            rds(_blockRow) = _lookupTable(rds(_blockRow))
-            aro(_blockRow) = _lookupTable(aro(_blockRow))
-            sabz(_blockRow) = _lookupTable(sabz(_blockRow))
-            lajvar(_blockRow) = _lookupTable(lajvar(_blockRow))
-            soft(_blockRow) = _lookupTable(soft(_blockRow))
+            band0(_blockRow) = _lookupTable(band0(_blockRow))
+            band1(_blockRow) = _lookupTable(band1(_blockRow))
+            band2(_blockRow) = _lookupTable(band2(_blockRow))
+            band3(_blockRow) = _lookupTable(band3(_blockRow))
+            band4(_blockRow) = _lookupTable(band4(_blockRow))
+            band5(_blockRow) = _lookupTable(band5(_blockRow))
+            band6(_blockRow) = _lookupTable(band6(_blockRow))
+            band7(_blockRow) = _lookupTable(band7(_blockRow))
 
             _blockRow = _blockRow + 1
         Loop
@@ -238,20 +238,20 @@ Partial Public Class MainForm3
             Loop
             ColumnOffset = ColumnOffset + 1
         Loop
-        Dim rang(10) As Integer
+        Dim bitMasks(10) As Integer
 
-        Dim rotbe As Integer = 0
-        rang(0) = 1
-        rang(1) = 2
-        rang(2) = 4
-        rang(3) = 8
-        rang(4) = 16
-        rang(5) = 32
-        rang(6) = 64
-        rang(7) = 128
-        rang(8) = 256
-        rang(9) = 512
-        rang(10) = 1024
+        Dim plane As Integer = 0
+        bitMasks(0) = 1
+        bitMasks(1) = 2
+        bitMasks(2) = 4
+        bitMasks(3) = 8
+        bitMasks(4) = 16
+        bitMasks(5) = 32
+        bitMasks(6) = 64
+        bitMasks(7) = 128
+        bitMasks(8) = 256
+        bitMasks(9) = 512
+        bitMasks(10) = 1024
 
 
         Dim y As Short
@@ -259,20 +259,20 @@ Partial Public Class MainForm3
             _blockRow2 = 0
             Do Until _blockRow2 >= 4096
 
-                rotbe = 0
-                Do Until rotbe > 10
-                    If (bl(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 1
-                    If (gr(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 2
+                plane = 0
+                Do Until plane > 10
+                    If (band0(_blockRow2) And bitMasks(plane)) <> 0 Then color(_blockRow2, plane) += 1
+                    If (band1(_blockRow2) And bitMasks(plane)) <> 0 Then color(_blockRow2, plane) += 2
 
-                    If (rd(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 4
-                    If (rds(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 8
-                    If (aro(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 16
+                    If (band2(_blockRow2) And bitMasks(plane)) <> 0 Then color(_blockRow2, plane) += 4
+                    If (band3(_blockRow2) And bitMasks(plane)) <> 0 Then color(_blockRow2, plane) += 8
+                    If (band4(_blockRow2) And bitMasks(plane)) <> 0 Then color(_blockRow2, plane) += 16
 
-                    If (sabz(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 32
-                    If (lajvar(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 64
-                    If (soft(_blockRow2) And rang(rotbe)) <> 0 Then color(_blockRow2, rotbe) += 128
+                    If (band5(_blockRow2) And bitMasks(plane)) <> 0 Then color(_blockRow2, plane) += 32
+                    If (band6(_blockRow2) And bitMasks(plane)) <> 0 Then color(_blockRow2, plane) += 64
+                    If (band7(_blockRow2) And bitMasks(plane)) <> 0 Then color(_blockRow2, plane) += 128
 
-                    rotbe += 1
+                    plane += 1
                 Loop
 
                 _blockRow2 += 1
@@ -280,63 +280,63 @@ Partial Public Class MainForm3
 
             y = 4096 - (_outputBitmap.Width * 16)
 
-            rotbe = 0
-            Do Until rotbe > 10
+            plane = 0
+            Do Until plane > 10
                 _blockColumn = 0
 
                 Do Until _blockColumn >= _outputBitmap.Width * 16
 
 
-                    c(_blockColumn + y, rotbe) = (color(_blockColumn, rotbe))
+                    c(_blockColumn + y, plane) = (color(_blockColumn, plane))
 
                     _blockColumn += 1
                 Loop
 
-                rotbe += 1
+                plane += 1
             Loop
 
-            rotbe = 0
+            plane = 0
 
-            Do Until rotbe > 10
+            Do Until plane > 10
                 _blockRow = 0
 
                 Do Until _blockRow >= 4096
-                    _outputStream.WriteByte(c(_blockRow, rotbe))
+                    _outputStream.WriteByte(c(_blockRow, plane))
                     _blockRow += 1
                 Loop
 
-                rotbe += 1
+                plane += 1
             Loop
         Else
 
 
             _blockRow2 = 0
             Do Until _blockRow2 >= 4096
-                If bl(_blockRow2) > 50 Then color(_blockRow2, 0) += 1
-                If gr(_blockRow2) > 50 Then color(_blockRow2, 0) += 2
-                If rd(_blockRow2) > 50 Then color(_blockRow2, 0) += 4
-                If rds(_blockRow2) > 50 Then color(_blockRow2, 0) += 8
-                If aro(_blockRow2) > 50 Then color(_blockRow2, 0) += 16
-                If sabz(_blockRow2) > 50 Then color(_blockRow2, 0) += 32
-                If lajvar(_blockRow2) > 50 Then color(_blockRow2, 0) += 64
-                If soft(_blockRow2) > 50 Then color(_blockRow2, 0) += 128
+                If band0(_blockRow2) > 50 Then color(_blockRow2, 0) += 1
+                If band1(_blockRow2) > 50 Then color(_blockRow2, 0) += 2
+                If band2(_blockRow2) > 50 Then color(_blockRow2, 0) += 4
+                If band3(_blockRow2) > 50 Then color(_blockRow2, 0) += 8
+                If band4(_blockRow2) > 50 Then color(_blockRow2, 0) += 16
+                If band5(_blockRow2) > 50 Then color(_blockRow2, 0) += 32
+                If band6(_blockRow2) > 50 Then color(_blockRow2, 0) += 64
+                If band7(_blockRow2) > 50 Then color(_blockRow2, 0) += 128
                 _blockRow2 += 1
             Loop
 
-            rotbe = 0
+            plane = 0
             _blockColumn = 0
 
             Do Until _blockColumn >= _outputBitmap.Width * 16
 
-                c(_blockColumn + (4096 - _outputBitmap.Width * 16), rotbe) = (color(_blockColumn, rotbe))
+                c(_blockColumn + (4096 - _outputBitmap.Width * 16), plane) = (color(_blockColumn, plane))
 
                 _blockColumn += 1
             Loop
 
-            rotbe = 0
+            plane = 0
             _blockRow = 0
             Do Until _blockRow >= 4096
-                _outputStream.WriteByte(c(_blockRow, rotbe))
+                _outputStream.WriteByte(c(_blockRow, plane))
                 _blockRow += 1
 
             Loop
