@@ -623,39 +623,39 @@ Partial Public NotInheritable Class MainForm3
             ' The hidden filter is no filter string here: the dialog then lists every file.
         End Try
         If ImportDialog.ShowDialog() = DialogResult.OK Then
-            Dim uuu As String
-            Dim ad As String
-            Dim ui As String
-            Dim yt As String
-            yt = ImportDialog.FileName
-            Dim rt As Short = CShort(yt.Length - 1)
-            If rt > 0 Then
-                Do While rt > 1 And yt(rt) <> SettingKeys.bem("c")
-                    rt -= 1
+            Dim folder As String
+            Dim projectName As String
+            Dim baseName As String
+            Dim path As String
+            path = ImportDialog.FileName
+            Dim separatorIndex As Short = CShort(path.Length - 1)
+            If separatorIndex > 0 Then
+                Do While separatorIndex > 1 And path(separatorIndex) <> SettingKeys.bem("c")
+                    separatorIndex -= 1
                 Loop
                 ReadProjectFile()
                 _frameIndex = 0
-                Dim yl As Single = rt
-                Do While _frameIndex <= yl
-                    uuu &= CChar(CStr(yt(CInt(_frameIndex))))
+                Dim folderEnd As Single = separatorIndex
+                Do While _frameIndex <= folderEnd
+                    folder &= path(CInt(_frameIndex))
                     _frameIndex += 1
                 Loop
-                _frameIndex = rt + 1
-                Dim i As Single = yt.Length - 1
+                _frameIndex = separatorIndex + 1
+                Dim i As Single = path.Length - 1
                 Do While _frameIndex <= i
-                    ad &= CChar(CStr(yt(CInt(_frameIndex))))
+                    projectName &= path(CInt(_frameIndex))
                     _frameIndex += 1
                 Loop
-                _frameIndex = rt + 1
-                Dim y As Single = yt.Length - 6
+                _frameIndex = separatorIndex + 1
+                Dim y As Single = path.Length - 6
                 Do While _frameIndex <= y
-                    ui &= CChar(CStr(yt(CInt(_frameIndex))))
+                    baseName &= path(CInt(_frameIndex))
                     _frameIndex += 1
                 Loop
-                WindowsApplication1.Settings1.Default.WorkFolder = uuu
-                Me.work = uuu
-                WindowsApplication1.Settings1.Default.nameled = ad
-                WindowsApplication1.Settings1.Default.namfold = ui
+                WindowsApplication1.Settings1.Default.WorkFolder = folder
+                Me.work = folder
+                WindowsApplication1.Settings1.Default.nameled = projectName
+                WindowsApplication1.Settings1.Default.namfold = baseName
                 WindowsApplication1.Settings1.Default.Save()
                 MainPreview.Visible = False
                 PreviewLarge.Visible = False
