@@ -475,35 +475,35 @@ Partial Public NotInheritable Class AnimationForm
         For _columnIndex = 1 To CType(_offsetBase, Int16) Step CType(stepSize, Int16)
             _rowHeights(index) = _columnIndex
             _rowScales(index) = ValueSpinner01.Value
-            _derivatives(index) = (CType(_offsetBase, Single) / 1.0) - (CType(_columnIndex, Single) / 1.0)
+            _derivatives(index) = _offsetBase - _columnIndex
             index += 1
         Next
 
         For _columnIndex = CType(_offsetBase, Int16) To 1 Step CType(-stepSize, Int16)
             _rowHeights(index) = ValueSpinner02.Value
             _rowScales(index) = _columnIndex * ratio
-            _derivatives(index) = (CType(_columnIndex, Single) / 1.0) - (CType(_offsetBase, Single) / 1.0)
+            _derivatives(index) = _columnIndex - _offsetBase
             index += 1
         Next
 
         For _columnIndex = 1 To CType(_offsetBase / 2, Int16) Step CType(stepSize, Int16)
             _rowHeights(index) = ValueSpinner02.Value
             _rowScales(index) = -_columnIndex * ratio
-            _derivatives(index) = (CType(_offsetBase, Single) / 1.0) - (CType(_columnIndex, Single) / 1.0)
+            _derivatives(index) = _offsetBase - _columnIndex
             index += 1
         Next
 
         For _columnIndex = 1 To CType(_offsetBase, Int16) Step CType(stepSize, Int16)
             _rowHeights(index) = _offsetBase
-            _rowScales(index) = (CType(-_offsetBase, Single) / 2.0F) * ratio
-            _derivatives(index) = (CType(_offsetBase, Single) / 1.0) - ((CType(_offsetBase, Single) / 2.0F) / 1.0) - (CType(_columnIndex, Single) / 1.0)
+            _rowScales(index) = (-_offsetBase / 2.0F) * ratio
+            _derivatives(index) = _offsetBase - _offsetBase / 2.0F - _columnIndex
             index += 1
         Next
 
         For _columnIndex = 1 To CType(_offsetBase / 2, Int16) Step CType(stepSize, Int16)
             _rowHeights(index) = _offsetBase
-            _rowScales(index) = (CType(-(CType(_offsetBase, Single) / 2.0F) + CType(_columnIndex, Single), Single)) * ratio
-            _derivatives(index) = (CType(_offsetBase, Single) / 1.0) - ((CType(_offsetBase, Single) / 2.0F) / 1.0) - CType(_offsetBase, Single) - (CType(CType(_columnIndex, Single), Single) / 1.0)
+            _rowScales(index) = (-(_offsetBase / 2.0F) + _columnIndex) * ratio
+            _derivatives(index) = _offsetBase - _offsetBase / 2.0F - _offsetBase - _columnIndex
             index += 1
         Next
 

@@ -262,9 +262,9 @@ Partial Public NotInheritable Class MainForm3
                                         Dim width2 As Integer = _loadedTile.Width
                                         Dim height2 As Integer = _loadedTile.Height
 
-                                        g.DrawImage(CType(Me._loadedTile, Drawing.Image), New Drawing.Point(0, 0))
+                                        g.DrawImage(Me._loadedTile, New Drawing.Point(0, 0))
 
-                                        g.DrawImage(CType(_loadedTile, Drawing.Bitmap), New Drawing.Rectangle(0, 0, width2, height2), 0.0F, 0.0F, CSng(width2), CSng(height2), Drawing.GraphicsUnit.Pixel, attributes4)
+                                        g.DrawImage(_loadedTile, New Drawing.Rectangle(0, 0, width2, height2), 0.0F, 0.0F, CSng(width2), CSng(height2), Drawing.GraphicsUnit.Pixel, attributes4)
                                         g.Dispose()
                                         attributes4.Dispose()
 
