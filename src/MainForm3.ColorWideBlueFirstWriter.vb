@@ -12,7 +12,7 @@ Partial Public NotInheritable Class MainForm3
         ' _sourceBitmap via this field, so its size, not the cell sizes above, decides what is
         ' sampled.
         _outputBitmap = _sourceBitmap
-        Dim mola, holu As Integer
+        Dim bitIndex, bitMask As Integer
         ' One array per 8-row band: shbit holds rows 0-7, shbit1 rows 8-15, up to shbit7 for
         ' rows 56-63. Indexes 0-8191 are filled (256 columns x 32 samples); index 8192 is
         ' never written or read.
@@ -287,8 +287,8 @@ Partial Public NotInheritable Class MainForm3
 
             ColumnOffset += 1
         Loop While ColumnOffset <= 11
-        holu = 0
-        mola = 0
+        bitMask = 0
+        bitIndex = 0
         ' Bytes before the right-aligned copy start must read as zero in every plane.
         Array.Clear(_outputBuffer, 0, _outputBuffer.Length)
 
@@ -297,36 +297,36 @@ Partial Public NotInheritable Class MainForm3
         If BackupCheck.Checked = True Then
             _blockRow2 = 0
             Do
-                mola = 0
+                bitIndex = 0
                 Do
-                    holu = 0
-                    ' holu is 2^mola, the mask for bit mola of the 11-bit value.
-                    If mola = 0 Then holu = 1
-                    If mola = 1 Then holu = 2
-                    If mola = 2 Then holu = 4
-                    If mola = 3 Then holu = 8
-                    If mola = 4 Then holu = 16
-                    If mola = 5 Then holu = 32
-                    If mola = 6 Then holu = 64
-                    If mola = 7 Then holu = 128
-                    If mola = 8 Then holu = 256
-                    If mola = 9 Then holu = 512
-                    If mola = 10 Then holu = 1024
+                    bitMask = 0
+                    ' bitMask is 2^bitIndex, the mask for bit bitIndex of the 11-bit value.
+                    If bitIndex = 0 Then bitMask = 1
+                    If bitIndex = 1 Then bitMask = 2
+                    If bitIndex = 2 Then bitMask = 4
+                    If bitIndex = 3 Then bitMask = 8
+                    If bitIndex = 4 Then bitMask = 16
+                    If bitIndex = 5 Then bitMask = 32
+                    If bitIndex = 6 Then bitMask = 64
+                    If bitIndex = 7 Then bitMask = 128
+                    If bitIndex = 8 Then bitMask = 256
+                    If bitIndex = 9 Then bitMask = 512
+                    If bitIndex = 10 Then bitMask = 1024
 
                     ' Each output byte packs the same bit from all eight bands: bit 0 comes
                     ' from rows 0-7 and bit 7 from rows 56-63. Example: if shbit holds 538
                     ' (bits 1, 3, 4 and 9) and shbit3 holds 2047, plane 1 gets 1 + 8 = 9. The
                     ' sum never exceeds 255.
-                    If (shbit(_blockRow2) And holu) <> 0 Then _bitPlanes(_blockRow2, mola) += 1
-                    If (shbit1(_blockRow2) And holu) <> 0 Then _bitPlanes(_blockRow2, mola) += 2
-                    If (shbit2(_blockRow2) And holu) <> 0 Then _bitPlanes(_blockRow2, mola) += 4
-                    If (shbit3(_blockRow2) And holu) <> 0 Then _bitPlanes(_blockRow2, mola) += 8
-                    If (shbit4(_blockRow2) And holu) <> 0 Then _bitPlanes(_blockRow2, mola) += 16
-                    If (shbit5(_blockRow2) And holu) <> 0 Then _bitPlanes(_blockRow2, mola) += 32
-                    If (shbit6(_blockRow2) And holu) <> 0 Then _bitPlanes(_blockRow2, mola) += 64
-                    If (shbit7(_blockRow2) And holu) <> 0 Then _bitPlanes(_blockRow2, mola) += 128
-                    mola += 1
-                Loop While mola <= 10
+                    If (shbit(_blockRow2) And bitMask) <> 0 Then _bitPlanes(_blockRow2, bitIndex) += 1
+                    If (shbit1(_blockRow2) And bitMask) <> 0 Then _bitPlanes(_blockRow2, bitIndex) += 2
+                    If (shbit2(_blockRow2) And bitMask) <> 0 Then _bitPlanes(_blockRow2, bitIndex) += 4
+                    If (shbit3(_blockRow2) And bitMask) <> 0 Then _bitPlanes(_blockRow2, bitIndex) += 8
+                    If (shbit4(_blockRow2) And bitMask) <> 0 Then _bitPlanes(_blockRow2, bitIndex) += 16
+                    If (shbit5(_blockRow2) And bitMask) <> 0 Then _bitPlanes(_blockRow2, bitIndex) += 32
+                    If (shbit6(_blockRow2) And bitMask) <> 0 Then _bitPlanes(_blockRow2, bitIndex) += 64
+                    If (shbit7(_blockRow2) And bitMask) <> 0 Then _bitPlanes(_blockRow2, bitIndex) += 128
+                    bitIndex += 1
+                Loop While bitIndex <= 10
                 _blockRow2 += 1
             Loop While _blockRow2 <= 8191
 
@@ -334,28 +334,28 @@ Partial Public NotInheritable Class MainForm3
             ' the last sample lands at 8191. Example: W = 100 gives 3200 bytes at 4992-8191. A W
             ' above 256 counts as 256. Entries before the start stay zero, as _outputBuffer is
             ' cleared first.
-            mola = 0
+            bitIndex = 0
             Do
                 For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16 - 1
                     ' Only planes 0-10 are copied; plane 11 was cleared but is never used.
-                    _outputBuffer(_blockColumn + (8192 - Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16), mola) = _bitPlanes(_blockColumn, mola)
+                    _outputBuffer(_blockColumn + (8192 - Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
                 Next
 
-                mola += 1
-            Loop While mola <= 10
+                bitIndex += 1
+            Loop While bitIndex <= 10
             ' Planes go out in order from least significant bit to most significant, each as
             ' 8192 bytes, for 11 x 8192 = 90112 bytes in all.
-            mola = 0
+            bitIndex = 0
             Do
                 _blockRow = 0
                 Do
                     ' Bytes within a plane are written in sample order, in the column and row
                     ' interleave described at the sampling loop.
-                    _outputStream.WriteByte(_outputBuffer(_blockRow, mola))
+                    _outputStream.WriteByte(_outputBuffer(_blockRow, bitIndex))
                     _blockRow += 1
                 Loop While _blockRow <= 8191
-                mola += 1
-            Loop While mola <= 10
+                bitIndex += 1
+            Loop While bitIndex <= 10
         Else
             _blockRow2 = 0
             Do
@@ -372,17 +372,17 @@ Partial Public NotInheritable Class MainForm3
                 If shbit7(_blockRow2) > 50 Then _bitPlanes(_blockRow2, 0) += 128
                 _blockRow2 += 1
             Loop While _blockRow2 <= 8191
-            mola = 0
+            bitIndex = 0
             ' Same right-aligned copy as the grayscale path, into plane 0 only.
             For _blockColumn = 0 To Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16 - 1
-                _outputBuffer(_blockColumn + (8192 - Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16), mola) = _bitPlanes(_blockColumn, mola)
+                _outputBuffer(_blockColumn + (8192 - Math.Min(_outputBitmap.Size.Width, 256) * 2 * 16), bitIndex) = _bitPlanes(_blockColumn, bitIndex)
             Next
 
-            mola = 0
+            bitIndex = 0
             _blockRow = 0
             Do
                 ' The black-and-white path writes a single plane of 8192 bytes.
-                _outputStream.WriteByte(_outputBuffer(_blockRow, mola))
+                _outputStream.WriteByte(_outputBuffer(_blockRow, bitIndex))
                 _blockRow += 1
             Loop While _blockRow <= 8191
         End If

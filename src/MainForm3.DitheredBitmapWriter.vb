@@ -40,13 +40,13 @@ Partial Public NotInheritable Class MainForm3
 
         _outputBitmap = _sourceBitmap
 
-        Dim PICTUREbox As System.Drawing.Imaging.BitmapData
+        Dim pictureData As System.Drawing.Imaging.BitmapData
         Dim PictureBoxPxFormat As System.Drawing.Imaging.PixelFormat = Imaging.PixelFormat.Format24bppRgb
         Dim rect As Rectangle = New Rectangle(0, 0, _outputBitmap.Width, _outputBitmap.Height)
         ' Locking as 24bpp gives three bytes per pixel whatever the source format is.
-        PICTUREbox = _outputBitmap.LockBits(rect, Imaging.ImageLockMode.ReadWrite, PictureBoxPxFormat)
-        Dim PicturePtr As IntPtr = PICTUREbox.Scan0
-        Dim count As Integer = PICTUREbox.Stride * _outputBitmap.Height
+        pictureData = _outputBitmap.LockBits(rect, Imaging.ImageLockMode.ReadWrite, PictureBoxPxFormat)
+        Dim PicturePtr As IntPtr = pictureData.Scan0
+        Dim count As Integer = pictureData.Stride * _outputBitmap.Height
         Dim intbuffer(0 To count - 1) As Byte
         System.Runtime.InteropServices.Marshal.Copy(PicturePtr, intbuffer, 0, count)
 
@@ -61,7 +61,7 @@ Partial Public NotInheritable Class MainForm3
 
 
         ' Row length in bytes. Being a Short, it overflows once the stride passes 32767.
-        Dim KEYPLACE As Short = PICTUREbox.Stride
+        Dim rowStride As Short = pictureData.Stride
         For _blockRow = 0 To 3
             For _blockColumn = 0 To 511 Step 8
                 For _blockRow2 = 0 To 15 Step 4
@@ -76,33 +76,33 @@ Partial Public NotInheritable Class MainForm3
                                 ' Band k reads picture rows 16k to 16k+15, bottom row first (disy
                                 ' 0 maps to row 15). The lookup table is indexed by a byte, so it
                                 ' needs at least 256 entries.
-                                ARRAY0(_sampleIndex) = _lookupTable(intbuffer(disx + (15 - disy) * KEYPLACE))
+                                ARRAY0(_sampleIndex) = _lookupTable(intbuffer(disx + (15 - disy) * rowStride))
                             End If
 
                             If _outputBitmap.Size.Height > 31 - disy Then
-                                ARRAY1(_sampleIndex) = _lookupTable(intbuffer(disx + (31 - disy) * KEYPLACE))
+                                ARRAY1(_sampleIndex) = _lookupTable(intbuffer(disx + (31 - disy) * rowStride))
                             End If
 
                             If _outputBitmap.Size.Height > 47 - disy Then
-                                ARRAY2(_sampleIndex) = _lookupTable(intbuffer(disx + (47 - disy) * KEYPLACE))
+                                ARRAY2(_sampleIndex) = _lookupTable(intbuffer(disx + (47 - disy) * rowStride))
                             End If
 
                             If _outputBitmap.Size.Height > 63 - disy Then
-                                ARRAY3(_sampleIndex) = _lookupTable(intbuffer(disx + (63 - disy) * KEYPLACE))
+                                ARRAY3(_sampleIndex) = _lookupTable(intbuffer(disx + (63 - disy) * rowStride))
                             End If
 
                             If _outputBitmap.Size.Height > 79 - disy Then
-                                ARRAY4(_sampleIndex) = _lookupTable(intbuffer(disx + (79 - disy) * KEYPLACE))
+                                ARRAY4(_sampleIndex) = _lookupTable(intbuffer(disx + (79 - disy) * rowStride))
                             End If
                             If _outputBitmap.Size.Height > 95 - disy Then
-                                ARRAY5(_sampleIndex) = _lookupTable(intbuffer(disx + (95 - disy) * KEYPLACE))
+                                ARRAY5(_sampleIndex) = _lookupTable(intbuffer(disx + (95 - disy) * rowStride))
                             End If
                             If _outputBitmap.Size.Height > 111 - disy Then
-                                ARRAY6(_sampleIndex) = _lookupTable(intbuffer(disx + (111 - disy) * KEYPLACE))
+                                ARRAY6(_sampleIndex) = _lookupTable(intbuffer(disx + (111 - disy) * rowStride))
                             End If
 
                             If _outputBitmap.Size.Height > 127 - disy Then
-                                ARRAY7(_sampleIndex) = _lookupTable(intbuffer(disx + (127 - disy) * KEYPLACE))
+                                ARRAY7(_sampleIndex) = _lookupTable(intbuffer(disx + (127 - disy) * rowStride))
                             End If
                         End If
 
@@ -113,7 +113,7 @@ Partial Public NotInheritable Class MainForm3
 
             Next
         Next
-        _outputBitmap.UnlockBits(PICTUREbox)
+        _outputBitmap.UnlockBits(pictureData)
 
         ' The planes are built with +=, so all 12 must be cleared first. _bitPlanes needs
         ' bounds of at least (8191, 11).
