@@ -119,12 +119,12 @@ Partial Public NotInheritable Class MainForm3
     Private Sub AddPanel_Click(ByVal s As Object, ByVal e As System.EventArgs) Handles ActionMenuItem.Click
         Dim x As Boolean
         Dim work1, work2, work3 As String
-        panel = 1
-        Do While panel < 51
-            If _boolRowFlags(panel) = True Then
+        Dim used As Byte = 1
+        Do While used < 51
+            If _boolRowFlags(used) = True Then
                 x = True
             End If
-            panel += 1
+            used += 1
         Loop
         If x = False Then
 
@@ -173,7 +173,6 @@ Partial Public NotInheritable Class MainForm3
             End If
         End If
 
-        panel = 1
         If x = True Then
             Dim z As Byte = 1
             While z < 51

@@ -468,6 +468,7 @@ Partial Public NotInheritable Class MainForm3
 
     Private Sub DeleteSheet(ByVal d As Object, ByVal e As System.EventArgs) Handles HelpMenuItem2.Click
         Dim ng As Boolean
+        If ContentTree.SelectedNode Is Nothing Then Exit Sub
         For _frameIndex = 1 To 10
             If _cellKinds(panel, _currentPage2, _frameIndex) > 0 Then
                 ng = True
@@ -478,10 +479,10 @@ Partial Public NotInheritable Class MainForm3
 
                 If _currentPage2 > 0 Then
                     For _activePanelAlt = 1 To 10
-                        For _currentPage2 = 1 To 50
-                            _cellKinds(panel, _currentPage2, _activePanelAlt) = 0
-                            _lockedFlags(panel, _currentPage2, _activePanelAlt) = False
-                            _cellUsed(panel, _currentPage2) = False
+                        For page As Short = 1 To 50
+                            _cellKinds(panel, page, _activePanelAlt) = 0
+                            _lockedFlags(panel, page, _activePanelAlt) = False
+                            _cellUsed(panel, page) = False
                         Next
                     Next
                     _boolRowFlags(panel) = False
@@ -503,10 +504,10 @@ Partial Public NotInheritable Class MainForm3
         Else
             If _currentPage2 > 0 Then
                 For _activePanelAlt = 1 To 10
-                    For _currentPage2 = 1 To 50
-                        _cellKinds(panel, _currentPage2, _activePanelAlt) = 0
-                        _lockedFlags(panel, _currentPage2, _activePanelAlt) = False
-                        _cellUsed(panel, _currentPage2) = False
+                    For page As Short = 1 To 50
+                        _cellKinds(panel, page, _activePanelAlt) = 0
+                        _lockedFlags(panel, page, _activePanelAlt) = False
+                        _cellUsed(panel, page) = False
                     Next
                 Next
                 _boolRowFlags(panel) = False
