@@ -70,6 +70,7 @@ Partial Public NotInheritable Class MainForm3
 
                 If System.IO.File.Exists(Application.StartupPath & SettingKeys.Decode(ChrW(16) & "]PM[ZM" & ChrW(16)) & index & SettingKeys.Decode(ChrW(17) & "]RO")) = True Then
 
+                    _canvasImage.Dispose()
                     _canvasImage = New Bitmap(Application.StartupPath & SettingKeys.Decode(ChrW(16) & "]PM[ZM" & ChrW(16)) & index & SettingKeys.Decode(ChrW(17) & "]RO"))
                     If _canvasImage.Width <= 64 Then
                         If _canvasImage.Height <= 32 Then
@@ -358,7 +359,6 @@ Partial Public NotInheritable Class MainForm3
             If _activePanelAlt = 10 Then
                 MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 RefreshTimer.Enabled = True
-                BuildTileGrid()
                 Exit Sub
             End If
             _activePanelAlt += 1
@@ -381,7 +381,6 @@ Partial Public NotInheritable Class MainForm3
             If _activePanelAlt = 10 Then
                 MessageBox.Show("", "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 RefreshTimer.Enabled = True
-                BuildTileGrid()
                 Exit Sub
             End If
             _activePanelAlt += 1

@@ -189,12 +189,15 @@ Partial Public NotInheritable Class MainForm3
                     If Not reverse Then
                         If _captionA(panel, _currentPage2, slot) = "" Then
                             textImage = RenderTextBitmapBySlot(_baseX(_currentPage2, slot) + _handWidth(panel, _currentPage2, slot), _handOffset(panel, _currentPage2, slot) + _frameOffsets(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), CStr(tens) & CStr(ones) & suffix, _colorGrid01(panel, _currentPage2, slot), _boolGrid05(panel, _currentPage2, slot))
+                            LoadPixelsFromBitmap(textImage)
                         End If
                         If _captionA(panel, _currentPage2, slot) = "" Then
                             textImage = RenderTextBitmapBySlot(_baseX(_currentPage2, slot) + _handWidth(panel, _currentPage2, slot), _handOffset(panel, _currentPage2, slot) + _frameOffsets(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), CStr(tens) & CStr(ones) & suffix, _colorGrid01(panel, _currentPage2, slot), _boolGrid05(panel, _currentPage2, slot))
+                            LoadPixelsFromBitmap(textImage)
                         End If
                         If _captionA(panel, _currentPage2, slot) = "" Then
                             textImage = RenderTextBitmapBySlot(_baseY(_currentPage2, slot) + _handTilt(panel, _currentPage2, slot) * 2 + _handWidth(panel, _currentPage2, slot), _handOffset(panel, _currentPage2, slot) + _frameOffsets(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), CStr(tens) & CStr(ones), _colorGrid01(panel, _currentPage2, slot), _boolGrid05(panel, _currentPage2, slot))
+                            LoadPixelsFromBitmap(textImage)
                         End If
                         If _captionA(panel, _currentPage2, slot) = "" Then
                             textImage = RenderTextBitmapBySlot(_baseY(_currentPage2, slot) + _handLength(panel, _currentPage2, slot) + 10 + _handTilt(panel, _currentPage2, slot) * 2 + _handWidth(panel, _currentPage2, slot), _handOffset(panel, _currentPage2, slot) + _frameOffsets(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), CStr(tens) & CStr(ones), _colorGrid01(panel, _currentPage2, slot), _boolGrid05(panel, _currentPage2, slot))
@@ -203,6 +206,7 @@ Partial Public NotInheritable Class MainForm3
                     If reverse Then
                         If _captionA(panel, _currentPage2, slot) = "" Then
                             textImage = RenderTextBitmapBySlot(_baseY(_currentPage2, slot) + _handLength(panel, _currentPage2, slot) + 10 + _handTilt(panel, _currentPage2, slot) * 2 + _handWidth(panel, _currentPage2, slot), _handOffset(panel, _currentPage2, slot) + _frameOffsets(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), CStr(tens) & CStr(ones), _colorGrid01(panel, _currentPage2, slot), _boolGrid05(panel, _currentPage2, slot))
+                            LoadPixelsFromBitmap(textImage)
                         End If
                         If _captionA(panel, _currentPage2, slot) = "" Then
                             textImage = RenderTextBitmapBySlot(_baseX(_currentPage2, slot) + _handWidth(panel, _currentPage2, slot), _handOffset(panel, _currentPage2, slot) + _frameOffsets(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), _handLength(panel, _currentPage2, slot), CStr(tens) & CStr(ones) & suffix, _colorGrid01(panel, _currentPage2, slot), _boolGrid05(panel, _currentPage2, slot))

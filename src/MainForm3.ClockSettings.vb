@@ -277,15 +277,13 @@ Partial Public NotInheritable Class MainForm3
     End Sub
 
     Private Sub ChooseColorOne(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
-        ForegroundColorDialog.ShowDialog()
-        _accentColors(panel, _currentPage2, _selectedSlot) = ForegroundColorDialog.Color
+        If ForegroundColorDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then _accentColors(panel, _currentPage2, _selectedSlot) = ForegroundColorDialog.Color
         RefreshTimer2.Enabled = Enabled
     End Sub
 
 
     Private Sub ChooseColorTwo(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DismissButton.Click
-        BackgroundColorDialog.ShowDialog()
-        _colorGrid09(panel, _currentPage2, _selectedSlot) = BackgroundColorDialog.Color
+        If BackgroundColorDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then _colorGrid09(panel, _currentPage2, _selectedSlot) = BackgroundColorDialog.Color
         RefreshTimer2.Enabled = Enabled
     End Sub
 

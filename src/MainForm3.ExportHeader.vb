@@ -238,7 +238,7 @@ Partial Public NotInheritable Class MainForm3
             _outputStream.WriteByte(0)
             _outputStream.WriteByte(0)
             _outputStream.WriteByte(0)
-            _outputStream.WriteByte(CByte(_tileWidths(_selectedSlot) Mod 256))
+            _outputStream.WriteByte(CByte((_tileWidths(_selectedSlot) * _scaleX(panel)) Mod 256))
             _outputStream.WriteByte(CByte((_tileWidths(_selectedSlot) * _scaleX(panel)) \ 256))
             _outputStream.WriteByte(0)
             _outputStream.WriteByte(0)

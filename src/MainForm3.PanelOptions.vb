@@ -103,7 +103,7 @@ Partial Public NotInheritable Class MainForm3
 			If _boolRowValuesB(panel) Then zz = zz Or 128 Else zz = zz And (127)
 			If _boolRowValuesC(panel) Then zz = zz Or 64 Else zz = zz And (191)
 			zz = zz And 240
-			zz = zz Or 15 - (NumberComboBox.Text)
+			zz = zz Or ((15 - Val(NumberComboBox.Text)) And 15)
 			_buffer(_frameShorts(_currentIndex) + 5) = zz
 			System.Threading.Thread.Sleep(40)
 			AutoTimer.Enabled = True

@@ -135,6 +135,7 @@ Partial Public Class MainForm3
                         counter += 1
                     End If
                 Next
+                counter = 0
             Next
         Next
 
@@ -274,7 +275,7 @@ Partial Public Class MainForm3
                     RefreshTimer2.Enabled = True
 
                 Else
-                    If (pointX \ _scaleX2) - _anchorX(_selectedSlot) > 1 Then
+                    If (pointX \ _scaleX2) - _anchorX(_selectedSlot) > 1 And LimitSpin.Value < LimitSpin.Maximum Then
                         LimitSpin.Value += 1
                         RefreshLayout2()
                     End If
@@ -286,7 +287,7 @@ Partial Public Class MainForm3
                         End If
                     End If
 
-                    If (pointY \ _scaleY2) - _anchorY(_selectedSlot) > 1 Then
+                    If (pointY \ _scaleY2) - _anchorY(_selectedSlot) > 1 And CountSpin.Value < CountSpin.Maximum Then
                         CountSpin.Value += 1
                         RefreshLayout2()
                     End If
@@ -304,7 +305,7 @@ Partial Public Class MainForm3
         If _cellKinds(panel, _currentPage2, _selectedSlot) = 1 Then
             If _cursorReset Or _dragLockedA Or _columnLocked Or _isPanning Or _canUndo Or _canRedo Or _borderLocked Or _cellLocked Or _gridLocked Or _boardLocked Then
 
-                If (pointX \ _scaleX2) - _anchorX(_selectedSlot) > 1 Then
+                If (pointX \ _scaleX2) - _anchorX(_selectedSlot) > 1 And LimitSpin.Value < LimitSpin.Maximum Then
                     LimitSpin.Value += 1
                     RefreshLayout2()
                 End If
@@ -316,7 +317,7 @@ Partial Public Class MainForm3
                     End If
                 End If
 
-                If (pointY \ _scaleY2) - _anchorY(_selectedSlot) > 1 Then
+                If (pointY \ _scaleY2) - _anchorY(_selectedSlot) > 1 And CountSpin.Value < CountSpin.Maximum Then
                     CountSpin.Value += 1
                     RefreshLayout2()
                 End If
