@@ -473,6 +473,7 @@ Partial Public NotInheritable Class AnimationForm
         Dim i As Short
         For i = 1 To 500
             If File.Exists(Application.StartupPath & Localizer.GetString(ChrW(16) & "]PM[ZM" & ChrW(16)) & CStr(i) & Localizer.GetString(ChrW(17) & "]RO")) = True Then
+                _sourceImage3.Dispose()
                 _sourceImage3 = New Bitmap(Application.StartupPath & Localizer.GetString(ChrW(16) & "]PM[ZM" & ChrW(16)) & CStr(i) & Localizer.GetString(ChrW(17) & "]RO"))
                 If _sourceImage3.Width <= 64 Then
                     If _sourceImage3.Height <= 32 Then

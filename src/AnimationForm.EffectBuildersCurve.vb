@@ -29,6 +29,7 @@ Partial Public NotInheritable Class AnimationForm
             If Not SortComboBox.Text = Localizer.GetString("") Then
                 If Not SortComboBox.Text = Localizer.GetString("") Then
                     If System.IO.File.Exists(Application.StartupPath & Localizer.GetString(ChrW(16) & "]PM[ZM" & ChrW(16)) & SortComboBox.Text & Localizer.GetString(ChrW(17) & "]RO")) Then
+                        Me._sourceImage3.Dispose()
                         Me._sourceImage3 = New Drawing.Bitmap(Application.StartupPath & Localizer.GetString(ChrW(16) & "]PM[ZM" & ChrW(16)) & SortComboBox.Text & Localizer.GetString(ChrW(17) & "]RO"))
                         _imageWidth = Me._sourceImage3.Width
                         _imageHeight = Me._sourceImage3.Height

@@ -45,7 +45,7 @@ Partial Public NotInheritable Class AnimationForm
             Else
                 _cycleCounter = 0
             End If
-            If _cycleCounter + SelectionComboBox.Text < _frameCount Then
+            If _cycleCounter + Val(SelectionComboBox.Text) < _frameCount Then
             Else
             End If
 
@@ -364,7 +364,7 @@ Partial Public NotInheritable Class AnimationForm
             F = _columnIndex
             D = 0
             _rowHeights(Bj) = -(0.5 * (i * (D ^ 2))) + 0.5 * (i * (F ^ 2))
-            _rowScales(Bj) = -(0.5 * (i * (D ^ 2)) + 0.5 * (i * (F ^ 2))) * B3
+            _rowScales(Bj) = (-(0.5 * (i * (D ^ 2))) + 0.5 * (i * (F ^ 2))) * B3
             Bj = Bj + 1
         Next
         For _columnIndex = 1 To _offsetBase

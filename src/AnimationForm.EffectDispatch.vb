@@ -217,6 +217,8 @@ Partial Public NotInheritable Class AnimationForm
             If command = 101 Then DisableControls() : _statusText = Localizer.GetString("") : ApplyModeLayout() : _frameDelay = 1 : RenderFrames()
             If command = 300 Then DisableControls() : _statusText = Localizer.GetString("") : ApplyModeLayout() : BuildFadeFrames()
         Catch ex As Exception
+            EnableControls()
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Private Sub DisableControls()

@@ -78,6 +78,8 @@ Partial Public NotInheritable Class MainForm
                         Next d4
                         Marshal.Copy(h2, 0, p1, tamc)
                         OverlayBitmap.UnlockBits(d1)
+                        BufferBitmapA.UnlockBits(d2)
+                        BufferBitmapA.Dispose()
                         Sprites(_frameIndex) = OverlayBitmap
                     Next _frameIndex
                     FrameTimer.Enabled = True
@@ -190,8 +192,8 @@ Partial Public NotInheritable Class MainForm
         ImageHeight = py
         ElapsedTotal = pz
         ElapsedTicks = por
-        Zoom = (Total = d)
-        Tilt = (Processed = dd)
+        Total = d : Zoom = Total
+        Processed = dd : Tilt = Processed
         Pressure = deg
         IsBusy = gn
         IsSaved = gn

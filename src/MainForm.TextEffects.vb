@@ -1313,7 +1313,7 @@ Partial Public Class MainForm
                 End If
                 If EffectSelector.Text = SettingKeys.Decode("wpqHxtO/wpvDsca4") Then
                     Dim pixel As Color
-                    TempBitmapB = BufferBitmapB.Clone(New Rectangle(0, 0, 256, 128), PixelFormat.Format24bppRgb)
+                    TempBitmapB = BufferBitmapB.Clone(New Rectangle(0, 0, BufferBitmapB.Width, BufferBitmapB.Height), PixelFormat.Format24bppRgb)
                     Dim reach As Short = 0
                     For pass As Short = 0 To Settings1.Default.AnimationWidth - 1
                         TempBitmapB = New Bitmap(Settings1.Default.AnimationWidth, Settings1.Default.AnimationHeight, PixelFormat.Format24bppRgb)
@@ -1348,7 +1348,7 @@ Partial Public Class MainForm
                 End If
             End While
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Function
 

@@ -26,7 +26,7 @@ PO:
         If Me.ThemeComboBox.Text = SettingKeys.Lookup("HVQ[PHL") Then Exit Function
 
         Mode = Mode + 1
-        If Mode = LanguageComboBox.Text Then
+        If Mode >= LanguageComboBox.Text Then
             Mode = 0
             If Flag < 255 Then
                 Flag = Flag + 1
@@ -51,6 +51,7 @@ PO:
             End If
             Exit Function
         End If
+        If Flag = 1 Then Exit Function
         Flag = 0
         GoTo PO
     End Function

@@ -34,6 +34,7 @@ Partial Public NotInheritable Class MainForm3
                                             g.DrawImage(_scratchBitmap02, v, h)
                                         End If
                                     End If
+                                    _scratchBitmap02.Dispose()
                                 Else
 
                                 End If
@@ -94,6 +95,7 @@ Partial Public NotInheritable Class MainForm3
                                             g.DrawImage(_scratchBitmap02, v, h)
                                         End If
                                     End If
+                                    _scratchBitmap02.Dispose()
                                 Else
 
                                 End If
@@ -154,6 +156,7 @@ Partial Public NotInheritable Class MainForm3
                                             g.DrawImage(_scratchBitmap02, v, h)
                                         End If
                                     End If
+                                    _scratchBitmap02.Dispose()
                                 Else
 
                                 End If
@@ -214,6 +217,7 @@ Partial Public NotInheritable Class MainForm3
                                             g.DrawImage(_scratchBitmap02, v, h)
                                         End If
                                     End If
+                                    _scratchBitmap02.Dispose()
                                 Else
 
                                 End If

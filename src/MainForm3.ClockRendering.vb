@@ -105,6 +105,7 @@ Partial Public NotInheritable Class MainForm3
                                 CaptureMaskB(_scratchBitmap03)
                             End If
                         End If
+                        _scratchBitmap02.Dispose()
                     End If
                 End If
             End If

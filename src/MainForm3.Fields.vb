@@ -24,10 +24,10 @@ Partial Public NotInheritable Class MainForm3
         BitBlt(dc2, 0, 0, CaptureRect.Width, CaptureRect.Height, dc1, CaptureRect.X, CaptureRect.Y, 13369376)
 
 
-        CaptureRegionBitmap = CType(m_Bitmap.Clone, Bitmap)
-
         g1.ReleaseHdc(dc1)
         g2.ReleaseHdc(dc2)
+
+        CaptureRegionBitmap = CType(m_Bitmap.Clone, Bitmap)
 
         g1.Dispose()
         g2.Dispose()

@@ -29,10 +29,12 @@ Partial Public NotInheritable Class MainForm3
                     End Try
                 End If
             Else
+                _canvasImage.Dispose()
                 _canvasImage = New Bitmap(Application.StartupPath + SettingKeys.Decode(ChrW(16) & "]PM[ZM" & ChrW(16)) & ThemeComboBox.Text & SettingKeys.Decode(ChrW(17) & "]RO"))
                 _clickedRow = _canvasImage.Width
                 _clickedCol = _canvasImage.Height
                 If IO.File.Exists(Application.StartupPath + SettingKeys.Decode(ChrW(16) & "]PM[ZM" & ChrW(16)) & ThemeComboBox.Text & SettingKeys.Decode(ChrW(17) & "]RO")) Then
+                    _canvasImage.Dispose()
                     _canvasImage = New Bitmap(Application.StartupPath + SettingKeys.Decode(ChrW(16) & "]PM[ZM" & ChrW(16)) & ThemeComboBox.Text & SettingKeys.Decode(ChrW(17) & "]RO"))
                     If _canvasImage.Width <= 64 Then
                         If _canvasImage.Height <= 32 Then
