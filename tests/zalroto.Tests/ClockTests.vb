@@ -100,6 +100,35 @@ Public Class ClockTests
             Click(window, "ChooseColorOne")
             Assert.Equal(1, answered.Count)
             Assert.True(Count(Redrawn(window), Color.Lime) > 0)
+            ' Cancel keeps the marks' colour, whatever colour the dialog last held.
+            CType(Field(window, "ForegroundColorDialog"), ColorDialog).Color = Color.Blue
+            answered = AnswerDialogs(DialogResult.Cancel)
+            Click(window, "ChooseColorOne")
+            Assert.Equal(1, answered.Count)
+            Assert.Equal(Color.Lime.ToArgb(), CType(Field(window, "_accentColors"), Color(,,))(1, 1, 1).ToArgb())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The text clock as the export draws it: the last label goes past the area's right edge, so
+    ''' only an earlier label can light the frame (forward: the first, reversed: the first of two).
+    ''' </summary>
+    <Fact>
+    Public Sub TextClockLoadsEveryLabelIntoTheFrame()
+        Using window As MainForm3 = NewWindowWithClock()
+            SetEdges(window, 1, 0, 100)
+            CType(Field(window, "_boolGrid09"), Boolean(,,))(1, 1, 1) = True
+            CType(Field(window, "_handLength"), Short(,,))(1, 1, 1) = 10
+            CType(Field(window, "_colorGrid01"), Color(,,))(1, 1, 1) = Color.White
+            CType(Field(window, "_fontNames"), String(,,))(1, 1, 1) = FontFamily.GenericSansSerif.Name
+            Dim baseX As Short(,) = CType(Field(window, "_baseX"), Short(,))
+            Dim baseY As Short(,) = CType(Field(window, "_baseY"), Short(,))
+            For Each reverse As Boolean In {False, True}
+                baseX(1, 1) = If(reverse, 1000S, 0S)
+                baseY(1, 1) = If(reverse, 0S, 1000S)
+                Invoke(window, "RenderTextClock", CByte(12), reverse)
+                Assert.Contains(CType(Field(window, "_primaryData"), Byte()), Function(b) b <> 0)
+            Next
         End Using
     End Sub
 

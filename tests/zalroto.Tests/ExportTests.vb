@@ -112,6 +112,10 @@ Public Class ExportTests
             Assert.Equal(127 - 32, CInt(bytes(39)))
             Assert.Equal({1, 0, 0}, bytes.Skip(36).Take(3).Select(Function(b) CInt(b)).ToArray())
             Assert.Equal({8, 30, 17, 45, 255, 255, 255, 255}, bytes.Skip(40).Take(8).Select(Function(b) CInt(b)).ToArray())
+            ' Both bytes of the area's width (bytes 32 and 33) are in pixels, scaled by the module width.
+            Dim scale As Integer = CType(Field(window, "_scaleX"), Short())(1)
+            Assert.True(scale > 1)
+            Assert.Equal(0, (bytes(32) + bytes(33) * 256) Mod scale)
             Assert.Equal(&H37, CInt(bytes(HeaderLength - 1)))
             Assert.Equal(HeaderLength + ClockLength + (mark - 1) * FrameLength, bytes.Length)
             ' The first clock frame carries the clock area's hour hand, on either kind of panel.

@@ -164,3 +164,66 @@ Public Class ItemEditorTests
         End Try
     End Sub
 End Class
+
+Public Class EditorEffectTests
+    ''' <summary>The animation editor as the area's button opens it, with the text typed.</summary>
+    Private Shared Function NewAnimationEditor() As AnimationForm
+        Settings1.Default.AnimationWidth = 64
+        Settings1.Default.AnimationHeight = 16
+        Dim editor As New AnimationForm()
+        editor.Show()
+        Settle(300)
+        CType(Field(editor, "SearchTextBox"), TextBox).Text = "WAVE"
+        Return editor
+    End Function
+
+    <Fact>
+    Public Sub EffectsTakeTheirStepAndReportAFailure()
+        Using editor As AnimationForm = NewAnimationEditor()
+            Dim steps As ComboBox = CType(Field(editor, "SelectionComboBox"), ComboBox)
+            Dim controls As Control = CType(Field(editor, "SectionGroup01"), Control)
+            ' The sine scroll doesn't use the step: with an empty one it still builds every frame.
+            steps.Text = ""
+            Dim answered As List(Of String) = AnswerDialogs(DialogResult.OK)
+            editor.HandleCommand(208)
+            Assert.True(controls.Enabled)
+            Assert.NotNull(CType(Field(editor, "_renderedFrames"), Bitmap())(CInt(Field(editor, "_frameCount")) - 1))
+            Settle(600)
+            Assert.Empty(answered)
+            ' The sway divides by the step: a step that is no number is reported, and the controls come back.
+            steps.Text = "x"
+            answered = AnswerDialogs(DialogResult.OK)
+            editor.HandleCommand(200)
+            Assert.Equal(1, answered.Count)
+            Assert.True(controls.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MirroredParabolaScalesTheHeights()
+        Using editor As AnimationForm = NewAnimationEditor()
+            editor.HandleCommand(221)
+            Dim ratio As Double = CType(Field(editor, "ValueSpinner01"), NumericUpDown).Value / CType(Field(editor, "ValueSpinner02"), NumericUpDown).Value
+            Dim heights As Single() = CType(Field(editor, "_rowHeights"), Single())
+            Dim scales As Single() = CType(Field(editor, "_rowScales"), Single())
+            Assert.True(ratio > 0)
+            Assert.Contains(scales, Function(s) s <> 0)
+            For i As Integer = 0 To heights.Length - 1
+                Assert.Equal(Math.Sign(heights(i)), Math.Sign(scales(i)))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundSetWithoutFramesLeavesTheTextEditor()
+        Using editor As New MainForm()
+            editor.Show()
+            Dim sets As ComboBox = CType(Field(editor, "ThemeComboBox"), ComboBox)
+            sets.SelectedIndex = sets.Items.Add("999999")
+            CType(Field(editor, "SizeRadioButton"), RadioButton).Checked = True
+            Dim looking As New Threading.Thread(Sub() Invoke(editor, "LoadAndScaleImage")) With {.IsBackground = True}
+            looking.Start()
+            Assert.True(looking.Join(5000))
+        End Using
+    End Sub
+End Class

@@ -270,6 +270,26 @@ Public Class PageAreaTests
     End Sub
 
     <Fact>
+    Public Sub AFullPageRefusesAnotherAreaAndKeepsItsTenth()
+        Using window As MainForm3 = NewWindowWithEmptyPage(0)
+            Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)
+            For i As Integer = 1 To 10
+                Tree(window).SelectedNode = page
+                Click(window, "AddLeafNode")
+            Next
+            Dim tenth As Bitmap() = CType(Field(window, "Slot10Images"), Bitmap())
+            Dim images As Bitmap() = {tenth(1), tenth(2)}
+            Dim answered As List(Of String) = AnswerDialogs(DialogResult.OK)
+            Tree(window).SelectedNode = page
+            Click(window, "AddBranchNode")
+            Assert.Equal(1, answered.Count)
+            Assert.Equal(10, page.Nodes.Count)
+            Assert.Same(images(0), tenth(1))
+            Assert.Same(images(1), tenth(2))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SpinValuesOffTheBoardAreRefused()
         Using window As MainForm3 = NewWindowWithEmptyPage(0)
             Dim page As TreeNode = Tree(window).Nodes(0).Nodes(0)

@@ -130,6 +130,15 @@ Public Class ProjectTests
             Click(window, "OnConfigureClick")
             Settle()
             Assert.Equal(96, Widths(window)(1))
+            ' With a second panel current, a cancelled add leaves it current.
+            AddPanel(window, 128, 32)
+            ClickNode(window, Tree(window).Nodes(1))
+            Assert.Equal(2, CInt(Field(window, "panel")))
+            AnswerDialogs(DialogResult.Cancel, 1, PanelSize(200, 50))
+            Click(window, "AddPanel_Click")
+            Settle()
+            Assert.Equal({"0", "550"}, PanelNodes(window))
+            Assert.Equal(2, CInt(Field(window, "panel")))
         End Using
     End Sub
 
@@ -154,11 +163,19 @@ Public Class ProjectTests
             NewProject(window, folder, 96, 16)
             AddPanel(window, 128, 32)
             Dim tree As TreeView = CType(Field(window, "ContentTree"), TreeView)
-            tree.SelectedNode = tree.Nodes(1)
             SetField(window, "panel", 2)
+            ' With no node selected nothing is deleted.
+            tree.SelectedNode = Nothing
+            Click(window, "DeleteSheet")
+            Assert.Equal({"0", "550"}, PanelNodes(window))
+            Assert.True(CType(Field(window, "_boolRowFlags"), Boolean())(2))
+            ' The current page steps back by one.
+            tree.SelectedNode = tree.Nodes(1)
+            SetField(window, "_currentPage2", 3)
             Click(window, "DeleteSheet")
             Assert.Equal({"0"}, PanelNodes(window))
             Assert.False(CType(Field(window, "_boolRowFlags"), Boolean())(2))
+            Assert.Equal(2, CInt(Field(window, "_currentPage2")))
         End Using
     End Sub
 
