@@ -415,8 +415,10 @@ Partial Public Class MainForm
                             If Blur < BufferBitmapA.Height Then If Blur >= 0 Then BufferBitmapA.SetPixel(Sharpness, Blur, pixel)
                         Next
                         For Sharpness = Posterize To Posterize + 7
-                            pixel = BufferBitmapB.GetPixel(Sharpness, Blur)
-                            If Blur + Solarize < BufferBitmapA.Height Then If Blur + Solarize >= 0 Then BufferBitmapA.SetPixel(Sharpness, Blur + Solarize, pixel)
+                            If Sharpness < BufferBitmapA.Width Then
+                                pixel = BufferBitmapB.GetPixel(Sharpness, Blur)
+                                If Blur + Solarize < BufferBitmapA.Height Then If Blur + Solarize >= 0 Then BufferBitmapA.SetPixel(Sharpness, Blur + Solarize, pixel)
+                            End If
                         Next
                     Next
                     If Solarize >= 0 Then
@@ -439,8 +441,10 @@ Partial Public Class MainForm
                             If Blur < BufferBitmapA.Height Then If Blur >= 0 Then BufferBitmapA.SetPixel(Sharpness, Blur, pixel)
                         Next
                         For Sharpness = Posterize To Posterize + 7
-                            pixel = BufferBitmapB.GetPixel(Sharpness, Blur)
-                            If Blur + Solarize < BufferBitmapA.Height Then If Blur + Solarize >= 0 Then BufferBitmapA.SetPixel(Sharpness, Blur + Solarize, pixel)
+                            If Sharpness < BufferBitmapA.Width Then
+                                pixel = BufferBitmapB.GetPixel(Sharpness, Blur)
+                                If Blur + Solarize < BufferBitmapA.Height Then If Blur + Solarize >= 0 Then BufferBitmapA.SetPixel(Sharpness, Blur + Solarize, pixel)
+                            End If
                         Next
                     Next
                     If Solarize <= 0 Then
@@ -587,8 +591,10 @@ Partial Public Class MainForm
                             If Blur < BufferBitmapA.Height Then If Blur >= 0 Then BufferBitmapA.SetPixel(Sharpness, Blur, pixel)
                         Next
                         For Sharpness = Posterize To Posterize + 7
-                            pixel = BufferBitmapB.GetPixel(Sharpness, Blur)
-                            If Sharpness + Solarize < BufferBitmapA.Width Then If Sharpness + Solarize >= 0 Then BufferBitmapA.SetPixel(Sharpness + Solarize, Blur, pixel)
+                            If Sharpness < BufferBitmapA.Width Then
+                                pixel = BufferBitmapB.GetPixel(Sharpness, Blur)
+                                If Sharpness + Solarize < BufferBitmapA.Width Then If Sharpness + Solarize >= 0 Then BufferBitmapA.SetPixel(Sharpness + Solarize, Blur, pixel)
+                            End If
                         Next
                     Next
                     If Solarize >= 0 Then

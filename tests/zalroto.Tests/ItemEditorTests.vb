@@ -79,7 +79,7 @@ Friend Module TextAreaSetup
         Click(window, "SaveSelectedSlot")
     End Sub
 
-    Private Function TextRendered(ByVal editor As MainForm) As Boolean
+    Friend Function TextRendered(ByVal editor As MainForm) As Boolean
         Return CType(Field(editor, "ToolsGroup"), Control).Enabled AndAlso Not CType(Field(editor, "MonitorTimer"), Timer).Enabled AndAlso Not CType(Field(editor, "AnimationTimer"), Timer).Enabled AndAlso CInt(Field(editor, "Cursor")) > 1
     End Function
 
@@ -212,6 +212,22 @@ Public Class EditorEffectTests
                 Assert.Equal(Math.Sign(heights(i)), Math.Sign(scales(i)))
             Next
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub TextEffectsRunToTheirEndOnANarrowArea()
+        Settings1.Default.AnimationWidth = 50
+        Settings1.Default.AnimationHeight = 16
+        For Each effect As String In {"vMC1v5gUy8QB8MTQyLG71sHBxbntxI7zzg==", "wpqHxtO/wpvDsca4"}
+            Using editor As New MainForm()
+                editor.Show()
+                CType(Field(editor, "MessageTextBox"), TextBox).Text = "HELLO"
+                Dim answered As List(Of String) = AnswerDialogs(DialogResult.OK)
+                CType(Field(editor, "EffectSelector"), ComboBox).SelectedItem = effect
+                Assert.True(RunUntil(Function() TextRendered(editor), 30), effect)
+                Assert.Empty(answered)
+            End Using
+        Next
     End Sub
 
     <Fact>
