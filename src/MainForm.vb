@@ -46,7 +46,7 @@ PO:
                     g.ResetTransform()
                     g.ScaleTransform(j, i)
                     g.TranslateTransform(0, 0, Drawing2D.MatrixOrder.Append)
-                    g.DrawImage(Me.ThumbnailBitmap, j, i)
+                    g.DrawImage(Me.ThumbnailBitmap, 0, 0)
                 End If
             End If
             Exit Function

@@ -34,8 +34,8 @@ Partial Public NotInheritable Class MainForm3
                 _boolRowValuesG(_selectedSlot) = False
 
                 If (x \ _scaleX2) - _lastDragX > 0 Then
-                    If _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot) > 8 Then
-                        _leftEdge(panel, _currentPage2, _selectedSlot) = _leftEdge(panel, _currentPage2, _selectedSlot) + 1
+                    If _rightEdge(panel, _currentPage2, _selectedSlot) - (_leftEdge(panel, _currentPage2, _selectedSlot) + ((x \ _scaleX2) - _lastDragX)) > 8 Then
+                        _leftEdge(panel, _currentPage2, _selectedSlot) = _leftEdge(panel, _currentPage2, _selectedSlot) + ((x \ _scaleX2) - _lastDragX)
                     Else
                         _leftEdge(panel, _currentPage2, _selectedSlot) = _rightEdge(panel, _currentPage2, _selectedSlot) - 8
                     End If
@@ -43,7 +43,7 @@ Partial Public NotInheritable Class MainForm3
                 End If
                 If (x \ _scaleX2) - _lastDragX < 0 Then
                     If (_leftEdge(panel, _currentPage2, _selectedSlot) + ((x \ _scaleX2) - _lastDragX)) > 0 Then
-                        _leftEdge(panel, _currentPage2, _selectedSlot) = _leftEdge(panel, _currentPage2, _selectedSlot) - 1
+                        _leftEdge(panel, _currentPage2, _selectedSlot) = _leftEdge(panel, _currentPage2, _selectedSlot) + ((x \ _scaleX2) - _lastDragX)
                     Else
                         _leftEdge(panel, _currentPage2, _selectedSlot) = 0
                     End If
@@ -54,8 +54,8 @@ Partial Public NotInheritable Class MainForm3
 
                 _boolRowValuesG(_selectedSlot) = False
                 If (y \ _scaleY2) - _lastDragY > 0 Then
-                    If _bottomEdge(panel, _currentPage2, _selectedSlot) - _originY(panel, _currentPage2, _selectedSlot) > 8 Then
-                        _originY(panel, _currentPage2, _selectedSlot) = _originY(panel, _currentPage2, _selectedSlot) + 1
+                    If _bottomEdge(panel, _currentPage2, _selectedSlot) - (_originY(panel, _currentPage2, _selectedSlot) + ((y \ _scaleY2) - _lastDragY)) > 8 Then
+                        _originY(panel, _currentPage2, _selectedSlot) = _originY(panel, _currentPage2, _selectedSlot) + ((y \ _scaleY2) - _lastDragY)
                     Else
                         _originY(panel, _currentPage2, _selectedSlot) = _bottomEdge(panel, _currentPage2, _selectedSlot) - 8
                     End If
@@ -63,7 +63,7 @@ Partial Public NotInheritable Class MainForm3
                 End If
                 If (y \ _scaleY2) - _lastDragY < 0 Then
                     If (_originY(panel, _currentPage2, _selectedSlot) + ((y \ _scaleY2) - _lastDragY)) > 0 Then
-                        _originY(panel, _currentPage2, _selectedSlot) = _originY(panel, _currentPage2, _selectedSlot) - 1
+                        _originY(panel, _currentPage2, _selectedSlot) = _originY(panel, _currentPage2, _selectedSlot) + ((y \ _scaleY2) - _lastDragY)
                     Else
                         _originY(panel, _currentPage2, _selectedSlot) = 0
                     End If

@@ -32,6 +32,7 @@ Partial Public NotInheritable Class MainForm3
                                             Dim hspv7 As Single = (image.Height / _scratchBitmap02.Height * (image.Height / _scratchBitmap02.Height))
                                             g.TranslateTransform(-hspv6, -hspv7, Drawing2D.MatrixOrder.Append)
                                             g.DrawImage(_scratchBitmap02, v, h)
+                                            g.Dispose()
                                         End If
                                     End If
                                     _scratchBitmap02.Dispose()
@@ -69,6 +70,7 @@ Partial Public NotInheritable Class MainForm3
                             y2 += 1
                             x2 = ((image.Width Mod 4) * y2)
                         Next
+                        image.Dispose()
                     End If
                 Next
             End If
@@ -93,6 +95,7 @@ Partial Public NotInheritable Class MainForm3
                                             Dim hspv7 As Single = (background.Height / _scratchBitmap02.Height * (background.Height / _scratchBitmap02.Height))
                                             g.TranslateTransform(-hspv6, -hspv7, Drawing2D.MatrixOrder.Append)
                                             g.DrawImage(_scratchBitmap02, v, h)
+                                            g.Dispose()
                                         End If
                                     End If
                                     _scratchBitmap02.Dispose()
@@ -130,6 +133,7 @@ Partial Public NotInheritable Class MainForm3
                             y2 += 1
                             x2 = ((background.Width Mod 4) * y2)
                         Next
+                        background.Dispose()
                     End If
                 Next
             End If
@@ -154,6 +158,7 @@ Partial Public NotInheritable Class MainForm3
                                             Dim hspv7 As Single = (image2.Height / _scratchBitmap02.Height * (image2.Height / _scratchBitmap02.Height))
                                             g.TranslateTransform(-hspv6, -hspv7, Drawing2D.MatrixOrder.Append)
                                             g.DrawImage(_scratchBitmap02, v, h)
+                                            g.Dispose()
                                         End If
                                     End If
                                     _scratchBitmap02.Dispose()
@@ -191,6 +196,7 @@ Partial Public NotInheritable Class MainForm3
                             y2 += 1
                             x2 = ((image2.Width Mod 4) * y2)
                         Next
+                        image2.Dispose()
                     End If
                 Next
             End If
@@ -215,6 +221,7 @@ Partial Public NotInheritable Class MainForm3
                                             Dim hspv7 As Single = (image2.Height / _scratchBitmap02.Height * (image2.Height / _scratchBitmap02.Height))
                                             g.TranslateTransform(-hspv6, -hspv7, Drawing2D.MatrixOrder.Append)
                                             g.DrawImage(_scratchBitmap02, v, h)
+                                            g.Dispose()
                                         End If
                                     End If
                                     _scratchBitmap02.Dispose()
@@ -252,6 +259,7 @@ Partial Public NotInheritable Class MainForm3
                             y2 += 1
                             x2 = ((image2.Width Mod 4) * y2)
                         Next
+                        image2.Dispose()
                     End If
                 Next
             End If

@@ -44,8 +44,8 @@ Partial Public NotInheritable Class MainForm3
             _defaultStep += 1
             StatusTextLabel.Text = SettingKeys.bem("")
             cm = SaveDialog.FileName
-            System.IO.File.Delete(cm)
             Try
+                System.IO.File.Delete(cm)
                 _outputStream = New FileStream(cm, IO.FileMode.OpenOrCreate, System.IO.FileAccess.ReadWrite)
             Catch ex
                 MessageBox.Show(SettingKeys.bem("pshkjh3hf98y6euo,cn"), SettingKeys.bem("niri7464oo"), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)

@@ -35,8 +35,8 @@ Partial Public NotInheritable Class MainForm3
             If _cursorZone = 10 Or _cursorZone = 14 Or _cursorZone = 16 Then 'side changed
                 _boolRowValuesG(_selectedSlot) = False
                 If d \ _scaleX2 - _lastDragX > 0 Then
-                    If _rightEdge(panel, _currentPage2, _selectedSlot) - _leftEdge(panel, _currentPage2, _selectedSlot) > 8 Then
-                        _leftEdge(panel, _currentPage2, _selectedSlot) += 1
+                    If _rightEdge(panel, _currentPage2, _selectedSlot) - (_leftEdge(panel, _currentPage2, _selectedSlot) + (d \ _scaleX2 - _lastDragX)) > 8 Then
+                        _leftEdge(panel, _currentPage2, _selectedSlot) += d \ _scaleX2 - _lastDragX
                     Else
                         _leftEdge(panel, _currentPage2, _selectedSlot) = _rightEdge(panel, _currentPage2, _selectedSlot) - 8
 
@@ -45,7 +45,7 @@ Partial Public NotInheritable Class MainForm3
                 If d \ _scaleX2 - _lastDragX < 0 Then
 
                     If _leftEdge(panel, _currentPage2, _selectedSlot) + (d \ _scaleX2 - _lastDragX) > 0 Then
-                        _leftEdge(panel, _currentPage2, _selectedSlot) -= 1
+                        _leftEdge(panel, _currentPage2, _selectedSlot) += d \ _scaleX2 - _lastDragX
                     Else
                         _leftEdge(panel, _currentPage2, _selectedSlot) = 0
                     End If
@@ -54,8 +54,8 @@ Partial Public NotInheritable Class MainForm3
             If _cursorZone = 11 Or _cursorZone = 14 Or _cursorZone = 17 Then 'side changed
                 _boolRowValuesG(_selectedSlot) = False
                 If e \ _scaleY2 - _lastDragY > 0 Then
-                    If _bottomEdge(panel, _currentPage2, _selectedSlot) - _originY(panel, _currentPage2, _selectedSlot) > 8 Then
-                        _originY(panel, _currentPage2, _selectedSlot) += 1
+                    If _bottomEdge(panel, _currentPage2, _selectedSlot) - (_originY(panel, _currentPage2, _selectedSlot) + (e \ _scaleY2 - _lastDragY)) > 8 Then
+                        _originY(panel, _currentPage2, _selectedSlot) += e \ _scaleY2 - _lastDragY
                     Else
                         _originY(panel, _currentPage2, _selectedSlot) = _bottomEdge(panel, _currentPage2, _selectedSlot) - 8
 
@@ -64,7 +64,7 @@ Partial Public NotInheritable Class MainForm3
                 If e \ _scaleY2 - _lastDragY < 0 Then
 
                     If _originY(panel, _currentPage2, _selectedSlot) + (e \ _scaleY2 - _lastDragY) > 0 Then
-                        _originY(panel, _currentPage2, _selectedSlot) -= 1
+                        _originY(panel, _currentPage2, _selectedSlot) += e \ _scaleY2 - _lastDragY
                     Else
                         _originY(panel, _currentPage2, _selectedSlot) = 0
                     End If

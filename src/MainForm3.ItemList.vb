@@ -108,6 +108,7 @@ Partial Public NotInheritable Class MainForm3
     Public Function LoadSlotImages() As Object
 
         _composedTile = New Drawing.Bitmap(10, 10, Drawing.Imaging.PixelFormat.Format24bppRgb)
+        _loadedTile = _composedTile
 
         Dim ctr As Short
         Dim Yar As Short

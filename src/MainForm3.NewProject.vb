@@ -57,6 +57,7 @@ Partial Public NotInheritable Class MainForm3
 
             End If
         Catch z As Exception
+            MessageBox.Show(z.Message)
         End Try
     End Sub
 
@@ -97,11 +98,12 @@ Partial Public NotInheritable Class MainForm3
         If _currentStep < _frameTotal Then
             _currentStep = _currentStep + 1 : PrepareBuffers() : BuildOutputImages() : RenderOverlayLayers() : Dim ty As PixelFormat = PixelFormat.Format24bppRgb
             Dim tQ As New Rectangle(0, 0, _sourceBitmap.Width, _sourceBitmap.Height) : Dim bitmapData As System.Drawing.Imaging.BitmapData = _sourceBitmap.LockBits(tQ, Imaging.ImageLockMode.ReadWrite, ty)
-            Dim ptr As IntPtr = bitmapData.Scan0 : Dim bytes As Integer = _sourceBitmap.Width * _sourceBitmap.Height * 3
+            Dim ptr As IntPtr = bitmapData.Scan0 : Dim bytes As Integer = bitmapData.Stride * _sourceBitmap.Height
             Dim rgbValues(bytes - 1) As Byte
             System.Runtime.InteropServices.Marshal.Copy(ptr, rgbValues, 0, bytes)
-            For index As Integer = 0 To rgbValues.Length - 1 Step 3
-                rgbValues(index) = _primaryData(index) : rgbValues(index + 1) = _primaryData(index + 1) : rgbValues(index + 2) = _primaryData(index + 2)
+            For index As Integer = 0 To _sourceBitmap.Width * _sourceBitmap.Height * 3 - 1 Step 3
+                Dim target As Integer = index + (index \ (_sourceBitmap.Width * 3)) * (bitmapData.Stride - _sourceBitmap.Width * 3)
+                rgbValues(target) = _primaryData(index) : rgbValues(target + 1) = _primaryData(index + 1) : rgbValues(target + 2) = _primaryData(index + 2)
             Next
             System.Runtime.InteropServices.Marshal.Copy(rgbValues, 0, ptr, bytes) : _sourceBitmap.UnlockBits(bitmapData) : PointerPictureBox.Image = _sourceBitmap
         Else

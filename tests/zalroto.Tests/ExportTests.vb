@@ -134,6 +134,20 @@ Public Class ExportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ExportToAFolderIsReportedAndGivesTheWindowBack()
+        Using window As MainForm3 = NewWindowWithTextAndClock(0, "l" & ChrW(12))
+            Dim dialog As FileDialog = CType(Field(window, "SaveDialog"), FileDialog)
+            Dim folder As String = NewTempFolder().TrimEnd("/"c)
+            Dim answered As List(Of String) = AnswerDialogs(DialogResult.OK, 2, Sub(form) TypeFileName(dialog, folder))
+            Click(window, "SaveButton_Click")
+            Assert.True(PumpUntil(Function() answered.Count = 2))
+            Assert.True(Directory.Exists(folder))
+            Assert.True(window.Enabled)
+            Assert.True(CType(Field(window, "MainToolStrip"), Control).Enabled)
+        End Using
+    End Sub
+
     ''' <summary>
     ''' A known page as AdvanceFrame hands it to the writer: a 64 × 16 board, black but for a red
     ''' pixel at (5, 3) and a green one at (20, 12). With BackupCheck off the frame is one plane of

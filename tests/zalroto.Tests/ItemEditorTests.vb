@@ -121,7 +121,7 @@ Public Class ItemEditorTests
     End Sub
 
     ''' <summary>Frame of the background set beside the program, as ImportForm saves it (hidden tokens as they are).</summary>
-    Private Shared Function SetFrame(ByVal number As Integer, ByVal frame As Integer) As String
+    Friend Shared Function SetFrame(ByVal number As Integer, ByVal frame As Integer) As String
         Return Application.StartupPath & ChrW(16) & "^QVR^KVPQ" & ChrW(16) & number & ChrW(16) & frame & ChrW(17) & "]RO"
     End Function
 
@@ -240,6 +240,23 @@ Public Class EditorEffectTests
             Dim looking As New Threading.Thread(Sub() Invoke(editor, "LoadAndScaleImage")) With {.IsBackground = True}
             looking.Start()
             Assert.True(looking.Join(5000))
+            ' A set's frame of the buffer's size covers the buffer from its corner.
+            Dim number As Integer = 1
+            Do While File.Exists(ItemEditorTests.SetFrame(number, 1))
+                number += 1
+            Loop
+            Try
+                Using frame As New Bitmap(32, 16)
+                    Graphics.FromImage(frame).Clear(Color.Red)
+                    frame.Save(ItemEditorTests.SetFrame(number, 1), Imaging.ImageFormat.Png)
+                End Using
+                sets.SelectedIndex = sets.Items.Add(CStr(number))
+                SetField(editor, "BufferBitmapA", New Bitmap(32, 16))
+                Invoke(editor, "LoadAndScaleImage")
+                Assert.Equal(Color.Red.ToArgb(), CType(Field(editor, "BufferBitmapA"), Bitmap).GetPixel(0, 0).ToArgb())
+            Finally
+                File.Delete(ItemEditorTests.SetFrame(number, 1))
+            End Try
         End Using
     End Sub
 End Class

@@ -106,9 +106,11 @@ Public Class ItemListTests
             Assert.False(File.Exists(ItemHeader(window, 2)))
             Assert.False(File.Exists(ItemFrame(window, 2, 1)))
             Assert.True(File.Exists(ItemFrame(window, 1, 1)) And File.Exists(ItemFrame(window, 3, 1)))
-            ' The item now second (file 3) moved down: its place is no longer its number, so the move is refused whole.
+            ' The item now second (file 3) moved down: its place is no longer its number, so the move is refused whole and reported.
             SelectItem(window, 1)
+            answered = AnswerDialogs(DialogResult.OK)
             Press(window, "BrowseButton2")
+            Assert.Equal(1, answered.Count)
             Assert.Equal({"Red", "Blue"}, ListedItems(window))
             Assert.False(File.Exists(ItemFrame(window, 2, 1)))
             Assert.Equal(Color.Blue.ToArgb(), FirstFrameColour(window, 3))

@@ -345,6 +345,23 @@ Public Class PageAreaTests
             ' A spin change afterwards is taken.
             Spin(window, "TimeoutSpin").Value = 30
             Assert.Equal(Edge(window, "_leftEdge", 1) + 30, Edge(window, "_rightEdge", 1))
+            ' The left and top edges follow a drag of several units in one move, in the text area and in a clock area.
+            Dim scale As Integer = CInt(Field(window, "_scaleX2"))
+            drag(0, text.Height \ 2, 10 * scale, text.Height \ 2)
+            Assert.Equal(10, Edge(window, "_leftEdge", 1))
+            drag(text.Width \ 2, 0, text.Width \ 2, 5 * scale)
+            Assert.Equal(5, Edge(window, "_originY", 1))
+            Tree(window).SelectedNode = page
+            Click(window, "AddBranchNode")
+            SetEdges(window, 2, 40, 100)
+            Invoke(window, "RefreshLayout")
+            ClickNode(window, page.Nodes(1))
+            Dim clock As Control = Box(window, "PreviewLarge")
+            Press(window, "OnHandleAMouseMove", clock, 0, clock.Height \ 2)
+            Press(window, "OnPart2MouseDown", clock, 0, clock.Height \ 2)
+            Press(window, "OnHandleAMouseMove", clock, -12 * scale, clock.Height \ 2)
+            Press(window, "OnHandleAMouseUp", clock, -12 * scale, clock.Height \ 2)
+            Assert.Equal(28, Edge(window, "_leftEdge", 2))
         End Using
     End Sub
 End Class

@@ -69,6 +69,26 @@ Public Class PreviewTests
     End Sub
 
     <Fact>
+    Public Sub PlayShowsABoardWhoseRowsArePadded()
+        ' Two modules of 25 pixels: rows of 150 bytes in a bitmap whose rows are 152 bytes apart.
+        Using window As MainForm3 = NewWindowWithTextAndClock(2, "l" & ChrW(12), 0, 20)
+            CType(Field(window, "_scaleX"), Short())(1) = 25
+            SetEdges(window, 2, 40, 50)
+            Invoke(window, "RefreshLayout")
+            CType(Field(window, "PlayToolButton"), ToolStripItem).PerformClick()
+            Assert.True(PumpUntil(Function() BoardImage(window) IsNot Nothing AndAlso BoardImage(window).Width = 50 AndAlso CInt(Field(window, "_currentStep")) >= 3))
+            Dim board As Bitmap = CType(BoardImage(window).Clone(), Bitmap)
+            Click(window, "TogglePlayback")
+            ' The text area shows only the item's lime block on the page's red.
+            For x As Integer = 0 To 39
+                For y As Integer = 0 To board.Height - 1
+                    Assert.Contains(board.GetPixel(x, y).ToArgb(), {Color.Red.ToArgb(), Color.Lime.ToArgb()})
+                Next
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ZoomStepsTheBoardScaleAndStopsAtItsBounds()
         Using window As MainForm3 = NewWindowWithTextAndClock(2, "l" & ChrW(12))
             Dim board As Control = CType(Field(window, "ContentPanel"), Control)
